@@ -1,14 +1,14 @@
 Imports DbHelper
 
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.DocumentObjectModel.Tables
-Imports MigraDoc.Rendering
-Imports MigraDoc.DocumentObjectModel.Styles
-Imports MigraDoc.DocumentObjectModel.Shapes.Charts
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel.Tables
+Imports MigraDocCore.Rendering
+Imports MigraDocCore.DocumentObjectModel.Styles
+Imports MigraDocCore.DocumentObjectModel.Shapes.Charts
 
-Imports PdfSharp
-Imports PdfSharp.Pdf
-Imports PdfSharp.Drawing
+Imports PdfSharpCore
+Imports PdfSharpCore.Pdf
+Imports PdfSharpCore.Drawing
 
 
 Public Class objMiGraPdf
@@ -26,9 +26,9 @@ Public Class objMiGraPdf
     ''' <summary>
     ''' Page margins are set only on the section created here.
     ''' </summary>
-    Public Sub New(ByRef MyDocument As MigraDoc.DocumentObjectModel.Document, MyReport As objQualityReport, MyFillColorBlue As Color, MyFillColorGray As Color)
+    Public Sub New(ByRef MyDocument As MigraDocCore.DocumentObjectModel.Document, MyReport As objQualityReport, MyFillColorBlue As Color, MyFillColorGray As Color)
 
-        Dim MySection As MigraDoc.DocumentObjectModel.Section
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section
 
         Report = MyReport
         TypeOM = MyAnalyzes.TypeOM
@@ -77,9 +77,9 @@ Public Class objMiGraPdf
 
 #Region " AddReportTitle"
 
-    Public Sub AddReportTitle(ByRef MyDocument As MigraDoc.DocumentObjectModel.Document, ByVal StandardName As String)
+    Public Sub AddReportTitle(ByRef MyDocument As MigraDocCore.DocumentObjectModel.Document, ByVal StandardName As String)
 
-        Dim MyParagraph As MigraDoc.DocumentObjectModel.Paragraph, MySection As MigraDoc.DocumentObjectModel.Section
+        Dim MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph, MySection As MigraDocCore.DocumentObjectModel.Section
 
         MySection = MyDocument.LastSection
         MyParagraph = MySection.AddParagraph(ResLang.GetString("Res87_ReportPQ") & " - " & StandardName, "Title")
@@ -97,9 +97,9 @@ Public Class objMiGraPdf
 
 #Region " AddChapter"
 
-    Public Sub AddChapter(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document, ByVal Text As String)
+    Public Sub AddChapter(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document, ByVal Text As String)
 
-        Dim MySection As MigraDoc.DocumentObjectModel.Section, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph
 
         MySection = MyDocument.LastSection
         MyParagraph = MySection.AddParagraph(Text, "Chapter")
@@ -110,9 +110,9 @@ Public Class objMiGraPdf
 
 #Region " AddInfoPartTable"
 
-    Public Sub AddInfoPartTable(ByRef MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddInfoPartTable(ByRef MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
-        Dim ControlsTable As MigraDoc.DocumentObjectModel.Tables.Table, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph
+        Dim ControlsTable As MigraDocCore.DocumentObjectModel.Tables.Table, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph
         Dim MySystem As String, MyFrequency As String, MyVoltage As String
         Dim MyFlickerCal As String, MyConnect As String
 
@@ -145,12 +145,12 @@ Public Class objMiGraPdf
         If MyFlickerCal = "" Then MyFlickerCal = MySMA.ComboSettings.Item("cbx_QFliCal").Item(0).Text
 
         'Create table
-        ControlsTable = New MigraDoc.DocumentObjectModel.Tables.Table()
+        ControlsTable = New MigraDocCore.DocumentObjectModel.Tables.Table()
 
         ControlsTable.Borders.Width = 0.5
 
-        ControlsTable.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(8.85)) 'Instrument || ...
-        ControlsTable.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(8.85)) 'Measure poin || ...
+        ControlsTable.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(8.85)) 'Instrument || ...
+        ControlsTable.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(8.85)) 'Measure poin || ...
 
         TableAddRow(ControlsTable, {ResLang.GetString("Res60_MeasRes_Report"), ResLang.GetString("Res87_MeasuringPoint")}, {"W", "W"}, True, False) ' Merge == False
         TableAddRow(ControlsTable, {ResLang.GetString("Res85_MemoryReportNumber") & ": " & Report.ReportNumber, ResLang.GetString("Res87_DeviceType") & ": " & DeviceName}, {"", ""}, False, False) ' Merge == False
@@ -174,14 +174,14 @@ Public Class objMiGraPdf
 
 #Region " AddReportTable"
 
-    Public Sub AddReportTable(ByRef MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddReportTable(ByRef MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
-        Dim MyTable As MigraDoc.DocumentObjectModel.Tables.Table, MyCol As MigraDoc.DocumentObjectModel.Tables.Column
+        Dim MyTable As MigraDocCore.DocumentObjectModel.Tables.Table, MyCol As MigraDocCore.DocumentObjectModel.Tables.Column
         Dim CellText As String(), Style As String(), _MaxPhases As Byte, _ColSize As Single, _MinPhase As Byte, _Pos As Byte()
-        Dim MyParagraph As MigraDoc.DocumentObjectModel.Paragraph
+        Dim MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph
 
         'Create table
-        MyTable = New MigraDoc.DocumentObjectModel.Tables.Table()
+        MyTable = New MigraDocCore.DocumentObjectModel.Tables.Table()
 
         MyTable.Borders.Width = 0.5
 
@@ -295,17 +295,17 @@ Public Class objMiGraPdf
 
 #Region " AddParamTable"
 
-    Public Sub AddParamTable(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document, ByVal Param As objQParamsPdf)
+    Public Sub AddParamTable(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document, ByVal Param As objQParamsPdf)
 
-        Dim MyTable As MigraDoc.DocumentObjectModel.Tables.Table, MyCol As MigraDoc.DocumentObjectModel.Tables.Column
+        Dim MyTable As MigraDocCore.DocumentObjectModel.Tables.Table, MyCol As MigraDocCore.DocumentObjectModel.Tables.Column
         Dim CellText As String(), Style As String(), _MaxPhases As Byte, _MinPhase As Byte, _Pos As Byte()
-        Dim MyParagraph As MigraDoc.DocumentObjectModel.Paragraph, MySection As MigraDoc.DocumentObjectModel.Section
+        Dim MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph, MySection As MigraDocCore.DocumentObjectModel.Section
         Dim _CellText As String
 
         MySection = MyDocument.LastSection
 
         'Create table
-        MyTable = New MigraDoc.DocumentObjectModel.Tables.Table()
+        MyTable = New MigraDocCore.DocumentObjectModel.Tables.Table()
 
         MyTable.Borders.Width = 0.5
 
@@ -456,15 +456,15 @@ Public Class objMiGraPdf
 
 #Region " AddStatisticsDips"
 
-    Public Sub AddStatisticsDips(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddStatisticsDips(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
-        Dim MyTable As MigraDoc.DocumentObjectModel.Tables.Table, MyCol As MigraDoc.DocumentObjectModel.Tables.Column
-        Dim MySection As MigraDoc.DocumentObjectModel.Section, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph, HeadrText As String
+        Dim MyTable As MigraDocCore.DocumentObjectModel.Tables.Table, MyCol As MigraDocCore.DocumentObjectModel.Tables.Column
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph, HeadrText As String
 
         MySection = MyDocument.LastSection
 
         'Create table
-        MyTable = New MigraDoc.DocumentObjectModel.Tables.Table()
+        MyTable = New MigraDocCore.DocumentObjectModel.Tables.Table()
 
         MyTable.Borders.Width = 0.5
 
@@ -510,15 +510,15 @@ Public Class objMiGraPdf
 
 #Region " AddStatisticsSwells"
 
-    Public Sub AddStatisticsSwells(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddStatisticsSwells(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
-        Dim MyTable As MigraDoc.DocumentObjectModel.Tables.Table, MyCol As MigraDoc.DocumentObjectModel.Tables.Column
-        Dim MySection As MigraDoc.DocumentObjectModel.Section, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph, HeadrText As String
+        Dim MyTable As MigraDocCore.DocumentObjectModel.Tables.Table, MyCol As MigraDocCore.DocumentObjectModel.Tables.Column
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph, HeadrText As String
 
         MySection = MyDocument.LastSection
 
         'Create table
-        MyTable = New MigraDoc.DocumentObjectModel.Tables.Table()
+        MyTable = New MigraDocCore.DocumentObjectModel.Tables.Table()
 
         MyTable.Borders.Width = 0.5
 
@@ -558,15 +558,15 @@ Public Class objMiGraPdf
 
 #Region " AddStatisticsHarmonics"
 
-    Public Sub AddStatisticsHarmonics(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddStatisticsHarmonics(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
-        Dim MyTable As MigraDoc.DocumentObjectModel.Tables.Table, MyCol As MigraDoc.DocumentObjectModel.Tables.Column
-        Dim MySection As MigraDoc.DocumentObjectModel.Section, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph
+        Dim MyTable As MigraDocCore.DocumentObjectModel.Tables.Table, MyCol As MigraDocCore.DocumentObjectModel.Tables.Column
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph
 
         MySection = MyDocument.LastSection
 
         'Create table
-        MyTable = New MigraDoc.DocumentObjectModel.Tables.Table()
+        MyTable = New MigraDocCore.DocumentObjectModel.Tables.Table()
 
         MyTable.Borders.Width = 0.5
 
@@ -618,9 +618,9 @@ Public Class objMiGraPdf
     ''' <summary>
     ''' Style must have an entry for every column that CellText fills.
     ''' </summary>
-    Private Sub TableAddRow(ByRef MyTable As MigraDoc.DocumentObjectModel.Tables.Table, ByVal CellText As String(), ByVal Style As String(), ByVal Fill As Boolean, ByVal MergeCells As Boolean)
+    Private Sub TableAddRow(ByRef MyTable As MigraDocCore.DocumentObjectModel.Tables.Table, ByVal CellText As String(), ByVal Style As String(), ByVal Fill As Boolean, ByVal MergeCells As Boolean)
 
-        Dim MyRow As MigraDoc.DocumentObjectModel.Tables.Row, MyCell As MigraDoc.DocumentObjectModel.Tables.Cell
+        Dim MyRow As MigraDocCore.DocumentObjectModel.Tables.Row, MyCell As MigraDocCore.DocumentObjectModel.Tables.Cell
 
         'Add new row
         MyRow = MyTable.AddRow()
@@ -673,7 +673,7 @@ Public Class objMiGraPdf
     ''' Every method writes into LastSection, so content added after this call goes onto the new
     ''' section.
     ''' </summary>
-    Public Sub NewPage(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub NewPage(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document)
         MyDocument.AddSection()
     End Sub
 
@@ -681,19 +681,19 @@ Public Class objMiGraPdf
 
 #Region " AddHeader"
 
-    Public Sub AddHeader(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddHeader(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
-        Dim MySection As MigraDoc.DocumentObjectModel.Section, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph
 
         MySection = MyDocument.LastSection
 
-        MyParagraph = New MigraDoc.DocumentObjectModel.Paragraph()
+        MyParagraph = New MigraDocCore.DocumentObjectModel.Paragraph()
         MyParagraph.AddText(ResLang.GetString("Res60_MeasRes_Report") & ": " & Report.ReportNumber)
         MyParagraph.Format.Alignment = ParagraphAlignment.Right
         ' The report number goes only into the primary header, not the even-page one.
         MySection.Headers.Primary.Add(MyParagraph)
 
-        MyParagraph = New MigraDoc.DocumentObjectModel.Paragraph()
+        MyParagraph = New MigraDocCore.DocumentObjectModel.Paragraph()
         MyParagraph.AddText(ResLang.GetString("Res13_frmDevices_Location") & ": " & MyAnalyzes.InfoPrint.Location)
 
         MyParagraph.Format.Alignment = ParagraphAlignment.Right
@@ -707,16 +707,16 @@ Public Class objMiGraPdf
 
 #Region " AddFooter"
 
-    Public Sub AddFooter(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddFooter(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
-        Dim MySection As MigraDoc.DocumentObjectModel.Section, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph
 
         MySection = MyDocument.LastSection
-        MyParagraph = New MigraDoc.DocumentObjectModel.Paragraph()
+        MyParagraph = New MigraDocCore.DocumentObjectModel.Paragraph()
         MyParagraph.AddText(ResLang.GetString("Res87_PoweredBy") & " " & DeviceNameFooter & ", " & ResLang.GetString("Res20_Frm_About_04") & " " & MyAnalyzes.InfoPrint.SerNo)
         MySection.Footers.Primary.Add(MyParagraph)
 
-        MyParagraph = New MigraDoc.DocumentObjectModel.Paragraph()
+        MyParagraph = New MigraDocCore.DocumentObjectModel.Paragraph()
         ' The page field and page count render as "3 / 12".
         MyParagraph.AddPageField()
         MyParagraph.AddText(" / ")
@@ -732,7 +732,7 @@ Public Class objMiGraPdf
 
 #Region " AddReportChart"
 
-    Public Sub AddReportChart(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document)
+    Public Sub AddReportChart(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document)
 
         ' Array sizes follow Groups.Count, so group count and order must not change between
         ' here and the loop below.
@@ -822,11 +822,11 @@ Public Class objMiGraPdf
 
 #Region " AddHarmonicChart"
 
-    Public Sub AddHarmonicChart(ByVal MyDocument As MigraDoc.DocumentObjectModel.Document, ByVal Phase As Byte)
+    Public Sub AddHarmonicChart(ByVal MyDocument As MigraDocCore.DocumentObjectModel.Document, ByVal Phase As Byte)
 
-        Dim MySection As MigraDoc.DocumentObjectModel.Section = MyDocument.LastSection
+        Dim MySection As MigraDocCore.DocumentObjectModel.Section = MyDocument.LastSection
 
-        Dim MyChart As Chart, MySeries As Series, ChartLabels As XSeries, MyParagraph As MigraDoc.DocumentObjectModel.Paragraph, ChartValues As Double(), ChartHeaders As String()
+        Dim MyChart As Chart, MySeries As Series, ChartLabels As XSeries, MyParagraph As MigraDocCore.DocumentObjectModel.Paragraph, ChartValues As Double(), ChartHeaders As String()
 
         MyParagraph = MySection.AddParagraph(ResLang.GetString("Res88_Group_Har") & " " & ResLang.GetString("Res60_MeasRes_L" & Phase) & " - " & ResLang.GetString("Res87_TimeOut"), "Chapter")
         MyParagraph.Format.Alignment = ParagraphAlignment.Center

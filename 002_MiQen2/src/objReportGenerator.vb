@@ -1,10 +1,10 @@
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.Rendering
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.Rendering
 
 
 Public Class objReportGenerator
 
-    Private MyDocument As New MigraDoc.DocumentObjectModel.Document
+    Private MyDocument As New MigraDocCore.DocumentObjectModel.Document
     Private Report As objQualityReport
 
     Private FillColorBlue As Color = Colors.SteelBlue
@@ -69,7 +69,7 @@ Public Class objReportGenerator
     ''' </summary>
     Public Sub SaveReport(ByVal FileName As String)
         ' True selects Unicode text encoding.
-        Dim renderer As PdfDocumentRenderer = New PdfDocumentRenderer(True, PdfSharp.Pdf.PdfFontEmbedding.Default)
+        Dim renderer As PdfDocumentRenderer = New PdfDocumentRenderer(True, PdfSharpCore.Pdf.PdfFontEmbedding.Default)
         renderer.Document = MyDocument
         ' The PDF exists only after rendering, so Save must come after this call.
         renderer.RenderDocument()
