@@ -199,3 +199,98 @@ Public Structure objAnalogueUnit
         ID_QU = MyID_QU
     End Sub
 End Structure
+
+''' <summary>
+''' The program's globals: the catalogue, settings, memory, devices, options and measurements
+''' objects, the language resources and the application's constants.
+''' </summary>
+Public Module xb_Deklaracije
+    Public ResLang As New Resources.ResourceManager("MiQen2.ResLang", GetType(xb_Deklaracije).Assembly)
+    Public ResLangSMA As New Resources.ResourceManager("MiQen2.ResLangSMA", GetType(xb_Deklaracije).Assembly)
+
+    Public MyApp As New objApp
+    Public MySMA As New objMySMA
+    Public MySettings As New ObjMainSettings
+    Public MyAnalyzes As New clsMemory
+    Public MyFlash As New clsMemory
+    Public MyDevices As New objMyDevices
+    Public MyOptions As New objOptions
+    Public MyMeasurements As New objMeasurements
+    Public MyExplorer As New objExplorer
+    Public MyEthernetPort As objEthernetPort
+
+    ' Phase names per connection, filled by LoadQ_Defaults
+    Public PqPhase1(), PqPhase2(), PqPhase3(), PqPhase1S() As String
+    ' Menu and toolbar items that ZakleniToolbarMDI enables by window
+    Public MdiControlsEnabled As New Dictionary(Of String, Object)
+    Public PravilenVnos As Boolean
+    Public MyLanguages As New Collection
+
+    Public Const MaxComs As Byte = 6                 ' RS, IP, USB, IR, LPR, FLAG
+    Public ComaSeparator As String = ";"
+    Public MilisecSeparator As String = "."
+    Public CommSpeeds() As String = {"115200", "57600", "38400", "19200", "9600", "4800", "2400", "1200"}
+    ' Ident suffix of a recorder value function (cbx_Value: 1 average, 2 minimum, 3 maximum, 4 value)
+    Public NortaVioFunction() As String = {"", "_avg", "_min", "_max", ""}
+
+    ' Optical probe (IEC 62056-21) control characters
+    Public Const SOH As String = Chr(1)
+    Public Const STX As String = Chr(2)
+    Public Const ETX As String = Chr(3)
+    Public Const ACK As String = Chr(6)
+    Public Const NAK As String = Chr(21)
+
+    ''' <summary>
+    ''' Fills MyApp and the language list. The language is the one saved in Options, else English.
+    ''' </summary>
+    Public Sub GetAppConstants()
+        With MyApp
+            .Name = "MiQen2"
+            .NameInternal = "MiQen2"
+            .NameVer = .Name & " " & Application.ProductVersion
+            .Caption = .Name
+            .Copyright = "Copyright ©"
+            .RegKey = "HKEY_CURRENT_USER\Software\" & .Name
+            .Database_SMA = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MiQen2.mdb")
+            .UpgradeURL = "http://127.0.0.1:8080/"
+            .UgiFileName = .Name & ".ugi"
+            .MyDevicesFileName = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MyDevices.xml")
+            .Language = My.Computer.Registry.GetValue(.RegKey & "\Options", "Language", "en")
+        End With
+        MyLanguages.Clear()
+        MyLanguages.Add(New ComboItem("en", "English"), "en")
+        If Not MyLanguages.Contains(MyApp.Language) Then MyApp.Language = "en"
+        Threading.Thread.CurrentThread.CurrentUICulture = Globalization.CultureInfo.GetCultureInfo(MyApp.Language)
+    End Sub
+
+    ''' <summary>
+    ''' A "/Key" argument runs the communication job of that key (e.g. /ReadSettings, /ReadMemory).
+    ''' </summary>
+    Public Sub RunCommandLine(ByVal Cmd As String, ByVal Args As String)
+        RefreshCommunication(Mid(Cmd, 2), True)
+    End Sub
+End Module
+
+''' <summary>
+''' The application's constants and the features this edition offers.
+''' </summary>
+Public Class objApp
+    Public Name, NameInternal, NameVer, Caption, Copyright, RegKey As String
+    Public Database_SMA, UpgradeURL, UgiFileName, MyDevicesFileName, Language As String
+    Public Licence() As String = {"", "", ""}
+    Public Proff_Edition As Boolean = True
+    Public StartTime As Date
+    Public OMcustom As New objOMcustom
+
+    Public Class objOMcustom
+        Public MyDevices As Boolean = True
+        Public ExportPqdiff As Boolean = True
+        Public ExportNortaVio As Boolean = True
+        Public ITICcurve As Boolean = True
+        Public HTML_ToolTip As Boolean = False
+        Public ShowDigitalRange As Boolean = True
+        Public EditTextSelect As Boolean = True
+        Public PushNodeCollapse As Boolean = False
+        Public ShowUpgradeNotification As Boolean = True
+    End Class
+End Class
