@@ -248,7 +248,7 @@ Module DecodeSettMeas
     ''' "Str" writes each character's code as two hex digits, keeping only the low byte of codes
     ''' above 255. Otherwise NoBytes is the number of hex digits kept, so 300 with 2 gives "2C".
     ''' </summary>
-    Public Function CodeHex(ByVal Value As String, ByVal NoBytes As Byte, ByVal DataType As String) As String
+    Public Function CodeHex(ByVal Value As String, ByVal NoBytes As Byte, Optional ByVal DataType As String = "") As String
         Dim i As Integer
         Dim Value1 As String = ""
         If DataType = "Str" Then
@@ -649,7 +649,7 @@ Module DecodeSettMeas
 
         MainSettObject.Settings(SettKey).Reg("1").New_ValueHex = "00" & Format(Second(Datum), "00")
         MainSettObject.Settings(SettKey).Reg("2").New_ValueHex = Format(Minute(Datum), "00") & Format(Hour(Datum), "00")
-        MainSettObject.Settings(SettKey).Reg("3").New_ValueHex = Format(Day(Datum), "00") & Format(Month(Datum), "00")
+        MainSettObject.Settings(SettKey).Reg("3").New_ValueHex = Format(DateAndTime.Day(Datum), "00") & Format(Month(Datum), "00")
         MainSettObject.Settings(SettKey).Reg("4").New_ValueDec = CStr(Year(Datum))
 
         ' The markers overwrite the date already set. If both flags are given, SinchronizePC wins

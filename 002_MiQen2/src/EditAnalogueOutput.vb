@@ -191,6 +191,9 @@ Public Class EditAnalogueOutput
             If AnOutput.OutputRange = 2 Then Profiles.Add("0..50..100", New objProfile("0..50..100", AnOutput.ScaleY.Max, AnOutput.ScaleY.Unit))
             If AnOutput.OutputRange = 3 Then Profiles.Add("20..60..100", New objProfile("20..60..100", AnOutput.ScaleY.Max, AnOutput.ScaleY.Unit))
         End If
+        For Each prof As KeyValuePair(Of String, objProfile) In Profiles
+            Popupmnu1.Items.Add(prof.Value.ToString, Nothing, AddressOf Profiles_DynamicMenu).Name = prof.Key
+        Next
     End Sub
     Private Sub cmbParameter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbParameter.SelectedIndexChanged
         ' SelectedIndex is -1 right after Items.Clear in PrenosVrednosti.

@@ -238,7 +238,7 @@ Public Class objQualityEventsGrid
 
         Dim cms As New ContextMenuStrip
 
-        cms.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, AddressOf CopyGrid, "Copy"))
+        cms.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, New EventHandler(AddressOf CopyGrid), "Copy"))
 
         cms.Show(Me, e.Location)
 
@@ -440,7 +440,7 @@ Public Class objQualityEventsStatisticsGrid
 
         Dim cms As New ContextMenuStrip
 
-        cms.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, AddressOf CopyGrid, "Copy"))
+        cms.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, New EventHandler(AddressOf CopyGrid), "Copy"))
 
         cms.Show(Me, e.Location)
 

@@ -18,6 +18,15 @@ Public Class objPageQualityEvents : Inherits objPanel
 
 #End Region
 
+    ''' <summary>
+    ''' Hidden until ShowEvents; the title and the filter toolbar take the first two rows.
+    ''' </summary>
+    Public Sub New(ByVal newQualityReportStyle As Byte)
+        MyBase.New("PanelEvents", {25, 25}, {1, 1}, {100}, {2})
+        QualityReportStyle = newQualityReportStyle
+        Me.Visible = False
+    End Sub
+
     Public Sub ShowEvents(ByVal QualityReport As objQualityReport, ByVal NewParameter As Byte)
         Parameter = NewParameter
 

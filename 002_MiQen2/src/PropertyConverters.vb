@@ -23,7 +23,7 @@ Public MustInherit Class ListConverter
     End Function
 
     Protected Shared Function ComboTexts(ByVal ComboKey As String) As String()
-        Return (From Item As ComboItem In MySMA.ComboSettings(ComboKey) Select Item.Text).ToArray()
+        Return (From Item In CType(MySMA.ComboSettings(ComboKey), Dictionary(Of String, ComboItem)).Values Select Item.Text).ToArray()
     End Function
 End Class
 

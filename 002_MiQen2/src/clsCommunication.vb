@@ -77,7 +77,7 @@ Public Class clsCommunication
         Res = True
         On_Start = Res
     End Function
-    Public Function On_Start_DownloadNet(ByVal PropertiesRS As objPropertiesRS, ByVal ApplySettings As Boolean) As Boolean
+    Public Function On_Start_DownloadNet(ByVal PropertiesRS As objPropertiesRS, Optional ByVal ApplySettings As Boolean = False) As Boolean
         MyComm.Off_Stop()
         Dim Res As Boolean = False
 
@@ -603,7 +603,7 @@ Err_Handler:
 #Disable Warning BC42301 ' XML komentarji, vneseni v program, niso veljavna XML besedila. Napaka pri nalaganju XML datoteke-referenc: '' je neujemanje v okviru prostora imen, ki ga pričakuje '31bf3856ad364e35'.
     ''' <param name="NotifyUpgrade">V kolikor je preverjanje pravilne verzije SW pri prebiranju tipa VT potlačeno je na False</param>
 #Enable Warning BC42301 ' XML komentarji, vneseni v program, niso veljavna XML besedila. Napaka pri nalaganju XML datoteke-referenc: '' je neujemanje v okviru prostora imen, ki ga pričakuje '31bf3856ad364e35'.
-    Public Function DecodeDeviceInfo(ByVal Niz As String, ByRef SerNo As String, ByRef SoftVer As String, ByVal NotifyUpgrade As Boolean) As String
+    Public Function DecodeDeviceInfo(ByVal Niz As String, ByRef SerNo As String, ByRef SoftVer As String, Optional ByVal NotifyUpgrade As Boolean = False) As String
         Dim TypeOM As String = ""
         Dim Tmp As String = ""
         Dim KrmiSpace As String = ""

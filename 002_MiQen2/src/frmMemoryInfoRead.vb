@@ -233,7 +233,7 @@ Public Class frmMemoryInfoRead
         For Each X As Object In cmbTemplate.Items
             Dim TempName As String = X.Key
             ' Matches on the calendar day only, ignoring time. Template1 is never auto-selected.
-            If TempName <> "Template1" And Day(Templates.Items(TempName).StartDate) = Day(cmbDate.Value) And Month(Templates.Items(TempName).StartDate) = Month(cmbDate.Value) And Year(Templates.Items(TempName).StartDate) = Year(cmbDate.Value) Then
+            If TempName <> "Template1" And DateAndTime.Day(Templates.Items(TempName).StartDate) = DateAndTime.Day(cmbDate.Value) And Month(Templates.Items(TempName).StartDate) = Month(cmbDate.Value) And Year(Templates.Items(TempName).StartDate) = Year(cmbDate.Value) Then
                 cmbTemplate.SelectedItem = X
                 DisableComboChangeEvent = False
                 Exit Sub

@@ -273,6 +273,19 @@ Public Class objProfile
     Public BreakPoints() As objBreakPoint
     Private UnitY As String
 
+    ''' <summary>
+    ''' Name lists the output's Y percentages, e.g. "20..100" or "-100..0..100". Two points span X
+    ''' 0..100 %, three points the bipolar -100..0..100 %.
+    ''' </summary>
+    Public Sub New(ByVal Name As String, ByVal MaxY As Single, ByVal myUnitY As String)
+        Dim Y() As String = Split(Name, "..")
+        ReDim BreakPoints(UBound(Y))
+        For j As Byte = 0 To UBound(Y)
+            BreakPoints(j) = New objBreakPoint(0, If(UBound(Y) = 1, 100 * j, 100 * j - 100), CSng(Y(j)), MaxY)
+        Next
+        UnitY = myUnitY
+    End Sub
+
     Public Overrides Function ToString() As String
         Dim strProfile As String = ""
         ' Joins the Y values with "...", for example "0...10" followed by the unit.

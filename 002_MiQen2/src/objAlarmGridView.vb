@@ -71,7 +71,7 @@ Inherits DataGridView
         If Me.RowCount = 0 Then Exit Sub
 
         Dim ContextMenu As New ContextMenuStrip
-        ContextMenu.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, AddressOf CopyGrid, "Copy"))
+        ContextMenu.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, New EventHandler(AddressOf CopyGrid), "Copy"))
         ContextMenu.Show(Me, e.Location)
 
     End Sub

@@ -288,7 +288,7 @@ Napaka:
         Exit Function
     End Function
 
-    Sub CopyMeasurements(ByVal SeparateUnit As Boolean)
+    Sub CopyMeasurements(Optional ByVal SeparateUnit As Boolean = False)
         Dim ToClipboard As String = ""
         Dim Text As String = ""
         Dim Page As objMeasPage = Pages(SelectedTab.Name)

@@ -48,7 +48,7 @@ Public Class objMemoryTemplate
                 If StartDate < CType(FirstDayInMemory, Date) Then StartDate = FirstDayInMemory
             Case "Template4"
                 ' Day 17 steps back 16 days to the 1st. Then one month earlier.
-                Dim first_day_of_month As Date = DateAdd("d", 1 - Day(CType(DeviceDate, Date)), DeviceDate)
+                Dim first_day_of_month As Date = DateAdd("d", 1 - DateAndTime.Day(CType(DeviceDate, Date)), DeviceDate)
                 StartDate = DateAdd("m", -1, first_day_of_month)
                 If StartDate < CType(FirstDayInMemory, Date) Then StartDate = FirstDayInMemory
             Case "Template5"

@@ -18,6 +18,23 @@ Public Class objMyDevice
     Public LastDownloadTime As Date
     Public CommPort As CommPortObj
     Public FtpFileSystem As objFtpFileSystem
+
+    Public Sub New(ByVal myType As String, ByVal myGroupKey As String, ByVal myDescription As String, ByVal myLocation As String, ByVal myCommPort As CommPortObj, _
+                   ByVal myPath As String, ByVal myYearSubFolders As Boolean, ByVal myHost As String, ByVal myUsername As String, ByVal myPassword As String)
+        Type = myType
+        GroupKey = myGroupKey
+        Description = myDescription
+        Location = myLocation
+        CommPort = myCommPort
+        Path = myPath
+        YearSubFolders = myYearSubFolders
+        Host = myHost
+        Username = myUsername
+        Password = myPassword
+        FtpFiles = New Dictionary(Of String, objFtpFile)
+        FtpFiles_Temp = New List(Of objFtpFile)
+        FtpFileSystem = New objFtpFileSystem
+    End Sub
     Public Sub SetLastPassword(ByVal myUsername As String, ByVal myPassword As String)
         LastUsername = myUsername
         LastPassword = myPassword

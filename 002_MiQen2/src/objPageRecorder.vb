@@ -139,7 +139,7 @@ Public Class objRecorderGridView
 
         Dim strip As New ContextMenuStrip
 
-        strip.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, AddressOf CopyGrid, "Copy"))
+        strip.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, New EventHandler(AddressOf CopyGrid), "Copy"))
 
         strip.Show(Me, e.Location)
 

@@ -227,7 +227,7 @@ Public Class objPqdifExporter
         Dim result As Integer
 
 
-        Handle = tmpLogicalObj.RecordCreateDataSource2(ContainerIndex + 1, xb_Deklaracije.MySMA.PqdifTagIDs.ID_DS_TYPE_MEASURE, xb_Deklaracije.MySMA.PqdifTagIDs.ID_VENDOR_NONE, Nothing, SerNo, "", Header)
+        Handle = tmpLogicalObj.RecordCreateDataSource2(ContainerIndex + 1, xb_Deklaracije.MySMA.PqdifTagIDs.ID_DS_TYPE_MEASURE, xb_Deklaracije.MySMA.PqdifTagIDs.ID_VENDOR_NONE, Nothing, SerNo, "", Header, "", "", "")
         If Handle < 0 Then Error -1
 
         If tmpLogicalObj.RecordRequestDataSource2(Handle, DataSourceHandle) < 0 Then Error -1

@@ -23,7 +23,7 @@ Public Class objRecorderStatisticsGrid
         If RowCount = 0 Then Exit Sub
 
         Dim PopUpMenu As New ContextMenuStrip
-        PopUpMenu.Items.Add(New ToolStripMenuItem(xb_Deklaracije.ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, AddressOf Me.CopyGrid, "Copy"))
+        PopUpMenu.Items.Add(New ToolStripMenuItem(xb_Deklaracije.ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, New EventHandler(AddressOf Me.CopyGrid), "Copy"))
         PopUpMenu.Show(Me, e.Location)
     End Sub
 

@@ -109,7 +109,7 @@ Public Class objRegisterDecode
     ''' MainSettObject.Settings(Key) cases read the setting held in MainSettObject, so Key must
     ''' exist there.
     ''' </summary>
-    Public Function GetText(ByVal Key As String, ByVal MainSettObject As ObjMainSettings) As String
+    Public Function GetText(Optional ByVal Key As String = "", Optional ByVal MainSettObject As ObjMainSettings = Nothing) As String
         '-----------------------------------------
         '-----------------------------------------
         Select Case DecodeText

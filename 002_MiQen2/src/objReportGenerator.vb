@@ -69,7 +69,7 @@ Public Class objReportGenerator
     ''' </summary>
     Public Sub SaveReport(ByVal FileName As String)
         ' True selects Unicode text encoding.
-        Dim renderer As PdfDocumentRenderer = New PdfDocumentRenderer(True, PdfSharpCore.Pdf.PdfFontEmbedding.Default)
+        Dim renderer As PdfDocumentRenderer = New PdfDocumentRenderer(True)
         renderer.Document = MyDocument
         ' The PDF exists only after rendering, so Save must come after this call.
         renderer.RenderDocument()

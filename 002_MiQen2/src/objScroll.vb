@@ -21,6 +21,7 @@ Public Class objChartScroll
     Private IndexSelected As Int16
 
     Sub New(ByVal MyPageObject As Object, ByVal myPageType As String)
+        MyBase.New()
         PageObject = MyPageObject
         PageType = myPageType
 

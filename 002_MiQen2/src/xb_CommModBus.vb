@@ -954,7 +954,7 @@ Retry:
     'emb. modbus things that are not in Values Readout Module.
     '=============================================================================
 
-    Private Function vrhl(ByRef a As String, ByRef i As Int16) As Integer
+    Friend Function vrhl(ByRef a As String, ByRef i As Int16) As Integer
         'Vrne vrednost int iz dveh bytov niza, ki je ved. big endian (a, b)
         Dim HighO As Int16 'byte
         ' Big-endian value of characters i and i+1; for example, 1 and 2 give 258.
@@ -987,7 +987,7 @@ Retry:
         If VsehZapisov = 0 Then Exit Function 'No data in mem..exit
 
         'DATE: DAY FIRST
-        d = Day(Datum)
+        d = DateAndTime.Day(Datum)
         MM = Month(Datum)
         Eyear = Right(Year(Datum), 2)
         ' Day and month become BCD; for example, 25 becomes 37 (hex 25).

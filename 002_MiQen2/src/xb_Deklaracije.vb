@@ -294,3 +294,72 @@ Public Class objApp
         Public ShowUpgradeNotification As Boolean = True
     End Class
 End Class
+
+' Export targets; the keys of the frmExport template combo
+Public Enum FileType
+    CSV = 0
+    Excel = 1
+    DD2 = 2
+    PQDif = 3
+    NortaVio = 10
+End Enum
+
+' Memory part types (clsMemoryPart.PartType)
+Public Enum eMemoryPartType
+    Recorder = 1
+    Alarm = 2
+    Quality = 4
+End Enum
+
+Public Enum enumReportPartType
+    ReportPartTypeScope = 1
+    ReportPartTypePowerQuality = 4
+End Enum
+
+Public Enum enuPartsType
+    MiQen_part = 1
+End Enum
+
+' Value functions of recorder parameters whose PQDIF series repeat the max/min tags
+Public Enum enuCYCLES_PQDIF_ID_STATISTIC
+    ID_VALUE_RMS_SHORT = 6
+    ID_VALUE_RMS_SHORT_DIR = 7
+End Enum
+
+' Measurement groups (MeasurementsGroup.Group) that the recorder texts and units treat apart
+Public Enum eEtherMeasGroup
+    meHarmonicsU = 6
+    meHarmonicsI = 7
+    meHarmonicsIaux = 8
+    meEnergyCounters = 10
+    meCurrency = 11
+    meAnalogueInputs = 20
+    meAnalogueInputsAvg = 21
+    meAnalogueInputsMin = 22
+    meAnalogueInputsMax = 23
+    meAnalogueInputsDyn = 24
+End Enum
+
+' Register keys of a P100 alarm setting and of C_Connect
+Public Enum Cmd_Address_Enum
+    C_PMI = 1
+    P100_Nastavljen_parameter = 1
+    P100_Nastavitev_primerjave = 2
+    P100_Meja1 = 3
+    P100_Meja2 = 4
+End Enum
+
+' Key of cbx_Value for a digital input's trigger
+Public Enum eTriggerFunction
+    On_Off_Change = 5
+End Enum
+
+' MyOptions.UpgradeOption: 0 never, 255 every start, else every n weeks
+Public Enum UpgradeCode
+    None = 0
+End Enum
+
+' frmStatusDownloadWeb action
+Public Enum AppType
+    Posodobitve = 0
+End Enum
