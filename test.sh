@@ -1,0 +1,25 @@
+#!/usr/bin/env bash
+# Builds both parts and their tests, runs every test under Mono (windows under Xvfb) and prints
+# the closing line 'N passed, N failed'.
+set -u
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+out=$(mktemp -d)
+for p in 001_NortaVio/tests/NortaVio.Tests/NortaVio.Tests.csproj 002_MiQen2/tests/MiQen2.Tests/MiQen2.Tests.vbproj; do
+  dotnet build -nologo -v q "$p" || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
+done
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+status=0
+for dll in 001_NortaVio/tests/NortaVio.Tests/bin/Debug/net48/NortaVio.Tests.dll 002_MiQen2/tests/MiQen2.Tests/bin/Debug/net48/MiQen2.Tests.dll; do
+  name=$(basename "$dll" .dll)
+  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -xml "$out/$name.xml") || status=1
+done
+python3 - "$out" <<'PY'
+import sys, glob, xml.etree.ElementTree as ET
+p = f = 0
+for x in glob.glob(sys.argv[1] + "/*.xml"):
+    for a in ET.parse(x).getroot().iter("assembly"):
+        p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
+print(f"{p} passed, {f} failed")
+PY
+exit $status
