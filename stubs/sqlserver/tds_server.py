@@ -79,7 +79,7 @@ class Database:
         for batch in batches:
             sql = re.sub(r'--[^\n]*', '', batch).strip()
             if not sql or re.match(r'CREATE\s+PROCEDURE', sql, re.I):
-                continue  # the procedures are done in Procedures below
+                continue  # the procedures are done in PROCEDURES below
             sql = re.sub(r'\bint\s+IDENTITY\s*\(\s*1\s*,\s*1\s*\)\s+NOT\s+NULL\s+PRIMARY\s+KEY',
                          'INTEGER PRIMARY KEY AUTOINCREMENT', sql, flags=re.I)
             self.conn.execute(sql)
@@ -144,48 +144,39 @@ def translate(stmt):
     return stmt
 
 
-class Procedures:
-    """The stored procedures of NortaVio.sql."""
+def truncate(db, table):
+    db.execute('DELETE FROM %s' % table, {})
+    db.execute('DELETE FROM sqlite_sequence WHERE name = ?', (table,))  # TRUNCATE restarts the identity
+    return []
 
-    @staticmethod
-    def TruncateResultsImport(db):
-        db.execute('DELETE FROM ResultsImport', {})
-        return []
 
-    @staticmethod
-    def TruncateAlarmsImport(db):
-        db.execute('DELETE FROM AlarmsImport', {})
-        db.execute("DELETE FROM sqlite_sequence WHERE name = 'AlarmsImport'", {})
-        return []
+def merge(db, target, source, keys, values):
+    """MERGE source INTO target ON keys: matched rows get the values, the rest are inserted.
+    Returns one (MergeAction, ActionCount) row per action taken."""
+    on = ' AND '.join('T.%s = S.%s' % (k, k) for k in keys)
+    db.execute('BEGIN', {})
+    try:
+        updated = db.execute('UPDATE %s AS T SET %s FROM %s AS S WHERE %s' % (
+            target, ', '.join('%s = S.%s' % (v, v) for v in values), source, on), {}).rowcount
+        inserted = db.execute('INSERT INTO %s (%s) SELECT %s FROM %s AS S WHERE NOT EXISTS (SELECT 1 FROM %s AS T WHERE %s)' % (
+            target, ', '.join(keys + values), ', '.join('S.' + c for c in keys + values), source, target, on), {}).rowcount
+        db.execute('COMMIT', {})
+    except SqlError:
+        db.execute('ROLLBACK', {})
+        raise
+    rows = [(action, n) for action, n in (('INSERT', inserted), ('UPDATE', updated)) if n > 0]
+    return [('rows', ['MergeAction', 'ActionCount'], rows)]
 
-    @staticmethod
-    def merge(db, target, source, keys, values):
-        on = ' AND '.join('T.%s = S.%s' % (k, k) for k in keys)
-        db.execute('BEGIN', {})
-        try:
-            updated = db.execute(
-                'UPDATE %s AS T SET %s FROM %s AS S WHERE %s' % (
-                    target, ', '.join('%s = S.%s' % (v, v) for v in values), source, on), {}).rowcount
-            cols = ', '.join(keys + values)
-            inserted = db.execute(
-                'INSERT INTO %s (%s) SELECT %s FROM %s AS S WHERE NOT EXISTS (SELECT 1 FROM %s AS T WHERE %s)' % (
-                    target, cols, ', '.join('S.' + c for c in keys + values), source, target, on), {}).rowcount
-            db.execute('COMMIT', {})
-        except SqlError:
-            db.execute('ROLLBACK', {})
-            raise
-        rows = [(a, n) for a, n in (('INSERT', inserted), ('UPDATE', updated)) if n > 0]
-        return [('rows', ['MergeAction', 'ActionCount'], rows)]
 
-    @staticmethod
-    def MergeResults(db):
-        return Procedures.merge(db, 'Results', 'ResultsImport', ['Id', 'Timestamp'], ['Value', 'Status'])
-
-    @staticmethod
-    def MergeAlarms(db):
-        return Procedures.merge(db, 'Alarms', 'AlarmsImport',
-                                ['DeviceId', 'LocationId', 'ResultTypeId', 'Timestamp', 'Num', 'Status'],
-                                ['Value', 'ConditionValue', 'TFunction', 'Condition', 'Duration', 'IsPlanned'])
+# The stored procedures of NortaVio.sql.
+PROCEDURES = {
+    'truncateresultsimport': lambda db: truncate(db, 'ResultsImport'),
+    'truncatealarmsimport': lambda db: truncate(db, 'AlarmsImport'),
+    'mergeresults': lambda db: merge(db, 'Results', 'ResultsImport', ['Id', 'Timestamp'], ['Value', 'Status']),
+    'mergealarms': lambda db: merge(db, 'Alarms', 'AlarmsImport',
+                                    ['DeviceId', 'LocationId', 'ResultTypeId', 'Timestamp', 'Num', 'Status'],
+                                    ['Value', 'ConditionValue', 'TFunction', 'Condition', 'Duration', 'IsPlanned']),
+}
 
 
 # ---------------------------------------------------------------- TDS values
@@ -550,8 +541,8 @@ class Session(socketserver.BaseRequestHandler):
             stmt = params[0][1]
             values = {p.lstrip('@'): v for p, v in params[2:]}
             return result_tokens(self.db.run_batch(stmt, values), 0xFE)
-        fn = getattr(Procedures, proc, None)
-        if fn is None or proc == 'merge':
+        fn = PROCEDURES.get(proc.lower())
+        if fn is None:
             raise SqlError("Could not find stored procedure '%s'." % name, 2812)
         with self.db.lock:
             return result_tokens(fn(self.db), 0xFE)
