@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
+using System.Globalization;
 using System.Linq;
 using Xunit;
 
@@ -107,13 +108,13 @@ namespace NortaVio.Tests
                                          "JOIN Idents AS I ON I.Id = RT.IdentId JOIN Units AS U ON U.Id = RT.UnitId " +
                                          "WHERE PR.LocationId = @Location ORDER BY I.Name, R.Timestamp", new SqlParameter("@Location", 7));
             Assert.Equal(new[] { "I1avg A 09:00 1.25", "I1avg A 09:15 1.5", "U1avg V 09:00 230.5", "U1avg V 09:15 231" },
-                         results.AsEnumerable().Select(r => string.Format("{0} {1} {2:HH:mm} {3}", r["Ident"], r["Unit"], r["Timestamp"], r["Value"])));
+                         results.AsEnumerable().Select(r => string.Format(CultureInfo.InvariantCulture, "{0} {1} {2:HH:mm} {3}", r["Ident"], r["Unit"], r["Timestamp"], r["Value"])));
             Assert.All(results.AsEnumerable(), r => Assert.Equal(900f, r["Tint"]));
             Assert.Contains("INSERT 4 rows.", messages);
 
             DataTable last = db.Query("SELECT LR.Timestamp, LR.Value FROM LastResults AS LR JOIN PointResults AS PR ON PR.Id = LR.Id " +
                                       "WHERE PR.LocationId = @Location ORDER BY LR.Value", new SqlParameter("@Location", 7));
-            Assert.Equal(new[] { "09:15 1.5", "09:15 231" }, last.AsEnumerable().Select(r => string.Format("{0:HH:mm} {1}", r["Timestamp"], r["Value"])));
+            Assert.Equal(new[] { "09:15 1.5", "09:15 231" }, last.AsEnumerable().Select(r => string.Format(CultureInfo.InvariantCulture, "{0:HH:mm} {1}", r["Timestamp"], r["Value"])));
         }
 
         [Fact]
@@ -126,12 +127,12 @@ namespace NortaVio.Tests
             DataTable alarms = db.Query("SELECT A.LocationId, A.Timestamp, A.Status, A.Duration, A.ConditionValue, A.Num, A.Condition FROM Alarms AS A " +
                                         "JOIN Devices AS D ON D.Id = A.DeviceId WHERE D.Identification = @Serial ORDER BY A.Timestamp", new SqlParameter("@Serial", "SN-A1"));
             Assert.Equal(new[] { "8 09:00 1  240 1 1", "8 09:05 0 300 240 1 1", "8 10:00 1  240 1 1" },
-                         alarms.AsEnumerable().Select(r => string.Format("{0} {1:HH:mm} {2} {3} {4} {5} {6}", r["LocationId"], r["Timestamp"], r["Status"], r["Duration"], r["ConditionValue"], r["Num"], r["Condition"])));
+                         alarms.AsEnumerable().Select(r => string.Format(CultureInfo.InvariantCulture, "{0} {1:HH:mm} {2} {3} {4} {5} {6}", r["LocationId"], r["Timestamp"], r["Status"], r["Duration"], r["ConditionValue"], r["Num"], r["Condition"])));
             Assert.Contains("INSERT 3 rows.", messages);
 
             DataTable last = db.Query("SELECT A.Timestamp, A.Status FROM LastAlarms AS A JOIN Devices AS D ON D.Id = A.DeviceId WHERE D.Identification = @Serial",
                                       new SqlParameter("@Serial", "SN-A1"));
-            Assert.Equal(new[] { "10:00 1" }, last.AsEnumerable().Select(r => string.Format("{0:HH:mm} {1}", r["Timestamp"], r["Status"])));
+            Assert.Equal(new[] { "10:00 1" }, last.AsEnumerable().Select(r => string.Format(CultureInfo.InvariantCulture, "{0:HH:mm} {1}", r["Timestamp"], r["Status"])));
         }
 
         [Fact]
