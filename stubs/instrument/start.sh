@@ -1,0 +1,45 @@
+#!/bin/sh
+# start.sh - starts the instrument stand-in (instrument.py) on this machine only:
+#   TCP 127.0.0.1:$TCP_PORTS (RTU frames and Modbus TCP), UDP 127.0.0.1:33333 discovery, and a
+#   serial pty pair (socat) whose program end is $COM_PORT. Builds the pty ioctl shim that Mono
+#   needs to open a pty (libptyshim.so). "start.sh stop" ends what it started (by saved pid).
+# Settings (environment): RUN_DIR (default /tmp/miqen2-instrument), TCP_PORTS (default "5020 5502"),
+#   COM_PORT (default /dev/ttyUSB90, listed by Mono's GetPortNames; else $RUN_DIR/ttyV0),
+#   UDP_PORT (33333); further arguments go to instrument.py (e.g. --pass1 ABCD --pass2 WXYZ).
+HERE=$(cd "$(dirname "$0")" && pwd)
+RUN_DIR=${RUN_DIR:-/tmp/miqen2-instrument}
+TCP_PORTS=${TCP_PORTS:-"5020 5502"}
+UDP_PORT=${UDP_PORT:-33333}
+mkdir -p "$RUN_DIR"
+
+stop() {
+    for f in "$RUN_DIR"/instrument.pid "$RUN_DIR"/socat.pid; do
+        [ -f "$f" ] && kill "$(cat "$f")" 2>/dev/null
+        rm -f "$f"
+    done
+}
+if [ "$1" = stop ]; then stop; exit 0; fi
+stop
+
+if [ -z "$COM_PORT" ]; then
+    if [ -w /dev ] && [ ! -e /dev/ttyUSB90 ] || [ -L /dev/ttyUSB90 ]; then COM_PORT=/dev/ttyUSB90; else COM_PORT=$RUN_DIR/ttyV0; fi
+fi
+
+SHIM=$RUN_DIR/libptyshim.so
+if [ ! -f "$SHIM" ] || [ "$HERE/ptyshim.c" -nt "$SHIM" ]; then
+    gcc -shared -fPIC -O2 -o "$SHIM" "$HERE/ptyshim.c" -ldl || echo "gcc failed: no pty shim" >&2
+fi
+
+socat pty,raw,echo=0,link="$COM_PORT" pty,raw,echo=0,link="$RUN_DIR/ttyInstr" 2>"$RUN_DIR/socat.log" &
+echo $! > "$RUN_DIR/socat.pid"
+i=0; while [ ! -e "$RUN_DIR/ttyInstr" ] && [ $i -lt 50 ]; do sleep 0.1; i=$((i+1)); done
+
+python3 "$HERE/instrument.py" --tcp $TCP_PORTS --udp-port "$UDP_PORT" --serial "$RUN_DIR/ttyInstr" "$@" \
+    >"$RUN_DIR/instrument.out" 2>"$RUN_DIR/instrument.log" &
+echo $! > "$RUN_DIR/instrument.pid"
+i=0; while ! grep -q ready "$RUN_DIR/instrument.out" 2>/dev/null && [ $i -lt 50 ]; do sleep 0.1; i=$((i+1)); done
+
+echo "instrument stand-in running (log $RUN_DIR/instrument.log)"
+echo "  IP link:     127.0.0.1, port $(echo $TCP_PORTS | cut -d' ' -f1) (protocol 1, RTU frame) or $(echo $TCP_PORTS | cut -d' ' -f2) (protocol 2, Modbus TCP); address 33"
+echo "  serial link: port $COM_PORT; run the program with LD_PRELOAD=$SHIM"
+echo "  Ethernet browse: registry <RegKey>\\Options BrowseAddress = 127.0.0.1"
