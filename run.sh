@@ -1,0 +1,11 @@
+#!/usr/bin/env bash
+# Builds MiQen2, starts the stand-ins from stubs/ on 127.0.0.1, then the program under Mono.
+set -u
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build -nologo -v q 002_MiQen2/src/MiQen2.vbproj || exit 1
+pids=()
+python3 stubs/sqlserver/tds_server.py --port 1433 --db "${TMPDIR:-/tmp}/NortaVio.sqlite3" & pids+=($!)
+trap 'kill "${pids[@]}" 2>/dev/null' EXIT
+cd 002_MiQen2/src/bin/Debug/net48
+if [ -n "${DISPLAY:-}" ]; then mono MiQen2.exe "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" mono MiQen2.exe "$@"; fi
