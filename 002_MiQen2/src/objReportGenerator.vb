@@ -68,6 +68,7 @@ Public Class objReportGenerator
     ''' report content.
     ''' </summary>
     Public Sub SaveReport(ByVal FileName As String)
+        If Not TypeOf PdfSharpCore.Fonts.GlobalFontSettings.FontResolver Is PdfFontResolver Then PdfSharpCore.Fonts.GlobalFontSettings.FontResolver = New PdfFontResolver()
         ' True selects Unicode text encoding.
         Dim renderer As PdfDocumentRenderer = New PdfDocumentRenderer(True)
         renderer.Document = MyDocument
