@@ -1,4 +1,99 @@
 Module BazaDevices
+    Public Sub LoadDevices() 'device groups, gamas and types
+        Dim ConSMA As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MyApp.Database_SMA)
+        Dim CmdSel As OleDb.OleDbCommand
+        Dim DataRead As OleDb.OleDbDataReader
+
+        ConSMA.Open()
+        CmdSel = New OleDb.OleDbCommand("SELECT * FROM DevGroups ORDER BY Index", ConSMA)
+        DataRead = CmdSel.ExecuteReader
+        Do While DataRead.Read
+            Dim itmG As New sctGroup
+            itmG.Group = DataRead("Group")
+            itmG.Text = DataRead("Text") & ""
+            itmG.Image = DataRead("Image") & ""
+            itmG.Simulation = DataRead("Simulation")
+            itmG.Upgrades = DataRead("Upgrades")
+            MySMA.DevGroups.Add(itmG.Group, itmG)
+        Loop
+        DataRead.Close()
+
+        CmdSel = New OleDb.OleDbCommand("SELECT * FROM DevGamas", ConSMA)
+        DataRead = CmdSel.ExecuteReader
+        Do While DataRead.Read
+            Dim itmA As New objGama
+            itmA.Gama = DataRead("Gama")
+            itmA.Type_Dec = DataRead("Type_Dec") & ""
+            itmA.SerN_Dec = DataRead("SerN_Dec") & ""
+            itmA.VerS_Dec = DataRead("VerS_Dec") & ""
+            itmA.InterType = DataRead("InterType") & ""
+            itmA.Info_Mode = DataRead("Info_Mode")
+            itmA.Type_Len = DataRead("Type_Len")
+            itmA.SerN_Reg = DataRead("SerN_Reg")
+            itmA.SerN_Len = DataRead("SerN_Len")
+            itmA.VerS_Reg = DataRead("VerS_Reg")
+            itmA.VerS_Len = DataRead("VerS_Len")
+            itmA.Pass_Type = DataRead("Pass_Type")
+            itmA.Pass_Write = DataRead("Pass_Write")
+            itmA.Pass_Read = DataRead("Pass_Read")
+            itmA.Pass_ReadNiz = DataRead("Pass_ReadNiz")
+            itmA.Memory_Clear = DataRead("Memory_Clear")
+            itmA.Comm_Type = DataRead("Comm_Type")
+            itmA.Comm_Len = DataRead("Comm_Len")
+            itmA.Comm_Max = DataRead("Comm_Max")
+            itmA.Desc_Len = DataRead("Desc_Len")
+            itmA.Loc_Len = DataRead("Loc_Len")
+            itmA.Active_Port = DataRead("Active_Port")
+            ' Comm_Reg is indexed by the active port number read from the device.
+            itmA.Comm_Reg(0) = DataRead("Comm_Reg0")
+            itmA.Comm_Reg(1) = DataRead("Comm_Reg1")
+            itmA.Comm_Reg(2) = DataRead("Comm_Reg2")
+            itmA.Desc_Reg = DataRead("Desc_Reg")
+            itmA.Loc_Reg = DataRead("Loc_Reg")
+            itmA.MaxRegRead = DataRead("MaxRegRead")
+            itmA.Beep = DataRead("Beep")
+            itmA.SuperCap = DataRead("SuperCap")
+            itmA.AnalogueInputType = DataRead("AnalogueInputType")
+            MySMA.DevGamas.Add(itmA.Gama, itmA)
+        Loop
+        DataRead.Close()
+
+        CmdSel = New OleDb.OleDbCommand("SELECT * FROM Devices ORDER BY Index", ConSMA)
+        DataRead = CmdSel.ExecuteReader
+        Do While DataRead.Read
+            Dim itmD As New objDevice
+            ' The key is the type text the device reports at 30001, which DecodeDeviceInfo matches.
+            itmD.TypeOM = DataRead("TypeOM")
+            itmD.Type = DataRead("Type")
+            itmD.Gama = DataRead("Gama")
+            itmD.Group = DataRead("Group") & ""
+            itmD.Image = DataRead("Image") & ""
+            itmD.TableSett = DataRead("TableSett") & ""
+            itmD.TableMeas = DataRead("TableMeas") & ""
+            itmD.MeasPage = DataRead("MeasPage") & ""
+            itmD.TableIO_Config = DataRead("TableIO_Config") & ""
+            itmD.Flag = DataRead("Flag") & ""
+            itmD.TableRAO = DataRead("TableRAO") & ""
+            itmD.InterStyle = DataRead("InterStyle") & ""
+            itmD.Manufactor = DataRead("Manufactor") & ""
+            itmD.ClassA = DataRead("ClassA") & ""
+            itmD.PCsoft = DataRead("PCsoft") & ""
+            itmD.Manual = DataRead("Manual") & ""
+            itmD.Simulation = DataRead("Simulation")
+            itmD.Upgrades = DataRead("Upgrades")
+            itmD.HarmonicMax = DataRead("HarmonicMax")
+            itmD.InterAlarms = DataRead("InterAlarms")
+            itmD.QualityReportStyle = DataRead("QualityReportStyle")
+            itmD.Memory = DataRead("Memory")
+            itmD.SaveCommandReg = DataRead("SaveCommandReg")
+            itmD.CheckAddress = DataRead("CheckAddress")
+            itmD.FTP_Download = DataRead("FTP_Download")
+            itmD.HTML_ToolTip = DataRead("HTML_ToolTip")
+            MySMA.Devices.Add(itmD.TypeOM, itmD)
+        Loop
+        DataRead.Close()
+        ConSMA.Close()
+    End Sub
     Public Sub LoadSettNodes() 'treeNode nodes
         Dim ConSMA As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MyApp.Database_SMA)
         Dim CmdSel As OleDb.OleDbCommand
