@@ -3,7 +3,7 @@
 -- MiQen2.vbproj). It holds the tables and columns the code reads (BazaDevices, ObjMainSettings,
 -- objProcent100, objMeasurements/objMeasGraphis, clsMemory, objFtpFile) in their plainest form,
 -- with rows for one device type, MX350 (gama MXG, group MX), on which every device job can run.
--- Yes/No columns are BOOLEAN (0/1) so that the readers hand back Booleans.
+-- Yes/No columns are BIT (1 / 0), which the OleDb stand-in reads back as Boolean.
 -- Names shown to the user come from the language resources, keyed by these values:
 --   SettTreeNodes.Key -> Res80_<Key>; ComboSettings -> Res90_<Group as 3 digits>_<ResKey>;
 --   MeasurementsGroup.Key -> Group_<Key>; MeasurementsAll.Key -> Meas_<Key>, Unit -> Res26_Unit_<Unit>;
@@ -70,7 +70,7 @@
 
 -- Device groups, families (gamas) and device types, read by LoadDevices.
 CREATE TABLE DevGroups ("Group" TEXT PRIMARY KEY, "Index" INTEGER, Text TEXT, Image TEXT,
-  Simulation BOOLEAN, Upgrades BOOLEAN);
+  Simulation BIT, Upgrades BIT);
 INSERT INTO DevGroups VALUES ('MX', 1, 'Measuring instruments', 'MIQEN', 1, 1);
 
 CREATE TABLE DevGamas (Gama TEXT PRIMARY KEY, Type_Dec TEXT, SerN_Dec TEXT, VerS_Dec TEXT,
@@ -78,8 +78,8 @@ CREATE TABLE DevGamas (Gama TEXT PRIMARY KEY, Type_Dec TEXT, SerN_Dec TEXT, VerS
   VerS_Reg INTEGER, VerS_Len INTEGER, Pass_Type INTEGER, Pass_Write INTEGER, Pass_Read INTEGER,
   Pass_ReadNiz INTEGER, Memory_Clear INTEGER, Comm_Type INTEGER, Comm_Len INTEGER, Comm_Max INTEGER,
   Desc_Len INTEGER, Loc_Len INTEGER, Active_Port INTEGER, Comm_Reg0 INTEGER, Comm_Reg1 INTEGER,
-  Comm_Reg2 INTEGER, Desc_Reg INTEGER, Loc_Reg INTEGER, MaxRegRead INTEGER, Beep BOOLEAN,
-  SuperCap BOOLEAN, AnalogueInputType INTEGER);
+  Comm_Reg2 INTEGER, Desc_Reg INTEGER, Loc_Reg INTEGER, MaxRegRead INTEGER, Beep BIT,
+  SuperCap BIT, AnalogueInputType INTEGER);
 INSERT INTO DevGamas VALUES ('MXG', 'Str', 'Str', 'SoftVer', 'MC7X4', 0, 4, 30005, 4, 30009, 1,
   1, 40301, 30301, 1, 40502, 2, 5, 7, 20, 20, 30050, 0, 40101, 40111, 40161, 40181, 64, 1, 0, 0);
 
@@ -87,13 +87,13 @@ CREATE TABLE Devices (TypeOM TEXT PRIMARY KEY, "Index" INTEGER, Type TEXT, Gama 
   Image TEXT, TableSett TEXT, TableMeas TEXT, MeasPage TEXT, TableIO_Config TEXT, Flag TEXT,
   TableRAO TEXT, InterStyle TEXT, Manufactor TEXT, ClassA TEXT, PCsoft TEXT, Manual TEXT,
   Simulation INTEGER, Upgrades INTEGER, HarmonicMax INTEGER, InterAlarms INTEGER,
-  QualityReportStyle INTEGER, Memory INTEGER, SaveCommandReg INTEGER, CheckAddress BOOLEAN,
-  FTP_Download BOOLEAN, HTML_ToolTip BOOLEAN);
+  QualityReportStyle INTEGER, Memory INTEGER, SaveCommandReg INTEGER, CheckAddress BIT,
+  FTP_Download BIT, HTML_ToolTip BIT);
 INSERT INTO Devices VALUES ('MX350', 1, 'MX350', 'MXG', 'MX', 'MIQEN', 'MX', 'MX', 'MX', 'MX', '',
   'MX', 'MX350', 'Stand-in', 'A', 'MiQen2', '', 1, 1, 31, 32, 1, 2, 40501, 1, 1, 0);
 
 -- Settings tree node kinds (image and whether a branch can be downloaded alone).
-CREATE TABLE SettTreeNodes (Key TEXT PRIMARY KEY, Image TEXT, GroupDownload BOOLEAN);
+CREATE TABLE SettTreeNodes (Key TEXT PRIMARY KEY, Image TEXT, GroupDownload BIT);
 INSERT INTO SettTreeNodes VALUES ('General', 'General', 1);
 INSERT INTO SettTreeNodes VALUES ('Connect', 'Connect', 1);
 INSERT INTO SettTreeNodes VALUES ('Comm', 'Comm', 0);
@@ -131,10 +131,10 @@ INSERT INTO SettTree VALUES ('MX', 13, 'Quality', 'Type', NULL, NULL);
 -- settings stored with a memory reading. EditCnt picks the editor (Combo/Text inline, others
 -- through Obrazec.ShowEditForm). DwldType 6 writes each register (FC6), 16 the block (FC16).
 CREATE TABLE Sett_MX ("Index" INTEGER, Key TEXT, GroupKey TEXT, Start INTEGER, Len INTEGER,
-  DecReg TEXT, DecText TEXT, Refresh BOOLEAN, Visible BOOLEAN, EditCnt TEXT, Min REAL, Max REAL,
-  DecMest INTEGER, Dwld BOOLEAN, DwldType INTEGER, File BOOLEAN, LockMID BOOLEAN, Action1 TEXT,
-  Flag1 TEXT, Action2 TEXT, Flag2 TEXT, Rindex INTEGER, PwdLevel INTEGER, Chk_Con BOOLEAN,
-  MsgBox INTEGER, SW INTEGER, Meas BOOLEAN, Minfo BOOLEAN, Memo BOOLEAN, MX350 BOOLEAN);
+  DecReg TEXT, DecText TEXT, Refresh BIT, Visible BIT, EditCnt TEXT, Min REAL, Max REAL,
+  DecMest INTEGER, Dwld BIT, DwldType INTEGER, File BIT, LockMID BIT, Action1 TEXT,
+  Flag1 TEXT, Action2 TEXT, Flag2 TEXT, Rindex INTEGER, PwdLevel INTEGER, Chk_Con BIT,
+  MsgBox INTEGER, SW INTEGER, Meas BIT, Minfo BIT, Memo BIT, MX350 BIT);
 -- identity (shown under the device node)
 INSERT INTO Sett_MX VALUES (1, 'I_SerNo', 'Type', 30005, 4, 'Str', 'Text', 0, 1, NULL, 0, 8, 0, 0, 6, 0, 0, NULL, NULL, NULL, NULL, 1, 0, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (2, 'I_SoftVer', 'Type', 30009, 1, 'Int', 'SoftVer', 0, 1, NULL, 0, 0, 0, 0, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 1, 0, 0, 0, 0, 1, 0, 1, 1);
@@ -238,10 +238,10 @@ CREATE TABLE SettingsAll (Koda TEXT PRIMARY KEY, ResName TEXT, ToolTip TEXT, Hel
 INSERT INTO SettingsAll SELECT Key, Key, Key, NULL FROM Sett_MX;
 
 -- Communication and I/O limits per TableIO_Config (Value becomes the setting's Max).
-CREATE TABLE Config_Communication (Type TEXT, RegName TEXT, Value REAL, Enabled BOOLEAN);
+CREATE TABLE Config_Communication (Type TEXT, RegName TEXT, Value REAL, Enabled BIT);
 INSERT INTO Config_Communication VALUES ('MX', 'I_Comm', 255, 1);
-CREATE TABLE Config_InOut (Type TEXT, RegName TEXT, Value REAL, Enabled BOOLEAN, Dual TEXT,
-  Extender BOOLEAN);
+CREATE TABLE Config_InOut (Type TEXT, RegName TEXT, Value REAL, Enabled BIT, Dual TEXT,
+  Extender BIT);
 INSERT INTO Config_InOut VALUES ('MX', 'I_Out_01', 1, 1, NULL, 0);
 INSERT INTO Config_InOut VALUES ('MX', 'I_Out_02', 9, 1, NULL, 0);
 
@@ -329,7 +329,7 @@ INSERT INTO ComboSettings VALUES (17, 5, 2, 'cbx_Qstatus', 1, 'Qstatus_OK');
 
 -- Measurement groups and measurements (Koda = the code in measurement tables and RAO).
 CREATE TABLE MeasurementsGroup ("Group" INTEGER PRIMARY KEY, Key TEXT, Image TEXT,
-  ChartBar BOOLEAN, AutoPrefix BOOLEAN, NoNegative BOOLEAN);
+  ChartBar BIT, AutoPrefix BIT, NoNegative BIT);
 INSERT INTO MeasurementsGroup VALUES (1, 'Voltage', 'U', 1, 1, 1);
 INSERT INTO MeasurementsGroup VALUES (2, 'Current', 'I', 1, 1, 1);
 INSERT INTO MeasurementsGroup VALUES (3, 'Power', 'P', 1, 1, 0);
@@ -376,14 +376,14 @@ INSERT INTO SimulationSettings VALUES ('MX', 12, 'A_Alarm2', '000400400FA0');
 
 -- Measurement pages per MeasPage (TypeIdent); Page names must be pages of the options.
 CREATE TABLE MeasurementsPages (TypeIdent TEXT, Page TEXT, "Index" INTEGER, Cols INTEGER,
-  Style TEXT, Graphic BOOLEAN, GraphicStyle TEXT, Recorder BOOLEAN, PopUp TEXT, Flag TEXT);
+  Style TEXT, Graphic BIT, GraphicStyle TEXT, Recorder BIT, PopUp TEXT, Flag TEXT);
 INSERT INTO MeasurementsPages VALUES ('MX', 'General', 1, 4, 'Meas', 1, 'General', 1, 'Std&ResMM', NULL);
 
 -- Live measurements of measurement table MX: the column named after the device type holds the
 -- grid index (row * Cols + column); Start 0 rows are labels.
 CREATE TABLE Meas_MX (Page TEXT, Pindex INTEGER, "Group" INTEGER, Koda INTEGER, Start INTEGER,
-  Len INTEGER, Rindex INTEGER, DecValue TEXT, DecUnit TEXT, DecFlag TEXT, Chart BOOLEAN,
-  Hidden BOOLEAN, FixExp INTEGER, Color BOOLEAN, Connect TEXT, MX350 INTEGER);
+  Len INTEGER, Rindex INTEGER, DecValue TEXT, DecUnit TEXT, DecFlag TEXT, Chart BIT,
+  Hidden BIT, FixExp INTEGER, Color BIT, Connect TEXT, MX350 INTEGER);
 INSERT INTO Meas_MX VALUES ('General', 1, 1, 0, 0, 0, 0, 'Group', NULL, NULL, 0, 0, NULL, 1, '*1*2*3*4*5*', 0);
 INSERT INTO Meas_MX VALUES ('General', 1, 1, 0, 0, 0, 0, 'ResLL', NULL, '1', 0, 0, NULL, 1, '*1*2*3*4*5*', 1);
 INSERT INTO Meas_MX VALUES ('General', 1, 1, 0, 0, 0, 0, 'ResLL', NULL, '2', 0, 0, NULL, 1, '*1*2*3*4*5*', 2);
@@ -411,8 +411,8 @@ INSERT INTO Meas_MX VALUES ('General', 1, 5, 150, 30114, 1, 1, 'T1', 'Koda', NUL
 
 -- Parameters the device offers (Velicina = its parameter number) for alarms, recorder, outputs
 -- and display, per RAO table; the column named after the device type selects the rows.
-CREATE TABLE RAO_MX (Velicina TEXT, Koda INTEGER, "Group" INTEGER, Connect TEXT, Alarm BOOLEAN,
-  Memory BOOLEAN, LCD BOOLEAN, An_Out BOOLEAN, Action TEXT, Flag TEXT, MX350 BOOLEAN);
+CREATE TABLE RAO_MX (Velicina TEXT, Koda INTEGER, "Group" INTEGER, Connect TEXT, Alarm BIT,
+  Memory BIT, LCD BIT, An_Out BIT, Action TEXT, Flag TEXT, MX350 BIT);
 INSERT INTO RAO_MX VALUES ('1', 100, 1, '*1*2*3*4*5*', 1, 1, 1, 1, NULL, NULL, 1);
 INSERT INTO RAO_MX VALUES ('2', 101, 1, '*3*4*5*', 1, 1, 1, 1, NULL, NULL, 1);
 INSERT INTO RAO_MX VALUES ('3', 102, 1, '*3*4*5*', 1, 1, 1, 1, NULL, NULL, 1);
@@ -426,19 +426,19 @@ INSERT INTO RAO_MX VALUES ('8', 150, 5, '*1*2*3*4*5*', 1, 1, 1, 1, NULL, NULL, 1
 CREATE TABLE Q_Params ("Index" INTEGER, Key TEXT, "Group" TEXT, Standard INTEGER, RecordSize INTEGER,
   MeasGroup INTEGER, FromKey INTEGER, ToKey INTEGER, BinaryPosition INTEGER, MultiPhasePos INTEGER,
   SettKey TEXT, LimitKey TEXT, ReferenceKey1 TEXT, ReferenceKey2 TEXT, ChartKey TEXT,
-  TableStyle INTEGER, Flagging BOOLEAN, Statistics INTEGER, Percent BOOLEAN, Bipolar BOOLEAN,
-  Phase3 BOOLEAN, ShowPercent TEXT, UnitKey TEXT, ShowAbs TEXT, ShowCode BOOLEAN, P100 REAL);
+  TableStyle INTEGER, Flagging BIT, Statistics INTEGER, Percent BIT, Bipolar BIT,
+  Phase3 BIT, ShowPercent TEXT, UnitKey TEXT, ShowAbs TEXT, ShowCode BIT, P100 REAL);
 INSERT INTO Q_Params VALUES (1, 'Q_Freq', 'Freq', 0, 164, 5, 1, 1, 11, 0, 'Q_Frequency', 'Q_Frequency', NULL, NULL, 'Freq', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
 INSERT INTO Q_Params VALUES (2, 'Q_Volt', 'Volt', 0, 164, 1, 2, 2, 13, 0, 'Q_Voltage', 'Q_Quality', NULL, NULL, 'Volt', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
 
 -- Default power-quality limits per standard (Default_0..3 per Q_System value).
-CREATE TABLE Q_Defaults ("Index" INTEGER, Standard INTEGER, Key TEXT, Flag TEXT, Validate BOOLEAN,
+CREATE TABLE Q_Defaults ("Index" INTEGER, Standard INTEGER, Key TEXT, Flag TEXT, Validate BIT,
   Default_0 TEXT, Default_1 TEXT, Default_2 TEXT, Default_3 TEXT);
 INSERT INTO Q_Defaults VALUES (1, 0, 'Q_Quality', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
 INSERT INTO Q_Defaults VALUES (2, 0, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
 
 -- Folders an instrument's FTP server offers, per device type column.
 CREATE TABLE Ftp_Folders ("Index" INTEGER, Key TEXT, Folder TEXT, "Group" TEXT, SubGroup TEXT,
-  MX350 BOOLEAN);
+  MX350 BIT);
 INSERT INTO Ftp_Folders VALUES (1, 'PQDIF', 'PQDIF', 'Pqd', NULL, 1);
 INSERT INTO Ftp_Folders VALUES (2, 'Records_01', 'Records\01', 'Rec', 'Rec_01', 1);

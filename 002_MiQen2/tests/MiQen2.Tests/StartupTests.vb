@@ -1,0 +1,66 @@
+''' <summary>
+''' Start-up: GetAppConstants and the device-database loads of MyApplication_Startup, run on the
+''' shipped MiQen2.mdb (built from Database/SMA.sql and copied beside the tests).
+''' </summary>
+Public Class StartupTests
+    Private Shared Loaded As Boolean
+
+    ''' <summary>
+    ''' The loads add to MySMA and throw on a second run, so they run once, in Startup's order.
+    ''' </summary>
+    Private Shared Sub LoadOnce()
+        If Loaded Then Exit Sub
+        GetAppConstants()
+        LoadDevices()
+        LoadSettNodes()
+        LoadComboSettings()
+        LoadMeasurementsAll()
+        LoadSettingsAll()
+        LoadQ_Defaults()
+        Loaded = True
+    End Sub
+
+    <Fact>
+    Public Sub StartupLoadsTheShippedDeviceDatabase()
+        LoadOnce()
+
+        Assert.True(IO.File.Exists(MyApp.Database_SMA))
+        Dim Dev As objDevice = MySMA.Devices("MX350")
+        Assert.Equal("MXG", Dev.Gama)
+        Assert.Equal("MX", Dev.TableSett)
+        Assert.Equal(CByte(2), Dev.Memory)
+        Assert.Equal(40501, Dev.SaveCommandReg)
+        Assert.True(Dev.FTP_Download)
+        Dim Gama As objGama = MySMA.DevGamas(Dev.Gama)
+        Assert.Equal(40101, Gama.Comm_Reg(1))
+        Assert.Equal(40301, Gama.Pass_Write)
+        Assert.Equal(30301, Gama.Pass_Read)
+        Assert.True(MySMA.DevGroups.ContainsKey(Dev.Group))
+
+        Assert.True(MySMA.SettNodes("Comm").Image = "Comm")
+        ' The baud list plus the 32 alarm outputs LoadComboSettings adds to cbx_AlarOut1.
+        Assert.Equal(7, MySMA.ComboSettings("cbx_ComBaud").Count)
+        Assert.Equal(34, MySMA.ComboSettings("cbx_AlarOut1").Count)
+        Assert.Equal("U_1", MySMA.Measurements("100").ResKey)
+        Assert.Equal("ID_QM_VOLTAGE", MySMA.Measurements("100").ID_QM)
+        Assert.Equal("Hex", MySMA.SimulationData.ValueHex("U_1").SimulationFlag)
+        Assert.True(MySMA.SettingNames.ContainsKey("I_Comm"))
+        Assert.True(MySMA.QualityDefaults("0").DefaultSettings.ContainsKey("Q_Quality"))
+    End Sub
+
+    ''' <summary>
+    ''' The identity block an MX350 answers at 30001 is recognised through the gama's registers.
+    ''' </summary>
+    <Fact>
+    Public Sub IdentityBlockDecodesThroughTheGamaRegisters()
+        LoadOnce()
+        ' 30001-30004 type, 30005-30008 serial, 30009 version 105, 30010-30013 zero.
+        Dim Block As String = "MX350   " & "00012345" & Chr(0) & Chr(105) & New String(Chr(0), 8)
+        Dim SerNo As String = "", SoftVer As String = ""
+
+        Dim Comm As New clsCommunication
+        Assert.Equal("MX350", Comm.DecodeDeviceInfo(Block, SerNo, SoftVer, False))
+        Assert.Equal("00012345", SerNo)
+        Assert.Equal("1.05", SoftVer)
+    End Sub
+End Class
