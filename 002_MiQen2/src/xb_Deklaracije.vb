@@ -230,8 +230,8 @@ Public Module xb_Deklaracije
     Public ComaSeparator As String = ";"
     Public MilisecSeparator As String = "."
     Public CommSpeeds() As String = {"115200", "57600", "38400", "19200", "9600", "4800", "2400", "1200"}
-    ' Ident suffix of a recorder value function (cbx_Value: 1 average, 2 minimum, 3 maximum, 4 value)
-    Public NortaVioFunction() As String = {"", "_avg", "_min", "_max", ""}
+    ' Ident suffix of a recorder value function (cbx_Value: 0 maximum, 1 minimum, 3 on/off change, 4 average, 5 value)
+    Public NortaVioFunction() As String = {"_max", "_min", "", "", "_avg", ""}
 
     ' Optical probe (IEC 62056-21) control characters
     Public Const SOH As String = Chr(1)
@@ -351,7 +351,7 @@ End Enum
 
 ' Key of cbx_Value for a digital input's trigger
 Public Enum eTriggerFunction
-    On_Off_Change = 5
+    On_Off_Change = 3
 End Enum
 
 ' MyOptions.UpgradeOption: 0 never, 255 every start, else every n weeks
