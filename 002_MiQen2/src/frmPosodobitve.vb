@@ -8,6 +8,12 @@ Public Class frmPosodobitve
     Private Sub frmPosodobitve_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Me.WindowState = FormWindowState.Maximized
         LoadResStrings(Me)
+        ' One row for the program, then one per device type; CheckDeviceUpgrades fills the version,
+        ' file and history columns from the upgrade list.
+        lstTypes.Items.Add(New ListViewItem({MyApp.Name, "", "", ""}))
+        For Each TypeOM As String In MySMA.Devices.Keys
+            lstTypes.Items.Add(New ListViewItem({TypeOM, "", "", ""}))
+        Next
     End Sub
     Private Sub frmPosodobitve_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
         ' Keeps a bottom margin of 5/3 of the list's top; with Top 36 that is 60 pixels.
