@@ -6,6 +6,8 @@ export MONO_IOMAP=all
 dotnet build -nologo -v q 002_MiQen2/src/MiQen2.vbproj || exit 1
 pids=()
 python3 stubs/sqlserver/tds_server.py --port 1433 --db "${TMPDIR:-/tmp}/NortaVio.sqlite3" & pids+=($!)
+python3 -m http.server 8080 --bind 127.0.0.1 --directory stubs/upgrades >/dev/null 2>&1 & pids+=($!)
 trap 'kill "${pids[@]}" 2>/dev/null' EXIT
+export PATH="$PWD/stubs/bin:$PATH"
 cd 002_MiQen2/src/bin/Debug/net48
 if [ -n "${DISPLAY:-}" ]; then mono MiQen2.exe "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" mono MiQen2.exe "$@"; fi
