@@ -132,7 +132,7 @@ Public Class clsMemoryPart
                 End If
             Case Else
                 If MainMemoObj.MemoryType = 1 Then
-                    PointerStart = SeekPointerMI7150(CInt(Key - 1), StartDateMemo, RecordSize, PartSize, WritePosition, Roll)
+                    PointerStart = SeekPointer_MI7150(CInt(Key - 1), StartDateMemo, RecordSize, PartSize, WritePosition, Roll)
                 Else
                     ' Date key: year mod 16 in 4 bits, month in 4 bits and day in 5 bits, shifted
                     ' left by 17 bits (x 131072). Example: year remainder 7, month 5 and day 10
