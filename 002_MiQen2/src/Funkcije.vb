@@ -7,7 +7,7 @@ Imports System.Text
 ''' Shared helpers: numbers with unit prefixes, input checks, combo box lookups, bits and text
 ''' fields, the device code page, Jet SQL dates and the engineering conversions.
 ''' </summary>
-Module Funkcije
+Public Module Funkcije
 
     ''' <summary>
     ''' Device texts are single bytes in the Central European code page.
