@@ -135,15 +135,15 @@ Public Module Funkcije
     End Function
 
     Private Function LimitPrefix(ByVal PrefixExp As Integer) As Integer
-        Return Math.Max(-12, Math.Min(18, PrefixExp))
+        Return Math.Max(-15, Math.Min(18, PrefixExp))
     End Function
 
     ''' <summary>
-    ''' Res75_Prefix_All has one character per power of 1000 from pico up, with the blank for no
-    ''' prefix fifth, the layout DecodeMeas_T5 reads.
+    ''' Res75_Prefix_All has one character per power of 1000 from femto up, with the blank for no
+    ''' prefix sixth, the layout DecodeMeas_T5 reads.
     ''' </summary>
     Private Function PrefixText(ByVal PrefixExp As Integer) As String
-        Return Trim(Mid(ResLang.GetString("Res75_Prefix_All"), PrefixExp \ 3 + 5, 1))
+        Return Trim(Mid(ResLang.GetString("Res75_Prefix_All"), PrefixExp \ 3 + 6, 1))
     End Function
 
 #End Region
