@@ -36,6 +36,17 @@ Public Class EditCombo3
                 SetCombo(Combo2, MySettings.Settings(SettKey).Reg(1).New_ValueDec)
                 SetCombo(Combo3, MySettings.Settings(SettKey).Reg(3).New_ValueDec)
 
+            ' Three registers chosen from the same list: combo n holds register n.
+            Case Else
+                Dim Combos() As ComboBox = {Combo1, Combo2, Combo3}
+                For i As Integer = 0 To 2
+                    For Each itm In MySMA.ComboSettings(MySettings.Settings(SettKey).DecodeText)
+                        Dim objTemp As ComboItem = itm.Value
+                        Combos(i).Items.Add(objTemp)
+                    Next
+                    SetCombo(Combos(i), MySettings.Settings(SettKey).Reg(i + 1).New_ValueDec)
+                Next
+
         End Select
 
         ' A stored value that matches no listed item selects the first item, as in EditComboPlus.
@@ -49,6 +60,10 @@ Public Class EditCombo3
             Case "CombTrig"
                 MySettings.Settings(SettKey).Reg(1).New_ValueDec = Combo2.SelectedItem.Key
                 MySettings.Settings(SettKey).Reg(2).New_ValueDec = Combo1.SelectedItem.Key
+                MySettings.Settings(SettKey).Reg(3).New_ValueDec = Combo3.SelectedItem.Key
+            Case Else
+                MySettings.Settings(SettKey).Reg(1).New_ValueDec = Combo1.SelectedItem.Key
+                MySettings.Settings(SettKey).Reg(2).New_ValueDec = Combo2.SelectedItem.Key
                 MySettings.Settings(SettKey).Reg(3).New_ValueDec = Combo3.SelectedItem.Key
         End Select
     End Sub

@@ -1,7 +1,7 @@
 ''' <summary>
-''' Maximum demand: the calculation mode from cbx_MaxDem and the period in minutes. Modes 0 and 1
-''' are stored as they are; the third entry stands for sliding windows, and then the number of
-''' windows (2 or more) is stored as the mode. A period of 0 means disabled.
+''' Maximum demand: the mode from cbx_MaxDem and the period in minutes. Modes 0 and 1 are stored
+''' as they are; the third entry carries a number (2 or more, UpDown1), which is stored as the
+''' mode, as Decode_MaxDemands_1/_7 read it. A period of 0 means disabled.
 ''' </summary>
 Public Class EditMaxDemand
     ''' <summary>
@@ -36,7 +36,7 @@ Public Class EditMaxDemand
             Combo1.Items.Add(objTemp)
         Next
 
-        ' UpDown1 holds the number of sliding windows, so it starts at 2.
+        ' UpDown1 holds the number of the third entry, so it starts at 2.
         UpDown1.Minimum = 2
         UpDown1.Maximum = 255
         If Tip >= 2 Then
@@ -71,7 +71,7 @@ Public Class EditMaxDemand
     End Sub
 
     Private Sub Combo1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combo1.SelectedIndexChanged
-        ' The number of windows is asked only for sliding windows.
+        ' The number is asked only for the third entry.
         UpDown1.Visible = (Combo1.SelectedItem.Key >= 2)
     End Sub
 

@@ -82,6 +82,10 @@ Public Class editIpAddress
             MsgNapacenVnos_MinMax(0, 65535, 0)
             OznaciGradnik(txtPort)
             e.Cancel = True
+        ElseIf Not CheckReservedIP_Ports(CInt(txtPort.Text)) Then
+            ' A reserved port is kept only when the user confirms it, as in the settings grid.
+            OznaciGradnik(txtPort)
+            e.Cancel = True
         End If
     End Sub
 
