@@ -218,7 +218,7 @@ Module BazaDevices
             Datoteka.DeleteFile(FileName)
 
             Dim dbType As System.Type
-            dbType = Type.GetTypeFromCLSID(New Guid("00000602-0000-0010-8000-00AA006D2EA4"))
+            dbType = GetType(ADOX.Catalog)
             ' Late-bound creation of the ADOX catalog writes the empty Access file that the
             ' connection below opens.
             Dim myCat As ADOX.Catalog = Activator.CreateInstance(dbType)

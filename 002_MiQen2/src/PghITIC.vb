@@ -1,7 +1,7 @@
 Imports System.Drawing.Printing
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Drawing.Drawing2D
-Imports System.Data.OleDb
+Imports MiQen2.OleDb
 Imports System.Text
 
 ''' <summary>

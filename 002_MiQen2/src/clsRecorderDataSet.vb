@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports MiQen2.OleDb
 ''' <summary>
 ''' DataSet with a "Statistics" table built once in New, plus "Line" (raw records) and "Bar"
 ''' (counter increments) tables replaced on every load.

@@ -214,7 +214,7 @@ ErrorHandler:
         ' If the empty copy cannot be created, the export stops here without raising an error.
         If CreateDatabase(MainMemoObj.TypeOM, MainMemoObj.InfoExport.FileName, True, False, Nothing) = False Then Exit Sub
         ' The Jet 4.0 provider is available only to 32-bit processes.
-        Dim myConn As New Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MainMemoObj.InfoExport.FileName)
+        Dim myConn As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MainMemoObj.InfoExport.FileName)
         myConn.Open()
         ' This is the first of the Parts.Count + 1 steps set up in the constructor.
         Obrazec.MdiStatusBar_Povecaj(1)
@@ -241,7 +241,7 @@ ErrorHandler:
         Error Err.Number
     End Sub
 
-    Private Sub AddDD2Table(ByVal Db As Data.OleDb.OleDbConnection, ByVal PartType As Byte, ByVal TableName As String, ByVal StartDate As Date, ByVal EndDate As Date, ByVal ExportData As Boolean)
+    Private Sub AddDD2Table(ByVal Db As OleDb.OleDbConnection, ByVal PartType As Byte, ByVal TableName As String, ByVal StartDate As Date, ByVal EndDate As Date, ByVal ExportData As Boolean)
         ' Quality data starts Q_Period weeks earlier. For example, a value of 2 moves StartDate
         ' back 14 days.
         If PartType = 3 Then
@@ -254,7 +254,7 @@ ErrorHandler:
         ' The range is half-open, T_Stamp >= start and < end. The caller passes EndDate + 1 day.
         Dim SQLstring As String = "INSERT INTO " & TableName & " SELECT * FROM " & TableName & " IN '" & SourceFileName & "' WHERE T_Stamp >= " & StartDateString & " AND T_Stamp < " & EndDateString
         If PartType = 0 Then SQLstring = "INSERT INTO " & TableName & " SELECT * FROM " & TableName & " IN '" & SourceFileName & "'"
-        Dim Command As Data.OleDb.OleDbCommand = New Data.OleDb.OleDbCommand(SQLstring, Db)
+        Dim Command As OleDb.OleDbCommand = New OleDb.OleDbCommand(SQLstring, Db)
         Command.ExecuteNonQuery()
         Command.Dispose()
     End Sub

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports MiQen2.OleDb
 
 ''' <summary>
 ''' Builds one tab with a grid, and optionally charts, per measurement page. It decodes the live

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports MiQen2.OleDb
 
 Public Class objProcent100
     Public Params As New Dictionary(Of String, sctParamP100)

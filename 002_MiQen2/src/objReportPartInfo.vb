@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports MiQen2.OleDb
 Imports DbHelper
 
 Public Class objReportPartInfo
