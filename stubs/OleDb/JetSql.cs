@@ -68,7 +68,7 @@ namespace MiQen2.OleDb
             }
             sql = FromIn.Replace(sql, m =>
             {
-                statement.AttachFile = m.Groups[2].Value.Replace("''", "'");
+                statement.AttachFile = OleDbConnection.LocalPath(m.Groups[2].Value.Replace("''", "'"));
                 return "FROM " + AttachedName + "." + m.Groups[1].Value;
             });
 

@@ -51,8 +51,11 @@ namespace MiQen2.OleDb
         internal static string FileOf(string connectionString)
         {
             var builder = new DbConnectionStringBuilder { ConnectionString = connectionString };
-            return builder.TryGetValue("Data Source", out object file) ? (string)file : "";
+            return LocalPath(builder.TryGetValue("Data Source", out object file) ? (string)file : "");
         }
+
+        /// <summary>Jet takes \ in a path; the code builds some paths with it.</summary>
+        internal static string LocalPath(string path) => Path.DirectorySeparatorChar == '/' ? path.Replace('\\', '/') : path;
 
         public override void Open()
         {
