@@ -330,14 +330,20 @@ namespace MiQen2.OleDb
     public sealed class OleDbDataReader : DbDataReader
     {
         readonly SqliteDataReader inner;
+        readonly bool hasRows;
 
-        internal OleDbDataReader(SqliteDataReader inner) { this.inner = inner; }
+        internal OleDbDataReader(SqliteDataReader inner)
+        {
+            this.inner = inner;
+            // OleDb keeps telling that the result had rows after the last one has been read.
+            hasRows = inner.HasRows;
+        }
 
         public override object this[int ordinal] => inner[ordinal];
         public override object this[string name] => inner[name];
         public override int Depth => inner.Depth;
         public override int FieldCount => inner.FieldCount;
-        public override bool HasRows => inner.HasRows;
+        public override bool HasRows => hasRows;
         public override bool IsClosed => inner.IsClosed;
         public override int RecordsAffected => inner.RecordsAffected;
         public override void Close() => inner.Close();
