@@ -321,7 +321,7 @@ Public Class objExplorer
         ' LocalIP is only shown in the status text.
         Dim LocalIP As Net.IPAddress = NetworkAddress.AddressList(0)
         RaiseEvent StatusIni(1, ResLang.GetString("Res13_frmDevices_Browsing") & ": " & LocalIP.ToString)
-        UDPremote = New Net.IPEndPoint(Net.IPAddress.Broadcast, 33333)
+        UDPremote = New Net.IPEndPoint(Net.IPAddress.Parse(If(My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "BrowseAddress", Nothing), "255.255.255.255")), 33333)
         Dim UdpClient As New Net.Sockets.UdpClient
         Dim randState As New StateObject(UdpClient, New Net.IPEndPoint(Net.IPAddress.Any, 0))
 
@@ -365,7 +365,7 @@ Public Class objExplorer
         cmds(1) = header & P_MBwrite(40207, CodeT1(CInt(newIpPort))) 'write portXX
         cmds(2) = header & P_MBwrite(40012, CodeT1(5))           'Save settings
 
-        Dim RemoteIpEndPoint As New Net.IPEndPoint(Net.IPAddress.Broadcast, 33333)
+        Dim RemoteIpEndPoint As New Net.IPEndPoint(Net.IPAddress.Parse(If(My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "BrowseAddress", Nothing), "255.255.255.255")), 33333)
         Dim NetworkAddress = Net.Dns.GetHostEntry(Net.Dns.GetHostName())
         Dim LocalIP As Net.IPAddress = NetworkAddress.AddressList(0)
         Dim UdpClient As New Net.Sockets.UdpClient

@@ -1,0 +1,171 @@
+Imports System.Diagnostics
+Imports System.Windows.Forms
+
+''' <summary>
+''' The device jobs against the instrument stand-in (stubs/instrument/instrument.py) over an IP
+''' link, driven through Komunikacija.RefreshCommunication as the toolbar and menus drive it, with
+''' the main window loaded as at start-up. The stand-in lays out its registers from the shipped
+''' device database the program reads.
+''' </summary>
+Public Class InstrumentTests
+    Implements IDisposable, IClassFixture(Of InstrumentTests.MainWindow)
+
+    ''' <summary>
+    ''' The main window, loaded as at start-up before the tests of this class and closed after
+    ''' them as on exit.
+    ''' </summary>
+    Public Class MainWindow
+        Implements IDisposable
+
+        Public Sub New()
+            StartupTests.LoadOnce()
+            MyOptions.ReadRegister()
+            Forms.MDIForm1.Show()
+            Application.DoEvents()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Forms.MDIForm1.Close()
+            Application.DoEvents()
+        End Sub
+    End Class
+
+    Private Instrument As Process
+    Private ReadOnly Answerer As New Timer With {.Interval = 100}
+    Private PasswordToType As String = ""
+    Private ReadOnly Messages As New List(Of String)
+
+    ''' <summary>
+    ''' The program's default form instances (MDIForm1, frmGeslo, ...).
+    ''' </summary>
+    Friend Shared ReadOnly Property Forms As Global.MiQen2.My.MyProject.MyForms
+        Get
+            Return Global.MiQen2.My.MyProject.Forms
+        End Get
+    End Property
+
+    Public Sub New(ByVal Main As MainWindow)
+        AddHandler Answerer.Tick, AddressOf AnswerDialogs
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Answerer.Stop()
+        If Instrument IsNot Nothing AndAlso Not Instrument.HasExited Then Instrument.Kill()
+    End Sub
+
+    ''' <summary>
+    ''' Starts the stand-in on a free loopback port and points the IP link at it, as OK in
+    ''' frmKomunikacija does (Modbus TCP framing, address 33).
+    ''' </summary>
+    Private Sub Connect(ParamArray Args() As String)
+        Dim Probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Probe.Start()
+        Dim Port As Integer = CType(Probe.LocalEndpoint, Net.IPEndPoint).Port
+        Probe.Stop()
+
+        Dim Root As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(Root, "stubs", "instrument", "instrument.py"))
+            Root = IO.Path.GetDirectoryName(Root.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        Dim Info As New ProcessStartInfo("python3", """" & IO.Path.Combine(Root, "stubs", "instrument", "instrument.py") & """ --db """ &
+                                         MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 " & String.Join(" ", Args))
+        Info.UseShellExecute = False
+        Info.RedirectStandardOutput = True
+        Info.RedirectStandardError = True
+        Instrument = Process.Start(Info)
+        Instrument.BeginErrorReadLine()
+        Assert.Equal("ready", Instrument.StandardOutput.ReadLine())
+
+        With MyComms.ComObj("IP")
+            .IP_Address = "127.0.0.1"
+            .IP_Port = CStr(Port)
+            .IP_Protocol = MyComms.IP_Protocols(2)
+            .IP_Delay = "0"
+        End With
+        MyComms.Selected = "IP"
+        Forms.MDIForm1.txtAddress.Text = "33"
+        LastPasswordTime = Date.MinValue
+    End Sub
+
+    ''' <summary>
+    ''' Runs one RefreshCommunication while a timer answers the password dialog with
+    ''' PasswordToType, closes the download log once it waits for the user, and closes message
+    ''' boxes, keeping their texts.
+    ''' </summary>
+    Private Sub Refresh(ByVal Key As String)
+        Answerer.Start()
+        RefreshCommunication(Key, False)
+        Answerer.Stop()
+    End Sub
+
+    Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If F Is Forms.frmGeslo AndAlso F.Visible AndAlso PasswordToType <> "" Then
+                Forms.frmGeslo.txtGeslo.Text = PasswordToType
+                Forms.frmGeslo.OK_Button.PerformClick()
+            ElseIf F Is Forms.frmStatusDownload AndAlso F.Modal Then
+                F.DialogResult = DialogResult.OK
+            ElseIf F.GetType.Name = "MessageBoxForm" Then
+                ' Mono's message box draws its text itself and keeps it in a private field.
+                Dim TextField = F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Messages.Add(If(TextField Is Nothing, F.Text, CStr(TextField.GetValue(F))))
+                F.Close()
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub RefreshIdentifiesTheInstrument()
+        Connect()
+        Refresh("RefreshButton")
+
+        Assert.Equal("MX350", MyDevices.ActiveDeviceOnComm.Type)
+        Assert.Equal("12345678", MyDevices.ActiveDeviceOnComm.SerNo)
+        Assert.Equal("MX350", Forms.MDIForm1.lblDevice.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ReadSettingsFillsTheSettingsFromTheInstrument()
+        Connect()
+        Refresh("ReadSettings")
+
+        Assert.Equal("MX350", MySettings.Info.DeviceTypeOM)
+        Assert.Equal("230", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
+        Assert.Equal("Stand-in instrument", Trim(MySettings.Settings("S_Desc1").Text))
+        Assert.Empty(Messages)
+    End Sub
+
+    ''' <summary>
+    ''' A changed value goes to the instrument and comes back on the next read.
+    ''' </summary>
+    <Fact>
+    Public Sub DownloadWritesTheChangedSettingToTheInstrument()
+        Connect()
+        Refresh("ReadSettings")
+        MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec = 400
+
+        Refresh("DownloadSettings")
+        Refresh("ReadSettings")
+
+        Assert.Equal("400", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
+    End Sub
+
+    ''' <summary>
+    ''' With passwords set on the instrument, a wrong password is refused with a message and
+    ''' nothing is written.
+    ''' </summary>
+    <Fact>
+    Public Sub DownloadWithAWrongPasswordLeavesTheInstrumentUnchanged()
+        Connect("--pass1", "BBBB", "--pass2", "CCCC")
+        Refresh("ReadSettings")
+        MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec = 400
+        PasswordToType = "ZZZZ"
+
+        Refresh("DownloadSettings")
+        Assert.Contains(Messages, Function(m) m.Contains(ResLang.GetString("Res99_01_Err_Pas_Invalid")))
+        Messages.Clear()
+        Refresh("ReadSettings")
+
+        Assert.Equal("230", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
+    End Sub
+End Class
