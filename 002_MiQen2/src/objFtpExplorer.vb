@@ -65,8 +65,9 @@ Public Class objFtpExplorer
             ' IsLastFolder is True for every folder except the final one, where it turns False.
             ' ScanDirectory receives that value as given.
             If i = MyFoldersCount Then IsLastFolder = False
-            ' A failed scan ends the loop, but the files found so far are still flushed below.
-            If Not FtpClient.ScanDirectory(MyFolder.Value.PathFtp, MyFolder.Key, IsLastFolder) Then Exit For
+            ' A failed scan ends the loop, but the files found so far are still flushed below; the
+            ' login is then not kept, so a wrong password is asked for again.
+            If Not FtpClient.ScanDirectory(MyFolder.Value.PathFtp, MyFolder.Key, IsLastFolder) Then Username = "" : Password = "" : Exit For
             MdiStatusBar_Povecaj(1)
             i += 1
         Next

@@ -3,7 +3,8 @@ Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' One entry of an FTP LIST reply (Unix style: "-rw-r--r-- 1 owner group 1234 Jan 05 12:30 name",
-''' the date with a time in the current year or with a year otherwise).
+''' the date with a time in the current year or with a year otherwise). TriggerDateTime is the time
+''' the instrument writes into the file name (yyyyMMdd_HHmmss), else the file's date.
 ''' </summary>
 Public Class objFtpFileInfo
     Public Enum DirectoryEntryTypes
@@ -20,7 +21,8 @@ Public Class objFtpFileInfo
     Public TriggerDateTime As DateTime
     Public FileType As DirectoryEntryTypes
 
-    Private Shared ReadOnly UnixLine As New Regex("^(?<type>[\-dl])\S{9}\s+\d+\s+\S+\s+\S+\s+(?<size>\d+)\s+(?<month>\w{3})\s+(?<day>\d{1,2})\s+(?<timeyear>\d{1,2}:\d{2}|\d{4})\s+(?<name>.+)$")
+    Private Shared ReadOnly UnixLine As New Regex("^(?<type>[\-dl])\S{9}\S*\s+\d+\s+\S+\s+\S+\s+(?<size>\d+)\s+(?<month>\w{3})\s+(?<day>\d{1,2})\s+(?<timeyear>\d{1,2}:\d{2}|\d{4})\s+(?<name>.+)$")
+    Private Shared ReadOnly NameStamp As New Regex("(\d{8})_?(\d{6})")
 
     Public Sub New(ByVal ListLine As String, ByVal Folder As String)
         Dim m As Match = UnixLine.Match(ListLine)
@@ -33,6 +35,8 @@ Public Class objFtpFileInfo
         FileName = m.Groups("name").Value
         ' A link reads "name -> target".
         If FileType = DirectoryEntryTypes.Link AndAlso FileName.Contains(" -> ") Then FileName = FileName.Substring(0, FileName.IndexOf(" -> "))
+        ' Folder is the device database's folder with "/" (e.g. "/Records/01"), so FullName is the
+        ' path the client appends to the host.
         FullName = Folder.TrimEnd("/"c) & "/" & FileName
         Extension = IO.Path.GetExtension(FileName).TrimStart("."c).ToLower()
         Size = CLng(m.Groups("size").Value)
@@ -46,6 +50,8 @@ Public Class objFtpFileInfo
         Else
             FileDateTime = DateTime.ParseExact(TimeYear & " " & DateText, "yyyy MMM dd", CultureInfo.InvariantCulture)
         End If
-        TriggerDateTime = FileDateTime
+        ' The instrument names a record after its trigger; a file written later keeps that time.
+        Dim Stamp As Match = NameStamp.Match(FileName)
+        If Not (Stamp.Success AndAlso DateTime.TryParseExact(Stamp.Groups(1).Value & Stamp.Groups(2).Value, "yyyyMMddHHmmss", CultureInfo.InvariantCulture, DateTimeStyles.None, TriggerDateTime)) Then TriggerDateTime = FileDateTime
     End Sub
 End Class

@@ -27,6 +27,9 @@ Public Class objMyDevice
         Location = myLocation
         CommPort = myCommPort
         Path = myPath
+        ' The Files and FTP tabs start in the device's folder.
+        SelectedPath_Files = myPath
+        SelectedPath_Ftp = myPath
         YearSubFolders = myYearSubFolders
         Host = myHost
         Username = myUsername

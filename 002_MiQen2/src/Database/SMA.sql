@@ -440,5 +440,5 @@ INSERT INTO Q_Defaults VALUES (2, 0, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000
 -- Folders an instrument's FTP server offers, per device type column.
 CREATE TABLE Ftp_Folders ("Index" INTEGER, Key TEXT, Folder TEXT, "Group" TEXT, SubGroup TEXT,
   MX350 BIT);
-INSERT INTO Ftp_Folders VALUES (1, 'PQDIF', 'PQDIF', 'Pqd', NULL, 1);
-INSERT INTO Ftp_Folders VALUES (2, 'Records_01', 'Records\01', 'Rec', 'Rec_01', 1);
+INSERT INTO Ftp_Folders VALUES (1, 'PQDIF', '\PQDIF', 'Pqd', NULL, 1);
+INSERT INTO Ftp_Folders VALUES (2, 'Records_01', '\Records\01', 'Rec', 'Rec_01', 1);
