@@ -12,7 +12,8 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.conso
 status=0
 for dll in 001_NortaVio/tests/NortaVio.Tests/bin/Debug/net48/NortaVio.Tests.dll 002_MiQen2/tests/MiQen2.Tests/bin/Debug/net48/MiQen2.Tests.dll; do
   name=$(basename "$dll" .dll)
-  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -xml "$out/$name.xml") || status=1
+  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -parallel none -xml "$out/$name.xml") || status=1
+  [ -s "$out/$name.xml" ] || { echo "$name: no results (runner died)"; touch "$out/$name.died"; status=1; }
 done
 python3 - "$out" <<'PY'
 import sys, glob, xml.etree.ElementTree as ET
@@ -20,6 +21,7 @@ p = f = 0
 for x in glob.glob(sys.argv[1] + "/*.xml"):
     for a in ET.parse(x).getroot().iter("assembly"):
         p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
+f += len(glob.glob(sys.argv[1] + "/*.died"))
 print(f"{p} passed, {f} failed")
 PY
 exit $status
