@@ -6,29 +6,33 @@
 ''' </summary>
 Public Class editIpAddress
     ''' <summary>
-    ''' Set by Obrazec.ShowEditForm only. It is cleared when the dialog closes, so the next opening
-    ''' from frmNaprave is not taken for a settings edit.
+    ''' Set by Obrazec.ShowEditForm only. Load takes it over and clears it, so the next opening from
+    ''' frmNaprave is not taken for a settings edit.
     ''' </summary>
     Public SettKey As String
     Public ActionType As CommunicationManager.eAction
-
     ''' <summary>
-    ''' True when the dialog edits the setting node SettKey.
+    ''' The setting node this opening edits; empty when it assigns by MAC.
     ''' </summary>
+    Private NodeKey As String
+
     Private ReadOnly Property EditNode() As Boolean
         Get
-            Return SettKey <> "" AndAlso ActionType = CommunicationManager.eAction.ReadNode
+            Return NodeKey <> ""
         End Get
     End Property
 
     Private Sub editIpAddress_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadResStrings(Me)
+        NodeKey = ""
+        If SettKey <> "" AndAlso ActionType = CommunicationManager.eAction.ReadNode Then NodeKey = SettKey
+        SettKey = ""
         cmbIP.Items.Clear()
         cmbIP.Items.Add(ResLang.GetString("Res31_Comm_DHCP"))
 
         If EditNode Then
             ' The port and the MAC have their own settings; they are shown here but not edited.
-            cmbIP.Text = MySettings.Settings(SettKey).Text
+            cmbIP.Text = MySettings.Settings(NodeKey).Text
             txtPort.Text = ""
             txtMAC.Text = ""
             If MySettings.Settings.ContainsKey("K_Port_IP") Then txtPort.Text = MySettings.Settings("K_Port_IP").Text
@@ -56,11 +60,7 @@ Public Class editIpAddress
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         ' The DHCP text is stored as address 0.0.0.0, as in the grid's own IP entry.
-        If EditNode Then Code_IP_Address(Trim(cmbIP.Text), SettKey, MySettings)
-    End Sub
-
-    Private Sub editIpAddress_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        SettKey = ""
+        If EditNode Then Code_IP_Address(Trim(cmbIP.Text), NodeKey, MySettings)
     End Sub
 
 #Region "   KONTROLE VREDNOSTI"

@@ -1,0 +1,304 @@
+Imports System.ComponentModel
+Imports System.Windows.Forms
+
+' The dialogs and the converters read and write the program's globals (MySettings, MySMA,
+' MyDevices, BrFlag), so no two test classes may run at the same time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The settings edit dialogs Obrazec.ShowEditForm opens, the memory-read, groups and IP dialogs,
+''' and the PropertyGrid converters of objPropertiesRS. Each dialog runs modally as its caller
+''' runs it; the OK handler writes the new register values, and GetText (what
+''' frmNastavitve.PrenosVrednosti calls after OK) decodes them back.
+''' </summary>
+Public Class EditDialogTests
+    Implements IDisposable
+
+    Private ReadOnly AddedCombos As New List(Of String)
+    Private ReadOnly AddedSettings As New List(Of String)
+    Private ReadOnly Speeds() As String = xb_Deklaracije.CommSpeeds
+
+    Public Sub New()
+        AddCombo("cbx_MaxDem", "Fixed", "Sliding", "Windows")
+        AddCombo("cbx_TrgInp", "None", "Input 1", "Input 2", "Input 3")
+        AddCombo("cbx_AndOr", "AND", "OR")
+        AddCombo("cbx_T3", "Off", "On")
+        AddCombo("cbx_ComBaud", "2400", "4800", "9600", "19200", "38400", "57600", "115200")
+        AddCombo("cbx_ComStopB", "1", "2")
+        AddCombo("cbx_ComParity", "None", "Odd", "Even")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Name In AddedCombos
+            MySMA.ComboSettings.Remove(Name)
+        Next
+        For Each Key In AddedSettings
+            MySettings.Settings.Remove(Key)
+        Next
+        xb_Deklaracije.CommSpeeds = Speeds
+        BrFlag = 0
+    End Sub
+
+    ''' <summary>
+    ''' A list the device database did not load, keyed "0", "1", ... as LoadComboSettings keys it.
+    ''' </summary>
+    Private Sub AddCombo(ByVal Name As String, ByVal ParamArray Texts() As String)
+        If MySMA.ComboSettings.Contains(Name) Then Exit Sub
+        Dim Combo As New Dictionary(Of String, ComboItem)
+        For i As Integer = 0 To Texts.Length - 1
+            Combo.Add(CStr(i), New ComboItem(CStr(i), Texts(i)))
+        Next
+        MySMA.ComboSettings.Add(Combo, Name)
+        AddedCombos.Add(Name)
+    End Sub
+
+    Private Function AddSetting(ByVal Key As String, ByVal DecodeText As String, ByVal NumOfReg As Short, ByVal ValueHex As String,
+                                Optional ByVal Min As Double = 0, Optional ByVal Max As Double = 0, Optional ByVal DecMest As Byte = 0) As objSetting
+        Dim Sett As New objSetting With {.DecodeReg = "Int", .DecodeText = DecodeText, .NumOfReg = NumOfReg,
+                                         .Min = Min, .Max = Max, .DecMest = DecMest, .EditEnable = True}
+        Sett.ValueHex = ValueHex
+        MySettings.Settings.Add(Key, Sett)
+        AddedSettings.Add(Key)
+        Sett.GetText(Key, MySettings)
+        Return Sett
+    End Function
+
+    ''' <summary>
+    ''' ShowDialog as ShowEditForm calls it; Act runs once the dialog is up and ends by pressing a
+    ''' button. An exception in Act closes the dialog and is thrown here.
+    ''' </summary>
+    Private Shared Function RunDialog(ByVal Dialog As Form, ByVal Act As Action) As DialogResult
+        Dim Failure As Exception = Nothing
+        AddHandler Dialog.Shown, Sub()
+                                     Try
+                                         Act()
+                                     Catch ex As Exception
+                                         Failure = ex
+                                         Dialog.Close()
+                                     End Try
+                                 End Sub
+        Dim Result As DialogResult = Dialog.ShowDialog()
+        If Failure IsNot Nothing Then Throw New Exception("in the dialog", Failure)
+        Return Result
+    End Function
+
+    Private Shared Sub SelectKey(ByVal Combo As ComboBox, ByVal Key As String)
+        Combo.SelectedItem = Combo.Items.Cast(Of ComboItem).First(Function(it) CStr(it.Key) = Key)
+    End Sub
+
+#Region "Settings edit dialogs"
+
+    <Fact>
+    Public Sub EditMaxDemandWritesPeriodAndModeToTwoRegisters()
+        ' MaxDem7: register 1 the period in minutes, register 2 the mode.
+        Dim Sett = AddSetting("T_MaxDem7", "MaxDem7", 2, "000F0001", 1, 255)
+        Dim Dialog As New EditMaxDemand With {.SettKey = "T_MaxDem7"}
+        Dim Shown As String = ""
+
+        Dim Result = RunDialog(Dialog, Sub()
+                                           Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown2.Value & "/" & Dialog.UpDown1.Visible
+                                           SelectKey(Dialog.Combo1, "2")
+                                           Dialog.UpDown1.Value = 4
+                                           Dialog.UpDown2.Value = 30
+                                           Dialog.OK_Button.PerformClick()
+                                       End Sub)
+
+        Assert.Equal(DialogResult.OK, Result)
+        Assert.Equal("1/15/False", Shown)
+        Assert.Equal("30", Sett.Reg("1").New_ValueDec)
+        Assert.Equal("4", Sett.Reg("2").New_ValueDec)
+        Assert.StartsWith(MySMA.ComboSettings("cbx_MaxDem")("2").Text & ": 4, 30 ", Sett.GetText("T_MaxDem7", MySettings))
+    End Sub
+
+    <Fact>
+    Public Sub EditMaxDemandPacksModeAndPeriodIntoOneRegister()
+        ' MaxDem1: high byte the mode, low byte the period; 0x0F04 = mode 15 of the third entry, 4 min.
+        Dim Sett = AddSetting("T_MaxDem1", "MaxDem1", 1, "0F04", 1, 255)
+        Dim Dialog As New EditMaxDemand With {.SettKey = "T_MaxDem1"}
+        Dim Shown As String = ""
+
+        RunDialog(Dialog, Sub()
+                              Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown1.Value & "/" & Dialog.UpDown2.Value
+                              SelectKey(Dialog.Combo1, "1")
+                              Dialog.UpDown2.Value = 20
+                              Dialog.OK_Button.PerformClick()
+                          End Sub)
+
+        Assert.Equal("2/15/4", Shown)
+        Assert.Equal("0114", Sett.Reg("1").New_ValueHex)
+    End Sub
+
+    <Fact>
+    Public Sub EditCombo3WritesOperationAndBothInputsOfACombinedTrigger()
+        ' CombTrig: register 1 the operation, registers 2 and 3 the inputs.
+        Dim Sett = AddSetting("T_CombTrig", "CombTrig", 3, "000000010000")
+        Dim Dialog As New EditCombo3 With {.SettKey = "T_CombTrig"}
+
+        RunDialog(Dialog, Sub()
+                              SelectKey(Dialog.Combo1, "2")
+                              SelectKey(Dialog.Combo2, "1")
+                              SelectKey(Dialog.Combo3, "3")
+                              Dialog.OK_Button.PerformClick()
+                          End Sub)
+
+        Assert.Equal(New String() {"1", "2", "3"}, {Sett.Reg("1").New_ValueDec, Sett.Reg("2").New_ValueDec, Sett.Reg("3").New_ValueDec})
+        Assert.Equal("<Input 2> OR <Input 3>", Sett.GetText("T_CombTrig", MySettings))
+    End Sub
+
+    <Fact>
+    Public Sub EditCombo3WritesThreeRegistersChosenFromTheSettingsList()
+        Dim Sett = AddSetting("T_Cmb3", "cbx_T3", 3, "000100000001")
+        Dim Dialog As New EditCombo3 With {.SettKey = "T_Cmb3"}
+        Dim Shown As String = ""
+
+        RunDialog(Dialog, Sub()
+                              Shown = Dialog.Combo1.Text & Dialog.Combo2.Text & Dialog.Combo3.Text
+                              SelectKey(Dialog.Combo1, "0")
+                              SelectKey(Dialog.Combo2, "1")
+                              Dialog.OK_Button.PerformClick()
+                          End Sub)
+
+        Assert.Equal("OnOffOn", Shown)
+        Assert.Equal(New String() {"0", "1", "1"}, {Sett.Reg("1").New_ValueDec, Sett.Reg("2").New_ValueDec, Sett.Reg("3").New_ValueDec})
+    End Sub
+
+    <Fact>
+    Public Sub EditTextTextWritesBothLimitsInHundredthsOfAPercent()
+        Dim Sett = AddSetting("T_QLimit", "Q_Limit", 2, "01F401F4", 0, 100, 2)
+        Dim Dialog As New EditTextText With {.SettKey = "T_QLimit"}
+        Dim Shown As String = ""
+
+        Dim Result = RunDialog(Dialog, Sub()
+                                           Shown = Dialog.Text1.Text & "/" & Dialog.Text2.Text
+                                           Dialog.Text1.Text = "10"
+                                           Dialog.Text2.Text = "3"
+                                           Dialog.OK_Button.PerformClick()
+                                       End Sub)
+
+        Assert.Equal(DialogResult.OK, Result)
+        Assert.Equal("5/5", Shown)
+        Assert.Equal("1000", Sett.Reg("1").New_ValueDec)
+        Assert.Equal("300", Sett.Reg("2").New_ValueDec)
+        Assert.StartsWith("+10%/-3", Sett.GetText("T_QLimit", MySettings))
+    End Sub
+
+    <Fact>
+    Public Sub EditIpAddressWritesTheAddressOfTheSettingNode()
+        Dim Sett = AddSetting("T_Adr_IP", "AddressIP", 2, "C0A80001")
+        Dim Dialog As New editIpAddress With {.SettKey = "T_Adr_IP", .ActionType = CommunicationManager.eAction.ReadNode}
+        Dim Shown As String = ""
+
+        RunDialog(Dialog, Sub()
+                              Shown = Dialog.cmbIP.Text
+                              Dialog.cmbIP.Text = "10.0.0.7"
+                              Dialog.OK_Button.PerformClick()
+                          End Sub)
+
+        Assert.Equal("192.168.0.1", Shown)
+        Assert.Equal("0A000007", Sett.Reg("1").New_ValueHex & Sett.Reg("2").New_ValueHex)
+        Assert.Equal("10.0.0.7", Sett.GetText("T_Adr_IP", MySettings))
+        ' Taken over by Load, so the next opening from the device search assigns by MAC.
+        Assert.Equal("", Dialog.SettKey)
+    End Sub
+
+#End Region
+
+#Region "Memory read, groups"
+
+    <Fact>
+    Public Sub StatusReadMemoryCancelSetsTheBreakFlagTheReadingLoopChecks()
+        Using Status As New frmStatusReadMemory
+            Status.Show()
+            ' As clsMemory.ReadMemory sets them before the parts are read.
+            Status.Bar1.Maximum = 100
+            Status.btnCancel.Enabled = True
+            Status.ChangeStatusText("Recorder A")
+            Status.StatusIncrement(60)
+            Status.StatusIncrement(60)
+            Assert.Equal(100, Status.Bar1.Value)
+            Assert.Equal("Recorder A", Status.lblStatus.Text)
+
+            Status.btnCancel.PerformClick()
+
+            Assert.Equal(1, CInt(BrFlag))
+            Assert.False(Status.btnCancel.Enabled)
+            Assert.True(Status.chkOpen.Checked)
+            Status.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MyGroupsReturnsTheGroupsWithANewGroupUnderAFreeKey()
+        MyDevices.Groups.Clear()
+        MyDevices.Groups.Add("G1", "Main")
+        Try
+            Dim Dialog As New frmMyGroups
+            Dim Result = RunDialog(Dialog, Sub()
+                                               Dialog.txtName.Text = "Roof"
+                                               Dialog.btnNew.PerformClick()
+                                               Dialog.OK_Button.PerformClick()
+                                           End Sub)
+
+            Assert.Equal(DialogResult.OK, Result)
+            ' frmMojeNaprave.EditGroups rebuilds MyDevices.Groups from these items: Tag the key, Text the name.
+            Assert.Equal(New String() {"G1=Main", "G2=Roof"},
+                         Dialog.ListView1.Items.Cast(Of ListViewItem).Select(Function(it) it.Tag & "=" & it.Text).ToArray())
+        Finally
+            MyDevices.Groups.Clear()
+        End Try
+    End Sub
+
+#End Region
+
+#Region "PropertyGrid converters"
+
+    ''' <summary>
+    ''' The serial properties of a found Comm7 device: address 33, baud index 2, stop bit 0, parity 2.
+    ''' CommMax 19 limits the speeds to 19200 and below.
+    ''' </summary>
+    Private Shared Function PropertiesRS(ByVal CommMax As String) As objPropertiesRS
+        Dim Regs As String = Chr(0) & Chr(33) & Chr(0) & Chr(2) & Chr(0) & Chr(0) & Chr(0) & Chr(2) & Chr(0) & Chr(8)
+        Return New objPropertiesRS("RS", "COM1", "MX350", "00012345", "1.05", New objCommSettReg("40101", "5", 2, CommMax, Regs))
+    End Function
+
+    Private Shared Function Descriptor(ByVal Properties As objPropertiesRS, ByVal Name As String) As PropertyDescriptor
+        Return TypeDescriptor.GetProperties(Properties)(Name)
+    End Function
+
+    <Fact>
+    Public Sub BitRateConverterOffersTheSpeedsTheDeviceAllows()
+        Dim Properties = PropertiesRS("19")
+        Dim Converter = Descriptor(Properties, "BitRate").Converter
+
+        Assert.IsType(Of BitRateConverter)(Converter)
+        Assert.True(Converter.GetStandardValuesSupported(Nothing))
+        Assert.True(Converter.GetStandardValuesExclusive(Nothing))
+        Assert.Equal(New String() {"19200", "9600", "4800", "2400", "1200"}, Converter.GetStandardValues(Nothing).Cast(Of String).ToArray())
+        Assert.Equal(8, Descriptor(PropertiesRS("115"), "BitRate").Converter.GetStandardValues(Nothing).Count)
+    End Sub
+
+    Private Shared Function Texts(ByVal ComboKey As String) As String()
+        Return CType(MySMA.ComboSettings(ComboKey), Dictionary(Of String, ComboItem)).Values.Select(Function(it) it.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ConvertersTurnTheChosenTextIntoThePropertyAndBack()
+        Dim Properties = PropertiesRS("19")
+        Assert.Equal(Texts("cbx_ComBaud")(2), Properties.BitRate)
+        Assert.Equal(Texts("cbx_ComParity")(2), Properties.Parity)
+        Assert.Equal(Texts("cbx_ComStopB")(0), Properties.StopBit)
+        Assert.Equal(Texts("cbx_ComParity"), Descriptor(Properties, "Parity").Converter.GetStandardValues(Nothing).Cast(Of String).ToArray())
+        Assert.Equal(Texts("cbx_ComStopB"), Descriptor(Properties, "StopBit").Converter.GetStandardValues(Nothing).Cast(Of String).ToArray())
+
+        For Each Item In {New String() {"BitRate", "4800"}, New String() {"Parity", Texts("cbx_ComParity")(1)}, New String() {"StopBit", Texts("cbx_ComStopB")(1)}}
+            Dim Prop = Descriptor(Properties, Item(0))
+            ' The PropertyGrid converts the text picked from the list and sets the property with it.
+            Prop.SetValue(Properties, Prop.Converter.ConvertFromString(Item(1)))
+            Assert.Equal(Item(1), Prop.Converter.ConvertToString(Prop.GetValue(Properties)))
+        Next
+        Assert.True(Properties.ShouldSerializeBitRate() And Properties.ShouldSerializeParity() And Properties.ShouldSerializeStopBit())
+    End Sub
+
+#End Region
+
+End Class
