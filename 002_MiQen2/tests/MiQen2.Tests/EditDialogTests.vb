@@ -1,10 +1,6 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
 
-' The dialogs and the converters read and write the program's globals (MySettings, MySMA,
-' MyDevices, BrFlag), so no two test classes may run at the same time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' The settings edit dialogs Obrazec.ShowEditForm opens, the memory-read, groups and IP dialogs,
 ''' and the PropertyGrid converters of objPropertiesRS. Each dialog runs modally as its caller
