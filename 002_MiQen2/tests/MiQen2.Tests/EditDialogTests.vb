@@ -2,10 +2,9 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The settings edit dialogs Obrazec.ShowEditForm opens, the memory-read, groups and IP dialogs,
-''' and the PropertyGrid converters of objPropertiesRS. Each dialog runs modally as its caller
-''' runs it; the OK handler writes the new register values, and GetText (what
-''' frmNastavitve.PrenosVrednosti calls after OK) decodes them back.
+''' The settings edit dialogs, run from the settings grid through Obrazec.ShowEditForm; the
+''' memory-read status, the groups of my devices, and the PropertyGrid converters of
+''' objPropertiesRS.
 ''' </summary>
 Public Class EditDialogTests
     Implements IDisposable
@@ -48,9 +47,9 @@ Public Class EditDialogTests
         AddedCombos.Add(Name)
     End Sub
 
-    Private Function AddSetting(ByVal Key As String, ByVal DecodeText As String, ByVal NumOfReg As Short, ByVal ValueHex As String,
+    Private Function AddSetting(ByVal Key As String, ByVal EditControl As String, ByVal DecodeText As String, ByVal NumOfReg As Short, ByVal ValueHex As String,
                                 Optional ByVal Min As Double = 0, Optional ByVal Max As Double = 0, Optional ByVal DecMest As Byte = 0) As objSetting
-        Dim Sett As New objSetting With {.DecodeReg = "Int", .DecodeText = DecodeText, .NumOfReg = NumOfReg,
+        Dim Sett As New objSetting With {.Name = Key, .EditControl = EditControl, .DecodeReg = "Int", .DecodeText = DecodeText, .NumOfReg = NumOfReg,
                                          .Min = Min, .Max = Max, .DecMest = DecMest, .EditEnable = True}
         Sett.ValueHex = ValueHex
         MySettings.Settings.Add(Key, Sett)
@@ -60,22 +59,47 @@ Public Class EditDialogTests
     End Function
 
     ''' <summary>
-    ''' ShowDialog as ShowEditForm calls it; Act runs once the dialog is up and ends by pressing a
-    ''' button. An exception in Act closes the dialog and is thrown here.
+    ''' Run opens Dialog modally; Act runs once it is up and ends by pressing a button. An
+    ''' exception in Act closes the dialog and is thrown here.
     ''' </summary>
-    Private Shared Function RunDialog(ByVal Dialog As Form, ByVal Act As Action) As DialogResult
+    Private Shared Sub WhenShown(ByVal Dialog As Form, ByVal Act As Action, ByVal Run As Action)
         Dim Failure As Exception = Nothing
-        AddHandler Dialog.Shown, Sub()
-                                     Try
-                                         Act()
-                                     Catch ex As Exception
-                                         Failure = ex
-                                         Dialog.Close()
-                                     End Try
-                                 End Sub
-        Dim Result As DialogResult = Dialog.ShowDialog()
+        ' Shown comes only at a form's first showing, and the program's dialogs are shown again
+        ' and again; Act is posted from VisibleChanged so it runs with the dialog up.
+        Dim Handler As EventHandler = Sub()
+                                          If Not Dialog.Visible Then Exit Sub
+                                          Dialog.BeginInvoke(Sub()
+                                                                 Try
+                                                                     Act()
+                                                                 Catch ex As Exception
+                                                                     Failure = ex
+                                                                     Dialog.Close()
+                                                                 End Try
+                                                             End Sub)
+                                      End Sub
+        AddHandler Dialog.VisibleChanged, Handler
+        Try
+            Run()
+        Finally
+            RemoveHandler Dialog.VisibleChanged, Handler
+        End Try
         If Failure IsNot Nothing Then Throw New Exception("in the dialog", Failure)
-        Return Result
+    End Sub
+
+    ''' <summary>
+    ''' The settings grid's edit button: a current row for Key in frmNastavitve.Grid1 and
+    ''' Obrazec.ShowEditForm on it, which opens the dialog the setting's EditControl names (the
+    ''' program's shared instance) and after OK shows the decoded new value in the row. Returns
+    ''' that text.
+    ''' </summary>
+    Private Shared Function EditInGrid(ByVal Key As String, ByVal Dialog As Form, ByVal Act As Action) As String
+        Dim Grid As DataGridView = MiQen2.My.MyProject.Forms.frmNastavitve.Grid1
+        Grid.Rows.Clear()
+        Dim Row As Integer = Grid.Rows.Add(Key, MySettings.Settings(Key).Text)
+        Grid.Rows(Row).Tag = Key
+        Grid.CurrentCell = Grid.Rows(Row).Cells(1)
+        WhenShown(Dialog, Act, Sub() Obrazec.ShowEditForm(Row))
+        Return CStr(Grid.Rows(Row).Cells(1).Value)
     End Function
 
     Private Shared Sub SelectKey(ByVal Combo As ComboBox, ByVal Key As String)
@@ -87,72 +111,84 @@ Public Class EditDialogTests
     <Fact>
     Public Sub EditMaxDemandWritesPeriodAndModeToTwoRegisters()
         ' MaxDem7: register 1 the period in minutes, register 2 the mode.
-        Dim Sett = AddSetting("T_MaxDem7", "MaxDem7", 2, "000F0001", 1, 255)
-        Dim Dialog As New EditMaxDemand With {.SettKey = "T_MaxDem7"}
+        Dim Sett = AddSetting("T_MaxDem7", "S_MaxDem", "MaxDem7", 2, "000F0001", 1, 255)
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditMaxDemand
         Dim Shown As String = ""
 
-        Dim Result = RunDialog(Dialog, Sub()
-                                           Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown2.Value & "/" & Dialog.UpDown1.Visible
-                                           SelectKey(Dialog.Combo1, "2")
-                                           Dialog.UpDown1.Value = 4
-                                           Dialog.UpDown2.Value = 30
-                                           Dialog.OK_Button.PerformClick()
-                                       End Sub)
+        Dim Text = EditInGrid("T_MaxDem7", Dialog, Sub()
+                                                       Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown2.Value & "/" & Dialog.UpDown1.Visible
+                                                       SelectKey(Dialog.Combo1, "2")
+                                                       Dialog.UpDown1.Value = 4
+                                                       Dialog.UpDown2.Value = 30
+                                                       Dialog.OK_Button.PerformClick()
+                                                   End Sub)
 
-        Assert.Equal(DialogResult.OK, Result)
         Assert.Equal("1/15/False", Shown)
         Assert.Equal("30", Sett.Reg("1").New_ValueDec)
         Assert.Equal("4", Sett.Reg("2").New_ValueDec)
-        Assert.StartsWith(MySMA.ComboSettings("cbx_MaxDem")("2").Text & ": 4, 30 ", Sett.GetText("T_MaxDem7", MySettings))
+        Assert.StartsWith(MySMA.ComboSettings("cbx_MaxDem")("2").Text & ": 4, 30 ", Text)
     End Sub
 
     <Fact>
     Public Sub EditMaxDemandPacksModeAndPeriodIntoOneRegister()
         ' MaxDem1: high byte the mode, low byte the period; 0x0F04 = mode 15 of the third entry, 4 min.
-        Dim Sett = AddSetting("T_MaxDem1", "MaxDem1", 1, "0F04", 1, 255)
-        Dim Dialog As New EditMaxDemand With {.SettKey = "T_MaxDem1"}
+        Dim Sett = AddSetting("T_MaxDem1", "S_MaxDem", "MaxDem1", 1, "0F04", 1, 255)
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditMaxDemand
         Dim Shown As String = ""
 
-        RunDialog(Dialog, Sub()
-                              Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown1.Value & "/" & Dialog.UpDown2.Value
-                              SelectKey(Dialog.Combo1, "1")
-                              Dialog.UpDown2.Value = 20
-                              Dialog.OK_Button.PerformClick()
-                          End Sub)
+        EditInGrid("T_MaxDem1", Dialog, Sub()
+                                            Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown1.Value & "/" & Dialog.UpDown2.Value
+                                            SelectKey(Dialog.Combo1, "1")
+                                            Dialog.UpDown2.Value = 20
+                                            Dialog.OK_Button.PerformClick()
+                                        End Sub)
 
         Assert.Equal("2/15/4", Shown)
         Assert.Equal("0114", Sett.Reg("1").New_ValueHex)
     End Sub
 
     <Fact>
+    Public Sub CancelLeavesTheSettingAsItWas()
+        Dim Sett = AddSetting("T_MaxDemC", "S_MaxDem", "MaxDem7", 2, "000F0001", 1, 255)
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditMaxDemand
+
+        EditInGrid("T_MaxDemC", Dialog, Sub()
+                                            Dialog.UpDown2.Value = 30
+                                            Dialog.Cancel_Button.PerformClick()
+                                        End Sub)
+
+        Assert.False(Sett.IsChanged())
+    End Sub
+
+    <Fact>
     Public Sub EditCombo3WritesOperationAndBothInputsOfACombinedTrigger()
         ' CombTrig: register 1 the operation, registers 2 and 3 the inputs.
-        Dim Sett = AddSetting("T_CombTrig", "CombTrig", 3, "000000010000")
-        Dim Dialog As New EditCombo3 With {.SettKey = "T_CombTrig"}
+        Dim Sett = AddSetting("T_CombTrig", "S_Cmb3", "CombTrig", 3, "000000010000")
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditCombo3
 
-        RunDialog(Dialog, Sub()
-                              SelectKey(Dialog.Combo1, "2")
-                              SelectKey(Dialog.Combo2, "1")
-                              SelectKey(Dialog.Combo3, "3")
-                              Dialog.OK_Button.PerformClick()
-                          End Sub)
+        Dim Text = EditInGrid("T_CombTrig", Dialog, Sub()
+                                                        SelectKey(Dialog.Combo1, "2")
+                                                        SelectKey(Dialog.Combo2, "1")
+                                                        SelectKey(Dialog.Combo3, "3")
+                                                        Dialog.OK_Button.PerformClick()
+                                                    End Sub)
 
         Assert.Equal(New String() {"1", "2", "3"}, {Sett.Reg("1").New_ValueDec, Sett.Reg("2").New_ValueDec, Sett.Reg("3").New_ValueDec})
-        Assert.Equal("<Input 2> OR <Input 3>", Sett.GetText("T_CombTrig", MySettings))
+        Assert.Equal("<Input 2> OR <Input 3>", Text)
     End Sub
 
     <Fact>
     Public Sub EditCombo3WritesThreeRegistersChosenFromTheSettingsList()
-        Dim Sett = AddSetting("T_Cmb3", "cbx_T3", 3, "000100000001")
-        Dim Dialog As New EditCombo3 With {.SettKey = "T_Cmb3"}
+        Dim Sett = AddSetting("T_Cmb3", "S_Cmb3", "cbx_T3", 3, "000100000001")
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditCombo3
         Dim Shown As String = ""
 
-        RunDialog(Dialog, Sub()
-                              Shown = Dialog.Combo1.Text & Dialog.Combo2.Text & Dialog.Combo3.Text
-                              SelectKey(Dialog.Combo1, "0")
-                              SelectKey(Dialog.Combo2, "1")
-                              Dialog.OK_Button.PerformClick()
-                          End Sub)
+        EditInGrid("T_Cmb3", Dialog, Sub()
+                                         Shown = Dialog.Combo1.Text & Dialog.Combo2.Text & Dialog.Combo3.Text
+                                         SelectKey(Dialog.Combo1, "0")
+                                         SelectKey(Dialog.Combo2, "1")
+                                         Dialog.OK_Button.PerformClick()
+                                     End Sub)
 
         Assert.Equal("OnOffOn", Shown)
         Assert.Equal(New String() {"0", "1", "1"}, {Sett.Reg("1").New_ValueDec, Sett.Reg("2").New_ValueDec, Sett.Reg("3").New_ValueDec})
@@ -160,39 +196,38 @@ Public Class EditDialogTests
 
     <Fact>
     Public Sub EditTextTextWritesBothLimitsInHundredthsOfAPercent()
-        Dim Sett = AddSetting("T_QLimit", "Q_Limit", 2, "01F401F4", 0, 100, 2)
-        Dim Dialog As New EditTextText With {.SettKey = "T_QLimit"}
+        Dim Sett = AddSetting("T_QLimit", "S_Txt2", "Q_Limit", 2, "01F401F4", 0, 100, 2)
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditTextText
         Dim Shown As String = ""
 
-        Dim Result = RunDialog(Dialog, Sub()
-                                           Shown = Dialog.Text1.Text & "/" & Dialog.Text2.Text
-                                           Dialog.Text1.Text = "10"
-                                           Dialog.Text2.Text = "3"
-                                           Dialog.OK_Button.PerformClick()
-                                       End Sub)
+        Dim Text = EditInGrid("T_QLimit", Dialog, Sub()
+                                                      Shown = Dialog.Text1.Text & "/" & Dialog.Text2.Text
+                                                      Dialog.Text1.Text = "10"
+                                                      Dialog.Text2.Text = "3"
+                                                      Dialog.OK_Button.PerformClick()
+                                                  End Sub)
 
-        Assert.Equal(DialogResult.OK, Result)
         Assert.Equal("5/5", Shown)
         Assert.Equal("1000", Sett.Reg("1").New_ValueDec)
         Assert.Equal("300", Sett.Reg("2").New_ValueDec)
-        Assert.StartsWith("+10%/-3", Sett.GetText("T_QLimit", MySettings))
+        Assert.StartsWith("+10%/-3", Text)
     End Sub
 
     <Fact>
     Public Sub EditIpAddressWritesTheAddressOfTheSettingNode()
-        Dim Sett = AddSetting("T_Adr_IP", "AddressIP", 2, "C0A80001")
-        Dim Dialog As New editIpAddress With {.SettKey = "T_Adr_IP", .ActionType = CommunicationManager.eAction.ReadNode}
+        Dim Sett = AddSetting("T_Adr_IP", "S_IpAdr", "AddressIP", 2, "C0A80001")
+        Dim Dialog = MiQen2.My.MyProject.Forms.editIpAddress
         Dim Shown As String = ""
 
-        RunDialog(Dialog, Sub()
-                              Shown = Dialog.cmbIP.Text
-                              Dialog.cmbIP.Text = "10.0.0.7"
-                              Dialog.OK_Button.PerformClick()
-                          End Sub)
+        Dim Text = EditInGrid("T_Adr_IP", Dialog, Sub()
+                                                      Shown = Dialog.cmbIP.Text
+                                                      Dialog.cmbIP.Text = "10.0.0.7"
+                                                      Dialog.OK_Button.PerformClick()
+                                                  End Sub)
 
         Assert.Equal("192.168.0.1", Shown)
         Assert.Equal("0A000007", Sett.Reg("1").New_ValueHex & Sett.Reg("2").New_ValueHex)
-        Assert.Equal("10.0.0.7", Sett.GetText("T_Adr_IP", MySettings))
+        Assert.Equal("10.0.0.7", Text)
         ' Taken over by Load, so the next opening from the device search assigns by MAC.
         Assert.Equal("", Dialog.SettKey)
     End Sub
@@ -224,22 +259,27 @@ Public Class EditDialogTests
     End Sub
 
     <Fact>
-    Public Sub MyGroupsReturnsTheGroupsWithANewGroupUnderAFreeKey()
+    Public Sub MyGroupsAddsAGroupToMyDevicesUnderAFreeKey()
+        Dim FileName As String = MyApp.MyDevicesFileName
+        MyApp.MyDevicesFileName = IO.Path.GetTempFileName()
         MyDevices.Groups.Clear()
         MyDevices.Groups.Add("G1", "Main")
         Try
-            Dim Dialog As New frmMyGroups
-            Dim Result = RunDialog(Dialog, Sub()
-                                               Dialog.txtName.Text = "Roof"
-                                               Dialog.btnNew.PerformClick()
-                                               Dialog.OK_Button.PerformClick()
-                                           End Sub)
+            Dim Dialog = MiQen2.My.MyProject.Forms.frmMyGroups
+            ' What the Groups button of my devices runs.
+            Dim EditGroups As Action = Sub() GetType(frmMojeNaprave).GetMethod("EditGroups", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MiQen2.My.MyProject.Forms.frmMojeNaprave, Nothing)
+            WhenShown(Dialog, Sub()
+                                  Dialog.txtName.Text = "Roof"
+                                  Dialog.btnNew.PerformClick()
+                                  Dialog.OK_Button.PerformClick()
+                              End Sub, EditGroups)
 
-            Assert.Equal(DialogResult.OK, Result)
-            ' frmMojeNaprave.EditGroups rebuilds MyDevices.Groups from these items: Tag the key, Text the name.
-            Assert.Equal(New String() {"G1=Main", "G2=Roof"},
-                         Dialog.ListView1.Items.Cast(Of ListViewItem).Select(Function(it) it.Tag & "=" & it.Text).ToArray())
+            Assert.Equal(New String() {"G1=Main", "G2=Roof"}, MyDevices.Groups.Select(Function(Gr) Gr.Key & "=" & Gr.Value).ToArray())
+            Assert.Equal("Roof", MiQen2.My.MyProject.Forms.frmMojeNaprave.lstDevices.Groups("G2").Header)
+            Assert.Contains("<Name>Roof</Name>", IO.File.ReadAllText(MyApp.MyDevicesFileName))
         Finally
+            IO.File.Delete(MyApp.MyDevicesFileName)
+            MyApp.MyDevicesFileName = FileName
             MyDevices.Groups.Clear()
         End Try
     End Sub
