@@ -3,22 +3,6 @@
 ''' shipped MiQen2.mdb (built from Database/SMA.sql and copied beside the tests).
 ''' </summary>
 Public Class StartupTests
-    Private Shared Loaded As Boolean
-
-    ''' <summary>
-    ''' The loads add to MySMA and throw on a second run, so they run once, in Startup's order.
-    ''' </summary>
-    Private Shared Sub LoadOnce()
-        If Loaded Then Exit Sub
-        GetAppConstants()
-        LoadDevices()
-        LoadSettNodes()
-        LoadComboSettings()
-        LoadMeasurementsAll()
-        LoadSettingsAll()
-        LoadQ_Defaults()
-        Loaded = True
-    End Sub
 
     <Fact>
     Public Sub StartupLoadsTheShippedDeviceDatabase()
