@@ -29,6 +29,7 @@ Public Class frmPosodobitve
 
         Dim objUp As New objUpgrades
         objUp.CheckDeviceUpgrades(False)
+        lstTypes.Visible = True
 
         MDIForm1.Cursor = Cursors.Default
 

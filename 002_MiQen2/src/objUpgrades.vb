@@ -123,7 +123,7 @@ Public Class objWebDownload
     Public Sub DownloadHistoryFile(ByVal FileName As String)
         If Dir(Application.StartupPath & "\Upgrades\Temp") = "" Then CreateDirectory(Application.StartupPath & "\Upgrades\Temp")
         DownloadFile(MyOptions.UpgradeURL & FileName, Application.StartupPath & "\Upgrades\Temp\" & FileName, False, False, 5000)
-        Process.Start("notepad.exe", Application.StartupPath & "\Upgrades\Temp\" & FileName)
+        Process.Start("notepad.exe", """" & Application.StartupPath & "\Upgrades\Temp\" & FileName & """")
     End Sub
 
     Public Sub DownloadUpgrade(ByVal FileName As String)
@@ -188,7 +188,7 @@ Public Class objWebDownload
             DeleteFile(strFolder & strFileName)
             Msg_NapakaInternetConnection()
         Else
-            Process.Start("explorer.exe", strFolder)
+            Process.Start("explorer.exe", """" & strFolder.TrimEnd("\"c) & """")
         End If
     End Sub
 End Class

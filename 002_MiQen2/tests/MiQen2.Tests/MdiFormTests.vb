@@ -67,7 +67,7 @@ Public Class MdiFormTests
         MDIForm1.cmbFavorites.Items.Clear()
         MDIForm1.cmbFavorites.Items.Add(Favourite("Kept", "5"))
         MyComms.DeviceAddress = "12"
-        MDIForm1.Close()
+        Handle("MDIForm1_FormClosing", MDIForm1, New FormClosingEventArgs(CloseReason.UserClosing, False))
         Assert.Equal("1", My.Computer.Registry.GetValue(MyApp.RegKey & "\Comm", "FavCount", ""))
         Assert.Equal("Kept", My.Computer.Registry.GetValue(MyApp.RegKey & "\Comm\Fav#1", "Description", ""))
         Assert.Equal("12", My.Computer.Registry.GetValue(MyApp.RegKey & "\Comm", "DeviceAddress", ""))

@@ -4,15 +4,8 @@ Imports System.Windows.Forms
 
 Public Class ResourceTests
 
-    ' The program's sources: up from the test assembly to the folder holding 002_MiQen2/src.
     Private Shared Function SourceFolder() As String
-        Dim dir As DirectoryInfo = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do While dir IsNot Nothing
-            Dim src As String = Path.Combine(dir.FullName, "002_MiQen2", "src")
-            If Directory.Exists(src) Then Return src
-            dir = dir.Parent
-        Loop
-        Throw New DirectoryNotFoundException("002_MiQen2/src not found above " & AppDomain.CurrentDomain.BaseDirectory)
+        Return Path.Combine(RepoFolder(), "002_MiQen2", "src")
     End Function
 
     <Fact>

@@ -24,6 +24,37 @@ Public Module TestSetup
     ''' The main window shown as Startup shows it (its Load reads the links and favourites and opens
     ''' the child windows).
     ''' </summary>
+    ' The repository: up from the test assembly to the folder holding 002_MiQen2.
+    Public Function RepoFolder() As String
+        Dim Dir As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until IO.Directory.Exists(IO.Path.Combine(Dir.FullName, "002_MiQen2", "src"))
+            Dir = Dir.Parent
+        Loop
+        Return Dir.FullName
+    End Function
+
+    ' Starts a stand-in from stubs/ (python3 ARGS) and waits until it listens on Port.
+    Public Function StartStandIn(ByVal Args As String, ByVal Port As Integer) As Process
+        Dim StandIn As Process = Process.Start(New ProcessStartInfo("python3", Args) With {.UseShellExecute = False, .WorkingDirectory = RepoFolder()})
+        For i = 1 To 100
+            Try
+                Using Client As New Net.Sockets.TcpClient("127.0.0.1", Port)
+                    Return StandIn
+                End Using
+            Catch
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        Return StandIn
+    End Function
+
+    Public Function FreePort() As Integer
+        Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        FreePort = CType(Listener.LocalEndpoint, Net.IPEndPoint).Port
+        Listener.Stop()
+    End Function
+
     Public Sub ShowMainForm()
         LoadOnce()
         If MiQen2.My.MyProject.Forms.MDIForm1.Visible Then Exit Sub
