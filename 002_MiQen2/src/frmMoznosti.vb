@@ -90,12 +90,13 @@ Public Class frmMoznosti
         ' same key.
         For Each composer As KeyValuePair(Of String, objOptionsMeasPage) In MyOptions.MeasPages
             ListView2.Items.Add(composer.Key, composer.Value.TextList, 0)
-            ListView2.Items.Item(composer.Key).Checked = composer.Value.DefaultViewChart
             If composer.Value.DefaultViewChart Then
                 ListView2.Items.Item(composer.Key).SubItems.Add(TextGraph)
             Else
                 ListView2.Items.Item(composer.Key).SubItems.Add(TextTable)
             End If
+            ' Checking raises ItemChecked, which writes the text column, so that column must exist.
+            ListView2.Items.Item(composer.Key).Checked = composer.Value.DefaultViewChart
         Next
 
         lblConnection.Text = ""
