@@ -14,6 +14,7 @@ Public Class EditDialogTests
     Private ReadOnly Speeds() As String = xb_Deklaracije.CommSpeeds
 
     Public Sub New()
+        TestSetup.LoadOnce()
         AddCombo("cbx_MaxDem", "Fixed", "Sliding", "Windows")
         AddCombo("cbx_TrgInp", "None", "Input 1", "Input 2", "Input 3")
         AddCombo("cbx_AndOr", "AND", "OR")
@@ -30,12 +31,13 @@ Public Class EditDialogTests
         For Each Key In AddedSettings
             MySettings.Settings.Remove(Key)
         Next
+        MiQen2.My.MyProject.Forms.frmNastavitve.Grid1.Rows.Clear()
         xb_Deklaracije.CommSpeeds = Speeds
         BrFlag = 0
     End Sub
 
     ''' <summary>
-    ''' A list the device database did not load, keyed "0", "1", ... as LoadComboSettings keys it.
+    ''' A list the device database does not hold, keyed "0", "1", ... as LoadComboSettings keys it.
     ''' </summary>
     Private Sub AddCombo(ByVal Name As String, ByVal ParamArray Texts() As String)
         If MySMA.ComboSettings.Contains(Name) Then Exit Sub
@@ -261,6 +263,8 @@ Public Class EditDialogTests
     <Fact>
     Public Sub MyGroupsAddsAGroupToMyDevicesUnderAFreeKey()
         Dim FileName As String = MyApp.MyDevicesFileName
+        Dim Groups As New Dictionary(Of String, String)(MyDevices.Groups)
+        Dim lstDevices As ListView = MiQen2.My.MyProject.Forms.frmMojeNaprave.lstDevices
         MyApp.MyDevicesFileName = IO.Path.GetTempFileName()
         MyDevices.Groups.Clear()
         MyDevices.Groups.Add("G1", "Main")
@@ -275,12 +279,18 @@ Public Class EditDialogTests
                               End Sub, EditGroups)
 
             Assert.Equal(New String() {"G1=Main", "G2=Roof"}, MyDevices.Groups.Select(Function(Gr) Gr.Key & "=" & Gr.Value).ToArray())
-            Assert.Equal("Roof", MiQen2.My.MyProject.Forms.frmMojeNaprave.lstDevices.Groups("G2").Header)
+            Assert.Equal("Roof", lstDevices.Groups("G2").Header)
             Assert.Contains("<Name>Roof</Name>", IO.File.ReadAllText(MyApp.MyDevicesFileName))
         Finally
             IO.File.Delete(MyApp.MyDevicesFileName)
             MyApp.MyDevicesFileName = FileName
+            For Each Key In {"G1", "G2"}
+                If Not Groups.ContainsKey(Key) AndAlso lstDevices.Groups(Key) IsNot Nothing Then lstDevices.Groups.Remove(lstDevices.Groups(Key))
+            Next
             MyDevices.Groups.Clear()
+            For Each Gr In Groups
+                MyDevices.Groups.Add(Gr.Key, Gr.Value)
+            Next
         End Try
     End Sub
 
