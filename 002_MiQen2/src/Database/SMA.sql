@@ -173,7 +173,7 @@ INSERT INTO Sett_MX VALUES (50, 'S_DateTime', 'DateTime', 40141, 4, 'Int', 'Date
 INSERT INTO Sett_MX VALUES (60, 'S_Desc1', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (61, 'S_Desc2', 'General', 40181, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (62, 'S_GsmNo', 'General', 40201, 10, 'Str', 'GsmNo', 0, 1, 'S_TxtCmb', 0, 20, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
-INSERT INTO Sett_MX VALUES (63, 'S_Desc3', 'General', 40211, 20, 'Str', 'Text', 0, 1, 'S_Txt2', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
+INSERT INTO Sett_MX VALUES (117, 'Q_Limit', 'Quality', 40620, 2, 'Int', 'Q_Limit', 0, 1, 'S_Txt2', 0, 100, 2, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 -- passwords
 INSERT INTO Sett_MX VALUES (70, 'P_Pass1', 'Security', 40303, 2, 'Str', 'Password', 0, 1, 'S_Pass', 0, 4, 0, 1, 16, 0, 0, NULL, NULL, NULL, NULL, 6, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (71, 'P_Pass2', 'Security', 40305, 2, 'Str', 'Password', 0, 1, 'S_Pass', 0, 4, 0, 1, 16, 0, 0, NULL, NULL, NULL, NULL, 6, 2, 0, 0, 0, 0, 0, 0, 1);
@@ -294,8 +294,8 @@ INSERT INTO ComboSettings VALUES (12, 0, 3, 'cbx_AlarOut', 2, 'AlarOut_Pulse');
 INSERT INTO ComboSettings VALUES (12, 1, 1, 'cbx_AlarOut1', 0, 'AlarOut1_Off');
 INSERT INTO ComboSettings VALUES (12, 1, 2, 'cbx_AlarOut1', 1, 'AlarOut1_Always');
 INSERT INTO ComboSettings VALUES (13, 0, 1, 'cbx_MaxDem', 0, 'MaxDem_Fixed');
-INSERT INTO ComboSettings VALUES (13, 0, 2, 'cbx_MaxDem', 1, 'MaxDem_Sliding');
-INSERT INTO ComboSettings VALUES (13, 0, 3, 'cbx_MaxDem', 2, 'MaxDem_Thermal');
+INSERT INTO ComboSettings VALUES (13, 0, 2, 'cbx_MaxDem', 1, 'MaxDem_Thermal');
+INSERT INTO ComboSettings VALUES (13, 0, 3, 'cbx_MaxDem', 2, 'MaxDem_Sliding');
 INSERT INTO ComboSettings VALUES (14, 0, 1, 'cbx_AnOutSig', 0, 'AnOut_0_20mA');
 INSERT INTO ComboSettings VALUES (14, 0, 2, 'cbx_AnOutSig', 1, 'AnOut_4_20mA');
 INSERT INTO ComboSettings VALUES (14, 0, 3, 'cbx_AnOutSig', 2, 'AnOut_0_10V');
