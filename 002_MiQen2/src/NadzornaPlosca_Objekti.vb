@@ -477,7 +477,7 @@ Public Class objGridTextColumn
 
         Me.Name = newName
         Me.HeaderText = newText
-        Me.Width = newWidth
+        Me.Width = Math.Max(newWidth, Me.MinimumWidth) ' Mono throws below MinimumWidth, .NET sets the minimum
         Me.SortMode = newSortMode
         Me.Frozen = newFrozen
         Me.HeaderCell.Style.Alignment = HeaderCellAlignment
@@ -494,7 +494,7 @@ Public Class objGridLinkColumn
 
         Me.Name = newName
         Me.HeaderText = newText
-        Me.Width = newWidth
+        Me.Width = Math.Max(newWidth, Me.MinimumWidth) ' Mono throws below MinimumWidth, .NET sets the minimum
         Me.SortMode = newSortMode
         Me.Frozen = newFrozen
         Me.HeaderCell.Style.Alignment = HeaderCellAlignment

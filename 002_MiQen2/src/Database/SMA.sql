@@ -170,7 +170,9 @@ INSERT INTO Sett_MX VALUES (43, 'E_MaxDem', 'Display', 40151, 2, 'Int', 'MaxDem7
 -- date and time
 INSERT INTO Sett_MX VALUES (50, 'S_DateTime', 'DateTime', 40141, 4, 'Int', 'DateTime', 1, 1, 'S_Dtime', 0, 0, 0, 1, 6, 0, 0, NULL, NULL, NULL, NULL, 4, 1, 0, 0, 0, 0, 0, 0, 1);
 -- general texts
-INSERT INTO Sett_MX VALUES (60, 'S_Desc1', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
+INSERT INTO Sett_MX VALUES (60, 'S_Desc1', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
+-- a memory reading of memory type 2 stores the description as S_Desc5 (objPageReport)
+INSERT INTO Sett_MX VALUES (64, 'S_Desc5', 'General', 40161, 20, 'Str', 'Text', 0, 0, NULL, 0, 40, 0, 0, 16, 0, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (61, 'S_Desc2', 'General', 40181, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (62, 'S_GsmNo', 'General', 40201, 10, 'Str', 'GsmNo', 0, 1, 'S_TxtCmb', 0, 20, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (63, 'S_Desc3', 'General', 40211, 20, 'Str', 'Text', 0, 1, 'S_Txt2', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
@@ -422,20 +424,22 @@ INSERT INTO RAO_MX VALUES ('6', 112, 2, '*3*4*5*', 1, 1, 1, 1, NULL, NULL, 1);
 INSERT INTO RAO_MX VALUES ('7', 140, 3, '*1*2*3*4*5*', 1, 1, 1, 1, NULL, NULL, 1);
 INSERT INTO RAO_MX VALUES ('8', 150, 5, '*1*2*3*4*5*', 1, 1, 1, 1, NULL, NULL, 1);
 
--- Power-quality parameters of a quality report, per standard and record size.
+-- Power-quality parameters of a quality report, per standard and record size. Key is the parameter
+-- code of the report rows (Q_Report.Parameter), FromKey..ToKey the anomaly codes it counts (Q_Data.Code).
 CREATE TABLE Q_Params ("Index" INTEGER, Key TEXT, "Group" TEXT, Standard INTEGER, RecordSize INTEGER,
   MeasGroup INTEGER, FromKey INTEGER, ToKey INTEGER, BinaryPosition INTEGER, MultiPhasePos INTEGER,
   SettKey TEXT, LimitKey TEXT, ReferenceKey1 TEXT, ReferenceKey2 TEXT, ChartKey TEXT,
   TableStyle INTEGER, Flagging BIT, Statistics INTEGER, Percent BIT, Bipolar BIT,
   Phase3 BIT, ShowPercent TEXT, UnitKey TEXT, ShowAbs TEXT, ShowCode BIT, P100 REAL);
-INSERT INTO Q_Params VALUES (1, 'Q_Freq', 'Freq', 0, 164, 5, 1, 1, 11, 0, 'Q_Frequency', 'Q_Frequency', NULL, NULL, 'Freq', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
-INSERT INTO Q_Params VALUES (2, 'Q_Volt', 'Volt', 0, 164, 1, 2, 2, 13, 0, 'Q_Voltage', 'Q_Quality', NULL, NULL, 'Volt', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
+INSERT INTO Q_Params VALUES (1, '71', 'Freq', 0, 164, 5, 71, 71, 11, 0, 'Q_Quality', 'Q_Frequency', NULL, NULL, 'Freq', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
+INSERT INTO Q_Params VALUES (2, '75', 'Volt', 0, 164, 1, 75, 75, 13, 0, 'Q_Quality', 'Q_Quality', NULL, NULL, 'Volt', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
 
 -- Default power-quality limits per standard (Default_0..3 per Q_System value).
 CREATE TABLE Q_Defaults ("Index" INTEGER, Standard INTEGER, Key TEXT, Flag TEXT, Validate BIT,
   Default_0 TEXT, Default_1 TEXT, Default_2 TEXT, Default_3 TEXT);
 INSERT INTO Q_Defaults VALUES (1, 0, 'Q_Quality', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
 INSERT INTO Q_Defaults VALUES (2, 0, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
+INSERT INTO Q_Defaults VALUES (3, 0, 'Q_Frequency', NULL, 1, '0000', '0000', '0000', '0000');
 
 -- Folders an instrument's FTP server offers, per device type column.
 CREATE TABLE Ftp_Folders ("Index" INTEGER, Key TEXT, Folder TEXT, "Group" TEXT, SubGroup TEXT,
