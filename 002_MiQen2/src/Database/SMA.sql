@@ -321,6 +321,7 @@ INSERT INTO ComboSettings VALUES (17, 3, 1, 'cbx_Qsyst', 0, 'Qsyst_LV');
 INSERT INTO ComboSettings VALUES (17, 3, 2, 'cbx_Qsyst', 1, 'Qsyst_MV');
 INSERT INTO ComboSettings VALUES (17, 3, 3, 'cbx_Qsyst', 2, 'Qsyst_HV');
 INSERT INTO ComboSettings VALUES (17, 3, 4, 'cbx_Qsyst', 3, 'Qsyst_User');
+INSERT INTO ComboSettings VALUES (17, 9, 1, 'cbx_QFliCal', 0, 'QFliCal_230V');
 INSERT INTO ComboSettings VALUES (17, 4, 1, 'cbx_Qperiod', 0, 'Qperiod_Off');
 INSERT INTO ComboSettings VALUES (17, 4, 2, 'cbx_Qperiod', 1, 'Qperiod_Always');
 INSERT INTO ComboSettings VALUES (17, 4, 3, 'cbx_Qperiod', 2, 'Qperiod_Week');
