@@ -125,6 +125,22 @@ Module Obrazec
 
     End Sub
 
+    ''' <summary>
+    ''' Control.DrawToBitmap with the control's visible children drawn over it, as .NET draws it: Mono
+    ''' draws the control alone, which left a copied or printed chart page blank.
+    ''' </summary>
+    Public Sub DrawToBitmapWithChildren(ByVal Ctl As Control, ByVal Bmp As Bitmap, ByVal Target As Rectangle)
+        Using Own As New Bitmap(Ctl.Width, Ctl.Height), G As Graphics = Graphics.FromImage(Bmp)
+            Ctl.DrawToBitmap(Own, New Rectangle(0, 0, Ctl.Width, Ctl.Height))
+            ' The last child is the bottom one, so it is drawn first.
+            For i As Integer = Ctl.Controls.Count - 1 To 0 Step -1
+                If Ctl.Controls(i).Visible And Ctl.Controls(i).Width > 0 And Ctl.Controls(i).Height > 0 Then DrawToBitmapWithChildren(Ctl.Controls(i), Own, Ctl.Controls(i).Bounds)
+            Next
+            G.SetClip(Target)
+            G.DrawImage(Own, Target.X, Target.Y)
+        End Using
+    End Sub
+
     Public Sub PrintDocument(ByVal PrintKey As String, ByVal PrintTopic As String, ByVal ChartImage As System.Drawing.Image)
 
         On Error GoTo L0

@@ -164,7 +164,7 @@ L0: frmGrafAnalize.Cursor = Cursors.Default
   Public Sub Copy()
     frmGrafAnalize.Cursor = Cursors.WaitCursor
     Dim objBmp As New Bitmap(Me.Width, Me.Height)
-    Me.DrawToBitmap(objBmp, New Rectangle(0, 0, Me.Width, Me.Height))
+    DrawToBitmapWithChildren(Me, objBmp, New Rectangle(0, 0, Me.Width, Me.Height))
     Clipboard.Clear()
     Clipboard.SetData(DataFormats.Bitmap, objBmp)
     frmGrafAnalize.Cursor = Cursors.Default
@@ -173,7 +173,7 @@ L0: frmGrafAnalize.Cursor = Cursors.Default
   Public Sub Print()
     frmGrafAnalize.Cursor = Cursors.WaitCursor
     Dim objBmp As New Bitmap(Me.Width, Me.Height)
-    Me.DrawToBitmap(objBmp, New Rectangle(0, 0, Me.Width, Me.Height))
+    DrawToBitmapWithChildren(Me, objBmp, New Rectangle(0, 0, Me.Width, Me.Height))
     PrintDocument("PrintChart", "", objBmp)
     frmGrafAnalize.Cursor = Cursors.Default
   End Sub

@@ -284,7 +284,7 @@ NapakaGraf:
         frmGrafAnalize.Cursor = Cursors.WaitCursor
         Dim bmp As New Bitmap(Me.Width, Me.Height)
         ' This captures the panel and its children at their current on-screen size.
-        Me.DrawToBitmap(bmp, New Rectangle(0, 0, Me.Width, Me.Height))
+        DrawToBitmapWithChildren(Me, bmp, New Rectangle(0, 0, Me.Width, Me.Height))
         Clipboard.Clear()
         Clipboard.SetData(DataFormats.Bitmap, bmp)
         frmGrafAnalize.Cursor = Cursors.Default
@@ -293,7 +293,7 @@ NapakaGraf:
     Public Sub Print()
         frmGrafAnalize.Cursor = Cursors.WaitCursor
         Dim bmp As New Bitmap(Me.Width, Me.Height)
-        Me.DrawToBitmap(bmp, New Rectangle(0, 0, Me.Width, Me.Height))
+        DrawToBitmapWithChildren(Me, bmp, New Rectangle(0, 0, Me.Width, Me.Height))
         Obrazec.PrintDocument("PrintChart", "", bmp)
         frmGrafAnalize.Cursor = Cursors.Default
     End Sub

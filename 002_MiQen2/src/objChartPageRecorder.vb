@@ -159,7 +159,7 @@ ErrorHandler:
 
             ' The bitmap covers the whole page, so the header is captured with the charts.
             Dim bmp As New Bitmap(Me.Width, Me.Height)
-            Me.DrawToBitmap(bmp, New Rectangle(0, 0, Me.Width, Me.Height))
+            DrawToBitmapWithChildren(Me, bmp, New Rectangle(0, 0, Me.Width, Me.Height))
 
             Clipboard.Clear()
             Clipboard.SetData(DataFormats.Bitmap, bmp)
@@ -179,7 +179,7 @@ ErrorHandler:
         frmGrafAnalize.Cursor = Cursors.WaitCursor
         If ChartPanel.Visible Then
             Dim bmp As New Bitmap(Me.Width, Me.Height)
-            Me.DrawToBitmap(bmp, New Rectangle(0, 0, Me.Width, Me.Height))
+            DrawToBitmapWithChildren(Me, bmp, New Rectangle(0, 0, Me.Width, Me.Height))
 
             PrintDocument("PrintChart", "", bmp)
         End If

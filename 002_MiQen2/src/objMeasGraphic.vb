@@ -285,7 +285,7 @@ Public Class objMeasGraphic
     ''' </summary>
     Public Sub CopyChart(ByVal CopyControl As Control)
         Dim MyBitmap As New Bitmap(CopyControl.Width, CopyControl.Height)
-        CopyControl.DrawToBitmap(MyBitmap, New Rectangle(0, 0, CopyControl.Width, CopyControl.Height))
+        DrawToBitmapWithChildren(CopyControl, MyBitmap, New Rectangle(0, 0, CopyControl.Width, CopyControl.Height))
 
         Clipboard.Clear()
         Clipboard.SetData(DataFormats.Bitmap, MyBitmap)

@@ -330,12 +330,13 @@ INSERT INTO ComboSettings VALUES (17, 4, 5, 'cbx_Qperiod', 4, 'Qperiod_Year');
 INSERT INTO ComboSettings VALUES (17, 5, 1, 'cbx_Qstatus', 0, 'Qstatus_NotOK');
 INSERT INTO ComboSettings VALUES (17, 5, 2, 'cbx_Qstatus', 1, 'Qstatus_OK');
 
--- Measurement groups and measurements (Koda = the code in measurement tables and RAO).
+-- Measurement groups and measurements (Koda = the code in measurement tables and RAO). ChartBar:
+-- the recorder charts the group as counters (columns of each interval's increase).
 CREATE TABLE MeasurementsGroup ("Group" INTEGER PRIMARY KEY, Key TEXT, Image TEXT,
   ChartBar BIT, AutoPrefix BIT, NoNegative BIT);
-INSERT INTO MeasurementsGroup VALUES (1, 'Voltage', 'U', 1, 1, 1);
-INSERT INTO MeasurementsGroup VALUES (2, 'Current', 'I', 1, 1, 1);
-INSERT INTO MeasurementsGroup VALUES (3, 'Power', 'P', 1, 1, 0);
+INSERT INTO MeasurementsGroup VALUES (1, 'Voltage', 'U', 0, 1, 1);
+INSERT INTO MeasurementsGroup VALUES (2, 'Current', 'I', 0, 1, 1);
+INSERT INTO MeasurementsGroup VALUES (3, 'Power', 'P', 0, 1, 0);
 INSERT INTO MeasurementsGroup VALUES (4, 'Angle', 'Fi', 0, 0, 0);
 INSERT INTO MeasurementsGroup VALUES (5, 'Frequency', 'f', 0, 0, 1);
 

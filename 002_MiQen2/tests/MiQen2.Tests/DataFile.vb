@@ -3,7 +3,7 @@ Imports MiQen2.OleDb
 ''' <summary>
 ''' Test helper: an MX350 .dd2 data file made through the program's own code (BazaDevices.CreateDatabase,
 ''' the memory settings of the device database, clsMemoryPart's tables), its rows inserted with
-''' parameters. Recorder A: U1..U3 and f every 6 hours, 1-4 March 2024 (16 rows); alarms in February
+''' parameters. Recorder A: U1..U3 and f every hour, 1-4 March 2024 (96 rows); alarms in February
 ''' and March; one quality report of the week from 1 March with an anomaly of each parameter.
 ''' </summary>
 Module DataFile
@@ -18,7 +18,7 @@ Module DataFile
         ' The settings a memory reading stores (Sett_MX rows with Memo), as register hex.
         For Each Sett As String In ("I_SerNo=3030303132333435 I_SoftVer=0069 I_HardVer=0064 C_Connect=0005 C_V_Prim=00E6 C_V_Sec=00E6 " &
                                     "C_A_Prim=0005 C_A_Sec=0005 C_V_Range=2710 C_A_Range=2710 I_V_Calib=00E6 I_A_Calib=0005 A_Flag=0003 " &
-                                    "A_Alarm1=000100401F40 A_Alarm2=000800401388 M_Count_A=0004 M_Time_A=0000 M_Rec_A1=00010004 " &
+                                    "A_Alarm1=000100401F40 A_Alarm2=000800401388 M_Count_A=0004 M_Time_A=003C M_Rec_A1=00010004 " &
                                     "M_Rec_A2=00020004 M_Rec_A3=00030004 M_Rec_A4=00080004 M_Count_B=0000 M_Time_B=0000 M_Memory=0100 " &
                                     "I_Blocks=0010 M_Div=00320014000000000014 Q_Standard=0000 Q_Period=0001 Q_Frequency=0000 " &
                                     "Q_Voltage=00E6 Q_Connect=0000 Q_System=0000 Q_Quality=26AC0002").Split(" "c)
@@ -34,8 +34,8 @@ Module DataFile
             Parts(Part).GetRecordedParameters()
             Parts(Part).CreateDatabaseTable(Db)
         Next
-        For i As Integer = 0 To 15
-            Insert(Db, "RecordsA", FirstRecord.AddHours(6 * i), 230.0 + i, 231.0, 229.5, 50.0 - i / 100)
+        For i As Integer = 0 To 95
+            Insert(Db, "RecordsA", FirstRecord.AddHours(i), 230.0 + i / 10, 231.0, 229.5, 50.0 - i / 1000)
         Next
         ' Alarm 1 on and off in February, alarm 2 on and a supply interruption in March.
         Insert(Db, "Alarms", #2/10/2024 8:00:00 AM#, 1.0, False)

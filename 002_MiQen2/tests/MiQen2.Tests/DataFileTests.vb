@@ -19,7 +19,7 @@ Public Class DataFileTests
         Assert.Equal({"1", "5", "6", "8"}, MyAnalyzes.Parts.Keys.OrderBy(Function(k) k))
         Assert.Equal(4, MyAnalyzes.Parts("1").RecordedParameters.Count)
         With MyAnalyzes.Parts("1").ReportInfo
-            Assert.Equal(16, .RecordCount)
+            Assert.Equal(96, .RecordCount)
             Assert.Equal(DataFile.FirstRecord, CDate(.FirstDate))
             Assert.Equal(#3/4/2024#, CDate(.LastDate))
         End With

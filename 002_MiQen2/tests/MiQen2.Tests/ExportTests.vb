@@ -37,10 +37,10 @@ Public Class ExportTests
         Assert.Equal({MyAnalyzes.Parts("1").Text, MyAnalyzes.Parts("5").Text}, Book.Keys)
         Dim Recorder = Book(MyAnalyzes.Parts("1").Text)
         ' Two header rows, then one row a record: time, U1, U2, U3, f.
-        Assert.Equal(2 + 16, Recorder.Count)
+        Assert.Equal(2 + 96, Recorder.Count)
         Assert.Equal(5, Recorder(2).Length)
         Assert.Equal(230.0, Double.Parse(Recorder(2)(1), Globalization.CultureInfo.InvariantCulture))
-        Assert.Equal(49.85, Double.Parse(Recorder(17)(4), Globalization.CultureInfo.InvariantCulture))
+        Assert.Equal(49.905, Double.Parse(Recorder(97)(4), Globalization.CultureInfo.InvariantCulture))
         ' Alarm 2 from 2 March and the supply interruption of 3 March; alarm 1 (February) is outside.
         Assert.Equal(1 + 2, Book(MyAnalyzes.Parts("5").Text).Count)
     End Sub
@@ -59,7 +59,7 @@ Public Class ExportTests
         Export(FileType.DD2, "Range.dd2", #3/2/2024#, #3/3/2024#, "1", "5")
 
         Assert.True(Datoteka.OpenDataFile(DataFileTests.TempFile("Range.dd2")))
-        Assert.Equal(8, MyAnalyzes.Parts("1").ReportInfo.RecordCount)
+        Assert.Equal(48, MyAnalyzes.Parts("1").ReportInfo.RecordCount)
         Assert.Equal(#3/2/2024#, CDate(MyAnalyzes.Parts("1").ReportInfo.FirstDate))
         Assert.Equal(2, MyAnalyzes.Parts("5").ReportInfo.RecordCount)
         Assert.Equal(0, MyAnalyzes.Parts("8").ReportInfo.RecordCount)
