@@ -83,7 +83,7 @@ Public Class frmAnalize
             MdiStatusBar_Povecaj(1)
         Next
         TabControlAnalyzis.Visible = True
-        BringToFront()
+        Activate()
     End Sub
 
     Private Sub ClearDataSource()

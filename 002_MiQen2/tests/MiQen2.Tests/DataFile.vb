@@ -48,7 +48,7 @@ Module DataFile
             Insert(Db, "Q_Report", #3/8/2024#, FirstRecord, 1008, CByte(75), Phase, 98.5F + Phase, 97.0F, CByte(1))
         Next
         ' Anomaly rows: T_Stamp, StartMili, End, EndMili, Code, Phase, Value1 (%), Value2, Flag.
-        Insert(Db, "Q_Data", #3/2/2024 10:00:00 AM#, 0, #3/2/2024 10:00:20 AM#, 0, CByte(71), CByte(0), 1.2F, 0.6F, False)
+        Insert(Db, "Q_Data", #3/2/2024 10:00:00 AM#, 0, #3/2/2024 10:00:20 AM#, 0, CByte(71), CByte(1), 1.2F, 0.6F, False)
         Insert(Db, "Q_Data", #3/3/2024 6:00:00 AM#, 0, #3/3/2024 6:05:00 AM#, 0, CByte(75), CByte(2), -11.0F, -25.3F, False)
         Db.Close()
         Return FileName
