@@ -42,8 +42,12 @@ HERE = os.path.dirname(os.path.abspath(__file__))
 DEFAULT_DB = os.path.join(HERE, '..', '..', '002_MiQen2', 'src', 'Database', 'SMA.sql')
 
 
+QUIET = False
+
+
 def log(*a):
-    print(time.strftime('%H:%M:%S'), *a, file=sys.stderr, flush=True)
+    if not QUIET:
+        print(time.strftime('%H:%M:%S'), *a, file=sys.stderr, flush=True)
 
 
 # ----------------------------------------------------------------------------- Modbus helpers
@@ -869,7 +873,10 @@ def main():
     ap.add_argument('--lock-after', type=float, default=300, help='seconds without requests before passwords lock again')
     ap.add_argument('--description', default='Stand-in instrument')
     ap.add_argument('--location', default='127.0.0.1')
+    ap.add_argument('--quiet', action='store_true', help='no log on stderr')
     args = ap.parse_args()
+    global QUIET
+    QUIET = args.quiet
     inst = Instrument(args)
     inst.password_entered('AAAA')
     for p in args.tcp:

@@ -1,4 +1,3 @@
-Imports System.Diagnostics
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -8,27 +7,7 @@ Imports System.Windows.Forms
 ''' device database the program reads.
 ''' </summary>
 Public Class InstrumentTests
-    Implements IDisposable, IClassFixture(Of InstrumentTests.MainWindow)
-
-    ''' <summary>
-    ''' The main window, loaded as at start-up before the tests of this class and closed after
-    ''' them as on exit.
-    ''' </summary>
-    Public Class MainWindow
-        Implements IDisposable
-
-        Public Sub New()
-            StartupTests.LoadOnce()
-            MyOptions.ReadRegister()
-            Forms.MDIForm1.Show()
-            Application.DoEvents()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Forms.MDIForm1.Close()
-            Application.DoEvents()
-        End Sub
-    End Class
+    Implements IDisposable
 
     Private Instrument As Process
     Private ReadOnly Answerer As New Timer With {.Interval = 100}
@@ -38,13 +17,14 @@ Public Class InstrumentTests
     ''' <summary>
     ''' The program's default form instances (MDIForm1, frmGeslo, ...).
     ''' </summary>
-    Friend Shared ReadOnly Property Forms As Global.MiQen2.My.MyProject.MyForms
+    Private Shared ReadOnly Property Forms As Global.MiQen2.My.MyProject.MyForms
         Get
             Return Global.MiQen2.My.MyProject.Forms
         End Get
     End Property
 
-    Public Sub New(ByVal Main As MainWindow)
+    Public Sub New()
+        ShowMainForm()
         AddHandler Answerer.Tick, AddressOf AnswerDialogs
     End Sub
 
@@ -58,23 +38,8 @@ Public Class InstrumentTests
     ''' frmKomunikacija does (Modbus TCP framing, address 33).
     ''' </summary>
     Private Sub Connect(ParamArray Args() As String)
-        Dim Probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        Probe.Start()
-        Dim Port As Integer = CType(Probe.LocalEndpoint, Net.IPEndPoint).Port
-        Probe.Stop()
-
-        Dim Root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(Root, "stubs", "instrument", "instrument.py"))
-            Root = IO.Path.GetDirectoryName(Root.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        Dim Info As New ProcessStartInfo("python3", """" & IO.Path.Combine(Root, "stubs", "instrument", "instrument.py") & """ --db """ &
-                                         MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 " & String.Join(" ", Args))
-        Info.UseShellExecute = False
-        Info.RedirectStandardOutput = True
-        Info.RedirectStandardError = True
-        Instrument = Process.Start(Info)
-        Instrument.BeginErrorReadLine()
-        Assert.Equal("ready", Instrument.StandardOutput.ReadLine())
+        Dim Port As Integer = FreePort()
+        Instrument = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet " & String.Join(" ", Args), Port)
 
         With MyComms.ComObj("IP")
             .IP_Address = "127.0.0.1"

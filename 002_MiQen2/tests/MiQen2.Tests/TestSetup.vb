@@ -1,0 +1,64 @@
+''' <summary>
+''' The program's start-up as MyApplication_Startup runs it, once for all test classes: the loads
+''' add to MySMA and throw on a second run.
+''' </summary>
+Public Module TestSetup
+    Private Loaded As Boolean
+
+    Public Sub LoadOnce()
+        If Loaded Then Exit Sub
+        GetAppConstants()
+        LoadDevices()
+        LoadSettNodes()
+        LoadComboSettings()
+        LoadMeasurementsAll()
+        LoadSettingsAll()
+        LoadQ_Defaults()
+        MySMA.LcdIlumination.LoadCollors()
+        MySMA.PqdifTagIDs = New objPqdifTagIDs()
+        MyOptions.ReadRegister()
+        Loaded = True
+    End Sub
+
+    ''' <summary>
+    ''' The main window shown as Startup shows it (its Load reads the links and favourites and opens
+    ''' the child windows).
+    ''' </summary>
+    ' The repository: up from the test assembly to the folder holding 002_MiQen2.
+    Public Function RepoFolder() As String
+        Dim Dir As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until IO.Directory.Exists(IO.Path.Combine(Dir.FullName, "002_MiQen2", "src"))
+            Dir = Dir.Parent
+        Loop
+        Return Dir.FullName
+    End Function
+
+    ' Starts a stand-in from stubs/ (python3 ARGS) and waits until it listens on Port.
+    Public Function StartStandIn(ByVal Args As String, ByVal Port As Integer) As Process
+        Dim StandIn As Process = Process.Start(New ProcessStartInfo("python3", Args) With {.UseShellExecute = False, .WorkingDirectory = RepoFolder()})
+        For i = 1 To 100
+            Try
+                Using Client As New Net.Sockets.TcpClient("127.0.0.1", Port)
+                    Return StandIn
+                End Using
+            Catch
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        Return StandIn
+    End Function
+
+    Public Function FreePort() As Integer
+        Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        FreePort = CType(Listener.LocalEndpoint, Net.IPEndPoint).Port
+        Listener.Stop()
+    End Function
+
+    Public Sub ShowMainForm()
+        LoadOnce()
+        If MiQen2.My.MyProject.Forms.MDIForm1.Visible Then Exit Sub
+        MiQen2.My.MyProject.Forms.MDIForm1.Show()
+        Application.DoEvents()
+    End Sub
+End Module
