@@ -13,7 +13,7 @@ status=0
 for dll in 001_NortaVio/tests/NortaVio.Tests/bin/Debug/net48/NortaVio.Tests.dll 002_MiQen2/tests/MiQen2.Tests/bin/Debug/net48/MiQen2.Tests.dll; do
   name=$(basename "$dll" .dll)
   mkdir -p "$out/home-$name"
-  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -parallel none -xml "$out/$name.xml") || status=1
+  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -noappdomain -parallel none -xml "$out/$name.xml") || status=1
   [ -s "$out/$name.xml" ] || { echo "$name: no results (runner died)"; touch "$out/$name.died"; status=1; }
 done
 python3 - "$out" <<'PY'

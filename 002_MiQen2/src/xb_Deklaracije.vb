@@ -251,10 +251,10 @@ Public Module xb_Deklaracije
             .Caption = .Name
             .Copyright = "Copyright ©"
             .RegKey = "HKEY_CURRENT_USER\Software\" & .Name
-            .Database_SMA = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MiQen2.mdb")
+            .Database_SMA = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(xb_Deklaracije).Assembly.Location), "MiQen2.mdb")
             .UpgradeURL = "http://127.0.0.1:8080/"
             .UgiFileName = .Name & ".ugi"
-            .MyDevicesFileName = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MyDevices.xml")
+            .MyDevicesFileName = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(xb_Deklaracije).Assembly.Location), "MyDevices.xml")
             .Language = My.Computer.Registry.GetValue(.RegKey & "\Options", "Language", "en")
         End With
         MyLanguages.Clear()

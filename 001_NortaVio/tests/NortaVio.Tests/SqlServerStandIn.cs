@@ -23,7 +23,7 @@ namespace NortaVio.Tests
         public SqlServerStandIn()
         {
             Port = FreePort();
-            string dir = AppDomain.CurrentDomain.BaseDirectory;
+            string dir = Path.GetDirectoryName(typeof(SqlServerStandIn).Assembly.Location);
             while (!Directory.Exists(Path.Combine(dir, "stubs", "sqlserver")))
             {
                 dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar));

@@ -4,26 +4,6 @@
 ''' </summary>
 Public Class ExportDataTests
 
-    ' Closes the next message box and hands back its text.
-    Private Shared Function AnswerMessageBox(ByVal Action As Action) As String
-        Dim Shown As String = Nothing
-        Dim Closer As New Timer With {.Interval = 100}
-        AddHandler Closer.Tick, Sub()
-                                    For Each Box As Form In Application.OpenForms
-                                        If Box.GetType().Name = "MessageBoxForm" Then
-                                            Shown = Box.Text
-                                            Closer.Stop()
-                                            Box.Close()
-                                            Exit For
-                                        End If
-                                    Next
-                                End Sub
-        Closer.Start()
-        Action()
-        Closer.Stop()
-        Return Shown
-    End Function
-
     <Fact>
     Public Sub RemembersPathPerTypeAndSeparatorAndRefusesAnEmptyPath()
         LoadOnce()
@@ -31,7 +11,7 @@ Public Class ExportDataTests
         Using Csv As New frmExportData(New frmExportDataChoice With {.ExportFileType = FileType.CSV})
             Csv.Show()
             Assert.Equal(",", Csv.cmbCSVSeparator.Text)
-            Assert.Equal(MyApp.Name, AnswerMessageBox(Sub() Csv.btnExport.PerformClick()))
+            Assert.Equal(MyApp.Name & ": " & xb_Deklaracije.ResLang.GetString("msgbox119_ErrorNoSelectedFileForExport"), AnswerMessageBox(Sub() Csv.btnExport.PerformClick()))
         End Using
 
         Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Choice.dd2"))))

@@ -22,7 +22,7 @@ Public Class FtpServerFixture
         Listener.Start()
         Dim Port As Integer = CType(Listener.LocalEndpoint, IPEndPoint).Port
         Listener.Stop()
-        Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim Dir As String = IO.Path.GetDirectoryName(GetType(TestSetup).Assembly.Location)
         Do Until Directory.Exists(Path.Combine(Dir, "stubs", "ftp"))
             Dir = Path.GetDirectoryName(Dir.TrimEnd(Path.DirectorySeparatorChar))
         Loop

@@ -26,7 +26,7 @@ Public Module TestSetup
     ''' </summary>
     ' The repository: up from the test assembly to the folder holding 002_MiQen2.
     Public Function RepoFolder() As String
-        Dim Dir As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Dim Dir As New IO.DirectoryInfo(IO.Path.GetDirectoryName(GetType(TestSetup).Assembly.Location))
         Do Until IO.Directory.Exists(IO.Path.Combine(Dir.FullName, "002_MiQen2", "src"))
             Dir = Dir.Parent
         Loop
@@ -46,6 +46,26 @@ Public Module TestSetup
             End Try
         Next
         Return StandIn
+    End Function
+
+    ' Closes the next message box and hands back its text.
+    Public Function AnswerMessageBox(ByVal Action As Action) As String
+        Dim Shown As String = Nothing
+        Dim Closer As New Timer With {.Interval = 100}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Box As Form In Application.OpenForms
+                                        If Box.GetType().Name = "MessageBoxForm" Then
+                                            Shown = Box.Text & ": " & Box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Box)
+                                            Closer.Stop()
+                                            Box.Close()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        Closer.Start()
+        Action()
+        Closer.Stop()
+        Return Shown
     End Function
 
     Public Function FreePort() As Integer
