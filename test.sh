@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Builds both parts and their tests, runs every test under Mono (windows under Xvfb) and prints
-# the closing line 'N passed, N failed'.
+# the closing line 'N passed, N failed'. The result comes from the runners' XML files: under Mono a
+# WinForms finalizer can abort the runner at exit after the results are written.
 set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
@@ -9,12 +10,11 @@ for p in 001_NortaVio/tests/NortaVio.Tests/NortaVio.Tests.csproj 002_MiQen2/test
   dotnet build -nologo -v q "$p" || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
 done
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-status=0
 for dll in 001_NortaVio/tests/NortaVio.Tests/bin/Debug/net48/NortaVio.Tests.dll 002_MiQen2/tests/MiQen2.Tests/bin/Debug/net48/MiQen2.Tests.dll; do
   name=$(basename "$dll" .dll)
   mkdir -p "$out/home-$name"
-  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -noappdomain -parallel none -xml "$out/$name.xml") || status=1
-  [ -s "$out/$name.xml" ] || { echo "$name: no results (runner died)"; touch "$out/$name.died"; status=1; }
+  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -noappdomain -parallel none -xml "$out/$name.xml")
+  [ -s "$out/$name.xml" ] || { echo "$name: no results (runner died)"; touch "$out/$name.died"; }
 done
 python3 - "$out" <<'PY'
 import sys, glob, xml.etree.ElementTree as ET
@@ -24,5 +24,6 @@ for x in glob.glob(sys.argv[1] + "/*.xml"):
         p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
 f += len(glob.glob(sys.argv[1] + "/*.died"))
 print(f"{p} passed, {f} failed")
+sys.exit(1 if f or not p else 0)
 PY
-exit $status
+
