@@ -10,7 +10,10 @@ python3 -m http.server 8080 --bind 127.0.0.1 --directory stubs/upgrades >/dev/nu
 bash stubs/ftp/start.sh 2121 >/dev/null 2>&1 & pids+=($!)
 exe=002_MiQen2/src/bin/Debug/net48
 [ -f $exe/MyDevices.xml ] || sed "s|<Path>.*</Path>|<Path>$PWD/$exe/Data/00012345</Path>|" stubs/ftp/MyDevices.xml > $exe/MyDevices.xml
-trap 'kill "${pids[@]}" 2>/dev/null' EXIT
+bash stubs/instrument/start.sh >/dev/null
+trap 'kill "${pids[@]}" 2>/dev/null; bash "$top/stubs/instrument/start.sh" stop' EXIT
+top=$PWD
+export LD_PRELOAD=/tmp/miqen2-instrument/libptyshim.so
 export PATH="$PWD/stubs/bin:$PATH"
 cd 002_MiQen2/src/bin/Debug/net48
 if [ -n "${DISPLAY:-}" ]; then mono MiQen2.exe "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" mono MiQen2.exe "$@"; fi

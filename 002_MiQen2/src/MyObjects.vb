@@ -154,6 +154,10 @@ Public Class CommPortColl
     For i = 1 To 32
       Ports.Add(New ComboItem("COM" & i, ResLang.GetString("Res22_Frm_Comm_20") & i), "COM" & i)
     Next
+    ' Then the ports the system names otherwise (under Mono /dev/ttyS0, /dev/ttyUSB0, ...).
+    For Each Name As String In IO.Ports.SerialPort.GetPortNames()
+      If Not Ports.Contains(Name) Then Ports.Add(New ComboItem(Name, Name), Name)
+    Next
 
     Speeds.Add(New ComboItem(115200, 115200), "115200")
     Speeds.Add(New ComboItem(57600, 57600), "57600")

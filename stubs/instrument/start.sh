@@ -6,6 +6,8 @@
 # Settings (environment): RUN_DIR (default /tmp/miqen2-instrument), TCP_PORTS (default "5020 5502"),
 #   COM_PORT (default /dev/ttyUSB90, listed by Mono's GetPortNames; else $RUN_DIR/ttyV0),
 #   UDP_PORT (33333); further arguments go to instrument.py (e.g. --pass1 ABCD --pass2 WXYZ).
+# It also sets the program's Options value BrowseAddress to 127.0.0.1 in Mono's registry
+# (~/.mono/registry), so that Ethernet browse and assign go to this machine, not the broadcast.
 HERE=$(cd "$(dirname "$0")" && pwd)
 RUN_DIR=${RUN_DIR:-/tmp/miqen2-instrument}
 TCP_PORTS=${TCP_PORTS:-"5020 5502"}
@@ -30,7 +32,7 @@ if [ ! -f "$SHIM" ] || [ "$HERE/ptyshim.c" -nt "$SHIM" ]; then
     gcc -shared -fPIC -O2 -o "$SHIM" "$HERE/ptyshim.c" -ldl || echo "gcc failed: no pty shim" >&2
 fi
 
-socat pty,raw,echo=0,link="$COM_PORT" pty,raw,echo=0,link="$RUN_DIR/ttyInstr" 2>"$RUN_DIR/socat.log" &
+socat pty,raw,echo=0,link="$COM_PORT" pty,raw,echo=0,link="$RUN_DIR/ttyInstr" >/dev/null 2>"$RUN_DIR/socat.log" &
 echo $! > "$RUN_DIR/socat.pid"
 i=0; while [ ! -e "$RUN_DIR/ttyInstr" ] && [ $i -lt 50 ]; do sleep 0.1; i=$((i+1)); done
 
@@ -39,7 +41,18 @@ python3 "$HERE/instrument.py" --tcp $TCP_PORTS --udp-port "$UDP_PORT" --serial "
 echo $! > "$RUN_DIR/instrument.pid"
 i=0; while ! grep -q ready "$RUN_DIR/instrument.out" 2>/dev/null && [ $i -lt 50 ]; do sleep 0.1; i=$((i+1)); done
 
+python3 - "$HOME/.mono/registry/CurrentUser/software/miqen2/options/values.xml" <<'PY'
+import os, sys, xml.etree.ElementTree as ET
+path = sys.argv[1]
+os.makedirs(os.path.dirname(path), exist_ok=True)
+root = ET.parse(path).getroot() if os.path.exists(path) else ET.Element('values')
+for v in root.findall("value[@name='BrowseAddress']"):
+    root.remove(v)
+ET.SubElement(root, 'value', name='BrowseAddress', type='string').text = '127.0.0.1'
+ET.ElementTree(root).write(path)
+PY
+
 echo "instrument stand-in running (log $RUN_DIR/instrument.log)"
 echo "  IP link:     127.0.0.1, port $(echo $TCP_PORTS | cut -d' ' -f1) (protocol 1, RTU frame) or $(echo $TCP_PORTS | cut -d' ' -f2) (protocol 2, Modbus TCP); address 33"
 echo "  serial link: port $COM_PORT; run the program with LD_PRELOAD=$SHIM"
-echo "  Ethernet browse: registry <RegKey>\\Options BrowseAddress = 127.0.0.1"
+echo "  Ethernet browse/assign: 127.0.0.1:$UDP_PORT (registry Options\\BrowseAddress = 127.0.0.1)"

@@ -133,4 +133,44 @@ Public Class InstrumentTests
 
         Assert.Equal("230", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
     End Sub
+
+    ''' <summary>
+    ''' Ethernet browse goes to the address set in Options\BrowseAddress (here this machine) and
+    ''' lists the instrument from its discovery reply.
+    ''' </summary>
+    <Fact>
+    Public Sub BrowseListsTheInstrumentThatAnswersDiscovery()
+        Connect("--udp-port", "33333")
+        My.Computer.Registry.SetValue(MyApp.RegKey & "\Options", "BrowseAddress", "127.0.0.1")
+
+        Answerer.Start()
+        Komunikacija.BrowseIP()
+        Answerer.Stop()
+
+        Assert.Empty(Messages)
+        Dim Found As objPropertiesIP = MyExplorer.SearchResults("12345678")
+        Assert.Equal("MX350", Found.Type)
+        Assert.Equal(MyComms.ComObj("IP").IP_Port, CStr(Found.IpPort))
+    End Sub
+
+    ''' <summary>
+    ''' Assigning a new port by the instrument's MAC: the instrument takes it, and the browse that
+    ''' follows shows it there.
+    ''' </summary>
+    <Fact>
+    Public Sub AssignGivesTheInstrumentANewPort()
+        Connect("--udp-port", "33333")
+        My.Computer.Registry.SetValue(MyApp.RegKey & "\Options", "BrowseAddress", "127.0.0.1")
+        Dim NewPort As Integer = FreePort()
+
+        Answerer.Start()
+        Komunikacija.BrowseIP()
+        Komunikacija.AssignIP(MyExplorer.SearchResults("12345678").MAC, "127.0.0.1", CStr(NewPort), False)
+        Answerer.Stop()
+
+        Assert.Empty(Messages)
+        Assert.Equal(CStr(NewPort), CStr(MyExplorer.SearchResults("12345678").IpPort))
+        Using Client As New Net.Sockets.TcpClient("127.0.0.1", NewPort)
+        End Using
+    End Sub
 End Class
