@@ -69,6 +69,7 @@ Public Class InstrumentTests
                 Forms.frmGeslo.txtGeslo.Text = PasswordToType
                 Forms.frmGeslo.OK_Button.PerformClick()
             ElseIf F Is Forms.frmStatusDownload AndAlso F.Modal Then
+                ' Its Close button's Me.Close() leaves this form open under Mono.
                 F.DialogResult = DialogResult.OK
             ElseIf F.GetType.Name = "MessageBoxForm" Then
                 ' Mono's message box draws its text itself and keeps it in a private field.
@@ -172,5 +173,39 @@ Public Class InstrumentTests
         Assert.Equal(CStr(NewPort), CStr(MyExplorer.SearchResults("12345678").IpPort))
         Using Client As New Net.Sockets.TcpClient("127.0.0.1", NewPort)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A memory read as OK in the memory dialog starts it, from a start date: the recorder
+    ''' records from that date on, found by the pointer seek and read with 'D' frames, land in a
+    ''' new data file.
+    ''' </summary>
+    <Fact>
+    Public Sub ReadMemoryStoresTheRecorderRecordsFromTheStartDate()
+        Connect()
+        Dim SoftVer As String = ""
+        MyComm.On_Start()
+        MyComm.ReadType("33", SoftVer)
+        MyFlash = New clsMemory
+        MyFlash.GetInfo("MX350", SoftVer, MyComm.SerNo)
+        MyComm.Off_Stop()
+        MyFlash.FileName = IO.Path.Combine(IO.Path.GetTempPath(), "InstrumentTests" & Now.Ticks & ".dd2")
+        MyFlash.ReadingStartDate = Today.AddDays(-2)
+        MyFlash.ReadingTemplate = "Template3"
+        MyFlash.Parts("1").Checked = True
+        Dim FileName As String = MyFlash.FileName
+
+        Refresh("ReadMemoryFlash")
+
+        Using Db As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
+            Db.Open()
+            Dim First As Date = New OleDb.OleDbCommand("SELECT MIN(T_Stamp) FROM RecordsA", Db).ExecuteScalar()
+            Dim Last As Date = New OleDb.OleDbCommand("SELECT MAX(T_Stamp) FROM RecordsA", Db).ExecuteScalar()
+            Dim Voltage As Double = New OleDb.OleDbCommand("SELECT Record1 FROM RecordsA", Db).ExecuteScalar()
+            Assert.Equal(Today.AddDays(-2), First)
+            Assert.True(Now.Subtract(Last).TotalMinutes < 16)
+            Assert.InRange(Voltage, 220, 240)
+        End Using
+        IO.File.Delete(FileName)
     End Sub
 End Class
