@@ -874,6 +874,7 @@ def main():
     ap.add_argument('--description', default='Stand-in instrument')
     ap.add_argument('--location', default='127.0.0.1')
     ap.add_argument('--quiet', action='store_true', help='no log on stderr')
+    ap.add_argument('--parent', type=int, default=0, help='exit when the process with this id has ended')
     args = ap.parse_args()
     global QUIET
     QUIET = args.quiet
@@ -888,7 +889,12 @@ def main():
     print('ready', flush=True)
     try:
         while True:
-            time.sleep(3600)
+            time.sleep(1)
+            if args.parent:
+                try:
+                    os.kill(args.parent, 0)
+                except ProcessLookupError:
+                    break
     except KeyboardInterrupt:
         pass
 

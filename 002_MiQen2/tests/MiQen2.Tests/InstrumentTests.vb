@@ -39,7 +39,7 @@ Public Class InstrumentTests
     ''' </summary>
     Private Sub Connect(ParamArray Args() As String)
         Dim Port As Integer = FreePort()
-        Instrument = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet " & String.Join(" ", Args), Port)
+        Instrument = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet --parent " & Process.GetCurrentProcess().Id & " " & String.Join(" ", Args), Port)
 
         With MyComms.ComObj("IP")
             .IP_Address = "127.0.0.1"
