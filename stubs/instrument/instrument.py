@@ -418,6 +418,7 @@ class Instrument:
                 clock_regs(int(s['Start']), self.now)
         if self.gama['Pass_Read']:
             d[self.gama['Pass_Read']] = lambda: self.level
+        d[40202] = lambda: self.address          # the program reads the Modbus address here ('L' frame, CheckAddress)
 
         def part_regs(n, p):
             pairs = {'Part_Type': lambda: p.type, 'Records': lambda: p.records, 'Rec_Size': lambda: p.rec_size,
