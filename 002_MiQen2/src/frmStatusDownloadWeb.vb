@@ -21,6 +21,9 @@ Public Class frmStatusDownloadWeb
         ' PARAMETERS
         Action = myAction
         CancelObject = myCancelObject
+        ' Set before the window is made: Mono makes a new window when ShowInTaskbar changes in Load
+        ' and leaves the old one, whose mouse messages then reach the disposed form. Load sets the same value.
+        Me.ShowInTaskbar = (Action <> 1)
         Me.Text = MyText
     End Sub
 

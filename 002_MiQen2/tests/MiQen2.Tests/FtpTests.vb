@@ -146,4 +146,20 @@ Public Class FtpTests
         Assert.Contains("(530)", Failure.Message)
         Assert.Empty(Found)
     End Sub
+
+    <Fact>
+    Public Sub DownloadWindow_OverTheMainWindowIsMadeOnce()
+        ' As objFtpExplorer.DownloadFiles shows it. A window made again in Load stays behind under Mono
+        ' after Dispose, and the next mouse move over it ends the program.
+        ShowMainForm()
+        Dim Made As Integer = 0
+        Using Status As New frmStatusDownloadWeb(1, "Download", New objFtpClient(Ftp.Host, "admin", "ftp350"))
+            AddHandler Status.HandleCreated, Sub() Made += 1
+            Status.Owner = MiQen2.My.MyProject.Forms.MDIForm1
+            Status.Show()
+            Application.DoEvents()
+            Status.Close()
+        End Using
+        Assert.Equal(1, Made)
+    End Sub
 End Class
