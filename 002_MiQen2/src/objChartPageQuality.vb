@@ -253,9 +253,9 @@ Public Class objChartPageQuality
                     ' The backslash operator rounds the value to a whole number first. Then it
                     ' floors to a step of 5, or 10, and subtracts one step. For example, 97.3
                     ' gives 90 on the 5 step and 80 on the 10 step. The result never goes below 0.
-                    MinRow = RowsMinMax(QChart(i).MinMaxIndex) \ 5 * 5 - 5
+                    MinRow = (RowsMinMax(QChart(i).MinMaxIndex) \ 5) * 5 - 5
                 Else
-                    MinRow = RowsMinMax(QChart(i).MinMaxIndex) \ 10 * 10 - 10
+                    MinRow = (RowsMinMax(QChart(i).MinMaxIndex) \ 10) * 10 - 10
                 End If
                 If MinRow < 0 Then MinRow = 0
                 QChart(i).ChartAreas(0).AxisY.Minimum = MinRow
@@ -266,7 +266,7 @@ Public Class objChartPageQuality
                 If RowsMax(QChart(i).MinMaxIndex) Then
                     QChart(i).ChartAreas(0).AxisY.Maximum = RowsMinMax(QChart(i).MinMaxIndex)
                 Else
-                    QChart(i).ChartAreas(0).AxisY.Maximum = RowsMinMax(QChart(i).MinMaxIndex) \ 10 * 10 + 20
+                    QChart(i).ChartAreas(0).AxisY.Maximum = (RowsMinMax(QChart(i).MinMaxIndex) \ 10) * 10 + 20
                 End If
             End If
         Next

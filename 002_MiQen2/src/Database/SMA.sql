@@ -64,7 +64,7 @@
 --       40502        memory format: bit n-1 formats part n           (gama Memory_Clear)
 --       40601        quality standard (0); 40602 quality period (weeks); 40603 frequency (0 = 50 Hz);
 --       40604        nominal voltage (V); 40605 quality connection; 40606 quality system (0..3);
---       40607-40608  required quality: % * 100, period
+--       40607-40608  required quality of the frequency: % * 100, period; 40609-40610 the same of the voltage
 --   Parameters (RAO, used by alarms, recorder, analogue output, display): 1 U1, 2 U2, 3 U3, 4 I1,
 --   5 I2, 6 I3, 7 P, 8 f.
 
@@ -202,7 +202,8 @@ INSERT INTO Sett_MX VALUES (112, 'Q_Frequency', 'Quality', 40603, 1, 'Int', 'cbx
 INSERT INTO Sett_MX VALUES (113, 'Q_Voltage', 'Quality', 40604, 1, 'Int', 'Reg', 0, 1, 'Text', 50, 1000, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (114, 'Q_Connect', 'Quality', 40605, 1, 'Int', 'cbx_QConnV', 0, 1, 'Combo', 0, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (115, 'Q_System', 'Quality', 40606, 1, 'Int', 'cbx_Qsyst', 0, 1, 'Combo', 0, 3, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (116, 'Q_Quality', 'Quality', 40607, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (116, 'Q_Frek_Kak1', 'Quality', 40607, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (117, 'Q_Volt_Kak1', 'Quality', 40609, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 -- memory info (read before a memory download; group MemoryInfo, Minfo)
 INSERT INTO Sett_MX VALUES (200, 'Memo_Size', 'MemoryInfo', 31001, 1, 'Int', 'Reg', 0, 0, NULL, 0, 0, 0, 0, 6, 0, 0, NULL, NULL, NULL, NULL, 10, 0, 0, 0, 0, 0, 1, 0, 1);
 INSERT INTO Sett_MX VALUES (201, 'RTClock', 'MemoryInfo', 31002, 4, 'Int', 'DateTimeM', 0, 0, NULL, 0, 0, 0, 0, 6, 0, 0, NULL, NULL, NULL, NULL, 10, 0, 0, 0, 0, 0, 1, 0, 1);
@@ -439,13 +440,14 @@ CREATE TABLE Q_Params ("Index" INTEGER, Key TEXT, "Group" TEXT, Standard INTEGER
   SettKey TEXT, LimitKey TEXT, ReferenceKey1 TEXT, ReferenceKey2 TEXT, ChartKey TEXT,
   TableStyle INTEGER, Flagging BIT, Statistics INTEGER, Percent BIT, Bipolar BIT,
   Phase3 BIT, ShowPercent TEXT, UnitKey TEXT, ShowAbs TEXT, ShowCode BIT, P100 REAL);
-INSERT INTO Q_Params VALUES (1, '71', 'Freq', 0, 164, 5, 71, 71, 11, 0, 'Q_Quality', 'Q_Frequency', NULL, NULL, 'Freq', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
-INSERT INTO Q_Params VALUES (2, '75', 'Volt', 0, 164, 1, 75, 75, 13, 0, 'Q_Quality', 'Q_Quality', NULL, NULL, 'Volt', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
+INSERT INTO Q_Params VALUES (1, '71', 'Freq', 0, 164, 5, 71, 71, 11, 0, 'Q_Frek_Kak1', 'Q_Frequency', NULL, NULL, 'f1', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
+INSERT INTO Q_Params VALUES (2, '75', 'Volt', 0, 164, 1, 75, 75, 13, 0, 'Q_Volt_Kak1', 'Q_Volt_Kak1', NULL, NULL, 'U1', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
 
 -- Default power-quality limits per standard (Default_0..3 per Q_System value).
 CREATE TABLE Q_Defaults ("Index" INTEGER, Standard INTEGER, Key TEXT, Flag TEXT, Validate BIT,
   Default_0 TEXT, Default_1 TEXT, Default_2 TEXT, Default_3 TEXT);
-INSERT INTO Q_Defaults VALUES (1, 0, 'Q_Quality', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
+INSERT INTO Q_Defaults VALUES (1, 0, 'Q_Frek_Kak1', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
+INSERT INTO Q_Defaults VALUES (4, 0, 'Q_Volt_Kak1', NULL, 1, '251C0002', '251C0002', '251C0002', '251C0002');
 INSERT INTO Q_Defaults VALUES (2, 0, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
 INSERT INTO Q_Defaults VALUES (3, 0, 'Q_Frequency', NULL, 1, '0000', '0000', '0000', '0000');
 

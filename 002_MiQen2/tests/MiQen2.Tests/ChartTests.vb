@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Windows.Forms.DataVisualization.Charting
 
 ''' <summary>
-''' View › Graphical analysis (issue 8): the program's recorder chart page on a .dd2's recorder part,
+''' View › Graphical analysis (issue 8): the program's recorder and quality chart pages on a .dd2's parts,
 ''' drawn through the chart stand-in.
 ''' </summary>
 Public Class ChartTests
@@ -44,5 +44,25 @@ Public Class ChartTests
                 Assert.True(Colours.Count > 3, Colours.Count & " colours")
             End Using
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheQualityChartPageShowsTheReportOfTheWeek()
+        Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Quality.dd2"))))
+        Dim Part As clsMemoryPart = MyAnalyzes.Parts("8")
+        Dim Page As New objChartPageQuality("8", Part.TableName, "", MyAnalyzes.TypeOM, "", "", "", CDate(Part.ReportInfo.FirstDate), CDate(Part.ReportInfo.LastDate))
+        Page.RefreshCharts(Global.MiQen2.My.MyProject.Forms.frmAnalize.PageQuality.QualityReports.GetKey(0), DateInterval.WeekOfYear)
+
+        ' A bar is the required quality (green when met) and the rest of the measured share stacked on it.
+        Dim Charts = Descendants(Page).OfType(Of Chart).ToDictionary(Function(c) c.Name)
+        With Charts("Frequency")
+            Assert.Equal({99.0, 1.0}, .Series.Select(Function(s) s.Points(0).YValues(0)))
+            Assert.Equal(Color.LimeGreen, .Series(0).Points(0).Color)
+            ' The scale starts one 5 % step below the lowest share.
+            Assert.Equal(90.0, .ChartAreas(0).AxisY.Minimum)
+        End With
+        With Charts("VoltQ1")
+            Assert.Equal({99.5, 100.5, 101.5}, .Series(0).Points.Select(Function(p, i) p.YValues(0) + .Series(1).Points(i).YValues(0)))
+        End With
     End Sub
 End Class

@@ -29,7 +29,7 @@ Public Class StartupTests
         Assert.Equal("ID_QM_VOLTAGE", MySMA.Measurements("100").ID_QM)
         Assert.Equal("Hex", MySMA.SimulationData.ValueHex("U_1").SimulationFlag)
         Assert.True(MySMA.SettingNames.ContainsKey("I_Comm"))
-        Assert.True(MySMA.QualityDefaults("0").DefaultSettings.ContainsKey("Q_Quality"))
+        Assert.True(MySMA.QualityDefaults("0").DefaultSettings.ContainsKey("Q_Frek_Kak1"))
     End Sub
 
     ''' <summary>
