@@ -441,7 +441,7 @@ Public Class PqdifWriter
     End Function
 
     Private Shared Function Padded(ByVal e As Element) As Integer
-        Return (Size(e) + 3) \ 4 * 4
+        Return ((Size(e) + 3) \ 4) * 4
     End Function
 
     ''' <summary>

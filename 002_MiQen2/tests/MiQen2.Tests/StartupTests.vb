@@ -8,7 +8,7 @@ Public Class StartupTests
     ''' <summary>
     ''' The loads add to MySMA and throw on a second run, so they run once, in Startup's order.
     ''' </summary>
-    Private Shared Sub LoadOnce()
+    Friend Shared Sub LoadOnce()
         If Loaded Then Exit Sub
         GetAppConstants()
         LoadDevices()
