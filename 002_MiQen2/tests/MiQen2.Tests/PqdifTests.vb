@@ -1,9 +1,6 @@
-Imports MiQen2.OleDb
-
 ''' <summary>
-''' PQDIF export (objDataExport with FileType.PQDif → objPqdifExporter → the writer CreateObject
-''' makes) of the recorder part of a .dd2 opened as the program opens one; the file is read back
-''' with the small IEEE 1159.3 reader below.
+''' Export › PQDIF (objDataExport → objPqdifExporter → the writer its CreateObject makes) of a .dd2
+''' recorder part, read back with the small IEEE 1159.3 reader below.
 ''' </summary>
 Public Class PqdifTests
 
@@ -14,82 +11,44 @@ Public Class PqdifTests
     Private Const tagChannelDefns As String = "b48d858d-f5f5-11cf-9d89-0080c72e70a3"
     Private Const tagOneChannelDefn As String = "b48d858e-f5f5-11cf-9d89-0080c72e70a3"
     Private Const tagChannelName As String = "b48d8590-f5f5-11cf-9d89-0080c72e70a3"
-    Private Const tagQuantityMeasuredID As String = "c690e872-f755-11cf-9d89-0080c72e70a3"
     Private Const tagChannelInstances As String = "3d786f91-f76e-11cf-9d89-0080c72e70a3"
     Private Const tagOneChannelInst As String = "3d786f92-f76e-11cf-9d89-0080c72e70a3"
-    Private Const tagChannelDefnIdx As String = "b48d858f-f5f5-11cf-9d89-0080c72e70a3"
     Private Const tagSeriesInstances As String = "3d786f93-f76e-11cf-9d89-0080c72e70a3"
     Private Const tagOneSeriesInstance As String = "3d786f94-f76e-11cf-9d89-0080c72e70a3"
     Private Const tagSeriesValues As String = "3d786f99-f76e-11cf-9d89-0080c72e70a3"
     Private Const tagSeriesShareChannelIdx As String = "8973861f-f1c3-11cf-9d89-0080c72e70a3"
 
     ''' <summary>
-    ''' An MX350 .dd2 whose recorder A holds U1 and I1 (codes 1 and 4, average) every 15 minutes,
-    ''' written with the program's CreateDatabase and opened as OpenDataFile opens it.
+    ''' Recorder A of the test .dd2 (U1, U2, U3 and f every hour, 96 records) exported as File ›
+    ''' Export leaves it: one data source with the four channels, its monitor settings and one
+    ''' observation holding the shared time axis and each channel's values.
     ''' </summary>
-    Private Shared Sub OpenRecorderFile(ByVal Folder As String)
-        StartupTests.LoadOnce()
-        If MySMA.PqdifTagIDs Is Nothing Then MySMA.PqdifTagIDs = New objPqdifTagIDs()
-        Dim FileName As String = IO.Path.Combine(Folder, "Recorder.dd2")
-        Assert.True(BazaDevices.CreateDatabase("MX350", FileName, True, True, #3/1/2024 12:00:00 PM#))
-        Using Db As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
-            Db.Open()
-            For Each Statement In {"INSERT INTO [Setting] VALUES ('I_SoftVer','0069')", "INSERT INTO [Setting] VALUES ('M_Count_A','0002')",
-                             "INSERT INTO [Setting] VALUES ('M_Time_A','000F')", "INSERT INTO [Setting] VALUES ('M_Rec_A1','00010004')",
-                             "INSERT INTO [Setting] VALUES ('M_Rec_A2','00040004')",
-                             "CREATE TABLE [RecordsA] ([T_Stamp] SMALLDATETIME, [Record1] DOUBLE, [Record2] DOUBLE)",
-                             "INSERT INTO [RecordsA] VALUES (#03/01/2024 10:00:00#, 230.5, 231.5)",
-                             "INSERT INTO [RecordsA] VALUES (#03/01/2024 10:15:00#, 229.25, 232.25)",
-                             "INSERT INTO [RecordsA] VALUES (#03/01/2024 10:30:00#, 228, 233)"}
-                Call New OleDbCommand(Statement, Db).ExecuteNonQuery()
-            Next
-        End Using
-        ' OpenDataFile's steps for a recorder part, without its windows and messages.
-        MyAnalyzes.Parts.Clear()
-        MyAnalyzes.TypeOM = "MX350"
-        MyAnalyzes.MemoryType = MySMA.Devices("MX350").Memory
-        MyAnalyzes.DbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
-        MyAnalyzes.DbConnection.Open()
-        MyAnalyzes.MemorySett.ReadSettingsFromDatabase(MyAnalyzes.DbConnection, "MX350", "Memory", Decode_SoftVer(&H69))
-        MyAnalyzes.DateFunctions = New objDateFunctions(MyAnalyzes.MemoryType, Year(Now))
-        Dim Part As New clsMemoryPart(MyAnalyzes, "1", 1, 0, 0, 0, CInt(MyAnalyzes.MemorySett.Settings("M_Time_A").Text), 0, 0, 0, 0, False)
-        MyAnalyzes.Parts.Add("1", Part)
-        Part.GetRecordedParameters()
-        Part.ReportInfo = New objReportPartInfo(Part.TableName, Part.PartType, MyAnalyzes.DbConnection)
-        MyAnalyzes.DbConnection.Close()
-        MyAnalyzes.FileName = FileName
-    End Sub
-
     <Fact>
     Public Sub PqdifExport_WritesTheRecorderChannelsAndValues()
-        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "pqdif-" & Guid.NewGuid().ToString("N"))).FullName
-        OpenRecorderFile(Folder)
-        Dim Part As clsMemoryPart = MyAnalyzes.Parts("1")
-        Part.CheckedForExport = True
+        Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Pqdif.dd2"))))
+        For Each Part In MyAnalyzes.Parts
+            Part.Value.CheckedForExport = Part.Key = "1"
+        Next
         With MyAnalyzes.InfoExport
-            .FileType = FileType.PQDif
-            .FileName = IO.Path.Combine(Folder, "Recorder.pqd")
-            .StartDate = #3/1/2024#
-            .EndDate = #3/1/2024#
+            .FileType = FileType.PQDif : .FileName = DataFileTests.TempFile("Recorder.pqd") : .StartDate = #3/1/2024# : .EndDate = #3/4/2024#
         End With
+        IO.File.Delete(MyAnalyzes.InfoExport.FileName)
 
-        Call New objDataExport(MyAnalyzes, False).Export()
+        Datoteka.ExportAnalyzes()
 
         Dim Records = ReadRecords(MyAnalyzes.InfoExport.FileName)
         Assert.Equal({tagContainer, tagRecDataSource, tagRecMonitorSettings, tagRecObservation}, Records.Select(Function(r) r.Key))
-        Dim Names = Records.Single(Function(r) r.Key = tagRecDataSource).Value.Find(tagChannelDefns).All(tagOneChannelDefn).Select(Function(c) c.Find(tagChannelName).Text()).ToList()
-        Assert.Equal({"U1", "I1"}, Names)
+        Dim Names = Records(1).Value.Find(tagChannelDefns).All(tagOneChannelDefn).Select(Function(c) c.Find(tagChannelName).Text())
+        Assert.Equal({"U1", "U2", "U3", "Frequency"}, Names)
 
-        Dim Channels = Records.Single(Function(r) r.Key = tagRecObservation).Value.Find(tagChannelInstances).All(tagOneChannelInst)
-        Assert.Equal(2, Channels.Count)
-        ' Each channel holds the shared time axis (seconds) and the part's column.
-        Dim First = Channels(0).Find(tagSeriesInstances).All(tagOneSeriesInstance)
-        Assert.Equal({0.0, 900.0, 1800.0}, First(0).Find(tagSeriesValues).Reals())
-        Assert.Equal({230.5, 229.25, 228.0}, First(1).Find(tagSeriesValues).Reals())
-        Dim Second = Channels(1).Find(tagSeriesInstances).All(tagOneSeriesInstance)
-        Assert.Equal(0, Second(0).Find(tagSeriesShareChannelIdx).UInt())
-        Assert.Equal({231.5, 232.25, 233.0}, Second(1).Find(tagSeriesValues).Reals())
-        IO.Directory.Delete(Folder, True)
+        Dim Channels = Records(3).Value.Find(tagChannelInstances).All(tagOneChannelInst).Select(Function(c) c.Find(tagSeriesInstances).All(tagOneSeriesInstance)).ToList()
+        Assert.Equal(4, Channels.Count)
+        ' The first channel holds the time axis in seconds; the others share it.
+        Assert.Equal(Enumerable.Range(0, 96).Select(Function(i) i * 3600.0), Channels(0)(0).Find(tagSeriesValues).Reals())
+        Assert.Equal(Enumerable.Range(0, 96).Select(Function(i) 230.0 + i / 10), Channels(0)(1).Find(tagSeriesValues).Reals())
+        Assert.Equal(0, Channels(1)(0).Find(tagSeriesShareChannelIdx).UInt())
+        Assert.Equal(Enumerable.Repeat(231.0, 96), Channels(1)(1).Find(tagSeriesValues).Reals())
+        Assert.Equal(Enumerable.Range(0, 96).Select(Function(i) 50.0 - i / 1000), Channels(3)(1).Find(tagSeriesValues).Reals())
     End Sub
 
     ''' <summary>
