@@ -170,10 +170,9 @@ INSERT INTO Sett_MX VALUES (43, 'E_MaxDem', 'Display', 40151, 2, 'Int', 'MaxDem7
 -- date and time
 INSERT INTO Sett_MX VALUES (50, 'S_DateTime', 'DateTime', 40141, 4, 'Int', 'DateTime', 1, 1, 'S_Dtime', 0, 0, 0, 1, 6, 0, 0, NULL, NULL, NULL, NULL, 4, 1, 0, 0, 0, 0, 0, 0, 1);
 -- general texts
-INSERT INTO Sett_MX VALUES (60, 'S_Desc1', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
--- a memory reading of memory type 2 stores the description as S_Desc5 (objPageReport)
-INSERT INTO Sett_MX VALUES (64, 'S_Desc5', 'General', 40161, 20, 'Str', 'Text', 0, 0, NULL, 0, 40, 0, 0, 16, 0, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (61, 'S_Desc2', 'General', 40181, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
+-- memory type 2: S_Desc5 is the description, S_Desc1 the location (objPageReport)
+INSERT INTO Sett_MX VALUES (60, 'S_Desc5', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (61, 'S_Desc1', 'General', 40181, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (62, 'S_GsmNo', 'General', 40201, 10, 'Str', 'GsmNo', 0, 1, 'S_TxtCmb', 0, 20, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (117, 'Q_Limit', 'Quality', 40620, 2, 'Int', 'Q_Limit', 0, 1, 'S_Txt2', 0, 100, 2, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 -- passwords

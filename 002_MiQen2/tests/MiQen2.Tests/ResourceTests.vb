@@ -86,4 +86,14 @@ Public Class ResourceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EveryNameOfTheDeviceDatabaseHasAText()
+        LoadOnce()
+        Assert.All(MySMA.SettingNames, Sub(Sett) Assert.False(String.IsNullOrEmpty(Sett.Value.Name) Or String.IsNullOrEmpty(Sett.Value.ToolTipText), Sett.Key))
+        Assert.All(MySMA.Measurements, Sub(Meas) Assert.False(String.IsNullOrEmpty(Meas.Value.Name) Or String.IsNullOrEmpty(Meas.Value.ShortName), Meas.Key))
+        Assert.All(MySMA.MeasurGroups, Sub(Group) Assert.False(String.IsNullOrEmpty(Group.Value.Name), Group.Key))
+        For Each Combo As Dictionary(Of String, ComboItem) In MySMA.ComboSettings
+            Assert.All(Combo.Values, Sub(Item) Assert.False(String.IsNullOrEmpty(Item.Text), Item.Key.ToString))
+        Next
+    End Sub
 End Class
