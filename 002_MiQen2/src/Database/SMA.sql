@@ -64,7 +64,7 @@
 --       40502        memory format: bit n-1 formats part n           (gama Memory_Clear)
 --       40601        quality standard (0); 40602 quality period (weeks); 40603 frequency (0 = 50 Hz);
 --       40604        nominal voltage (V); 40605 quality connection; 40606 quality system (0..3);
---       40607-40608  required quality: % * 100, period
+--       40607-40608  required quality of the frequency: % * 100, period; 40609-40610 the same of the voltage
 --   Parameters (RAO, used by alarms, recorder, analogue output, display): 1 U1, 2 U2, 3 U3, 4 I1,
 --   5 I2, 6 I3, 7 P, 8 f.
 
@@ -170,10 +170,9 @@ INSERT INTO Sett_MX VALUES (43, 'E_MaxDem', 'Display', 40151, 2, 'Int', 'MaxDem7
 -- date and time
 INSERT INTO Sett_MX VALUES (50, 'S_DateTime', 'DateTime', 40141, 4, 'Int', 'DateTime', 1, 1, 'S_Dtime', 0, 0, 0, 1, 6, 0, 0, NULL, NULL, NULL, NULL, 4, 1, 0, 0, 0, 0, 0, 0, 1);
 -- general texts
-INSERT INTO Sett_MX VALUES (60, 'S_Desc1', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
--- a memory reading of memory type 2 stores the description as S_Desc5 (objPageReport)
-INSERT INTO Sett_MX VALUES (64, 'S_Desc5', 'General', 40161, 20, 'Str', 'Text', 0, 0, NULL, 0, 40, 0, 0, 16, 0, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (61, 'S_Desc2', 'General', 40181, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
+-- memory type 2: S_Desc5 is the description, S_Desc1 the location (objPageReport)
+INSERT INTO Sett_MX VALUES (60, 'S_Desc5', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (61, 'S_Desc1', 'General', 40181, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (62, 'S_GsmNo', 'General', 40201, 10, 'Str', 'GsmNo', 0, 1, 'S_TxtCmb', 0, 20, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (117, 'Q_Limit', 'Quality', 40620, 2, 'Int', 'Q_Limit', 0, 1, 'S_Txt2', 0, 100, 2, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 -- passwords
@@ -202,7 +201,8 @@ INSERT INTO Sett_MX VALUES (112, 'Q_Frequency', 'Quality', 40603, 1, 'Int', 'cbx
 INSERT INTO Sett_MX VALUES (113, 'Q_Voltage', 'Quality', 40604, 1, 'Int', 'Reg', 0, 1, 'Text', 50, 1000, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (114, 'Q_Connect', 'Quality', 40605, 1, 'Int', 'cbx_QConnV', 0, 1, 'Combo', 0, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (115, 'Q_System', 'Quality', 40606, 1, 'Int', 'cbx_Qsyst', 0, 1, 'Combo', 0, 3, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (116, 'Q_Quality', 'Quality', 40607, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (116, 'Q_Frek_Kak1', 'Quality', 40607, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (117, 'Q_Volt_Kak1', 'Quality', 40609, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 -- memory info (read before a memory download; group MemoryInfo, Minfo)
 INSERT INTO Sett_MX VALUES (200, 'Memo_Size', 'MemoryInfo', 31001, 1, 'Int', 'Reg', 0, 0, NULL, 0, 0, 0, 0, 6, 0, 0, NULL, NULL, NULL, NULL, 10, 0, 0, 0, 0, 0, 1, 0, 1);
 INSERT INTO Sett_MX VALUES (201, 'RTClock', 'MemoryInfo', 31002, 4, 'Int', 'DateTimeM', 0, 0, NULL, 0, 0, 0, 0, 6, 0, 0, NULL, NULL, NULL, NULL, 10, 0, 0, 0, 0, 0, 1, 0, 1);
@@ -444,13 +444,14 @@ CREATE TABLE Q_Params ("Index" INTEGER, Key TEXT, "Group" TEXT, Standard INTEGER
   SettKey TEXT, LimitKey TEXT, ReferenceKey1 TEXT, ReferenceKey2 TEXT, ChartKey TEXT,
   TableStyle INTEGER, Flagging BIT, Statistics INTEGER, Percent BIT, Bipolar BIT,
   Phase3 BIT, ShowPercent TEXT, UnitKey TEXT, ShowAbs TEXT, ShowCode BIT, P100 REAL);
-INSERT INTO Q_Params VALUES (1, '71', 'Freq', 0, 164, 5, 71, 71, 11, 0, 'Q_Quality', 'Q_Frequency', NULL, NULL, 'Freq', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
-INSERT INTO Q_Params VALUES (2, '75', 'Volt', 0, 164, 1, 75, 75, 13, 0, 'Q_Quality', 'Q_Quality', NULL, NULL, 'Volt', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
+INSERT INTO Q_Params VALUES (1, '71', 'Freq', 0, 164, 5, 71, 71, 11, 0, 'Q_Frek_Kak1', 'Q_Frequency', NULL, NULL, 'f1', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
+INSERT INTO Q_Params VALUES (2, '75', 'Volt', 0, 164, 1, 75, 75, 13, 0, 'Q_Volt_Kak1', 'Q_Volt_Kak1', NULL, NULL, 'U1', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
 
 -- Default power-quality limits per standard (Default_0..3 per Q_System value).
 CREATE TABLE Q_Defaults ("Index" INTEGER, Standard INTEGER, Key TEXT, Flag TEXT, Validate BIT,
   Default_0 TEXT, Default_1 TEXT, Default_2 TEXT, Default_3 TEXT);
-INSERT INTO Q_Defaults VALUES (1, 0, 'Q_Quality', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
+INSERT INTO Q_Defaults VALUES (1, 0, 'Q_Frek_Kak1', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
+INSERT INTO Q_Defaults VALUES (4, 0, 'Q_Volt_Kak1', NULL, 1, '251C0002', '251C0002', '251C0002', '251C0002');
 INSERT INTO Q_Defaults VALUES (2, 0, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
 INSERT INTO Q_Defaults VALUES (3, 0, 'Q_Frequency', NULL, 1, '0000', '0000', '0000', '0000');
 
