@@ -12,7 +12,7 @@ Public Class frmMemoryInfoRead
         DisableComboChangeEvent = False
         ' Adding a page to TabControlHidden removes it from TabControl1, so this empties
         ' TabControl1. The pages allowed for this device are then re-added in display order.
-        For Each X As Object In TabControl1.TabPages
+        For Each X As Object In TabControl1.TabPages.Cast(Of TabPage).ToArray()
             TabControlHidden.TabPages.Add(X)
         Next
 

@@ -52,6 +52,9 @@ Public Class frmStatusDownload
     End Sub
 
     Private Sub CloseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseButton.Click
+        ' Ends the modal showing too: under Mono, Close alone leaves a dialog open that was first
+        ' shown modeless.
+        Me.DialogResult = DialogResult.Cancel
         Me.Close()
         MDIForm1.BringToFront()
     End Sub

@@ -19,7 +19,7 @@ reply = 1024-byte display image) and 'L' (unit 0 + 8-character serial with '?' w
 wrapping 3/4/6/16).
 
 Start: python3 stubs/instrument/instrument.py [--db SMA.sql] [--type MX350] [--tcp 5020 ...]
-       [--serial /tmp/miqen2/ttyInstr] [--udp-port 33333] [--address 33] [--serial-no 12345678]
+       [--serial /tmp/miqen2/ttyInstr] [--udp-port 33333] [--address 33] [--serial-no 00012345]
        [--pass1 AAAA --pass2 AAAA]    (see stubs/instrument/start.sh)
 """
 import argparse
@@ -866,7 +866,7 @@ def main():
     ap.add_argument('--udp-host', default='127.0.0.1')
     ap.add_argument('--short-udp', action='store_true', help='answer discovery with the 104-byte form')
     ap.add_argument('--address', type=int, default=33)
-    ap.add_argument('--serial-no', default='12345678')
+    ap.add_argument('--serial-no', default='00012345')
     ap.add_argument('--sw-version', type=int, default=105)
     ap.add_argument('--hw-version', type=int, default=100)
     ap.add_argument('--pass1', default='AAAA', help='level 1 password, AAAA = none')

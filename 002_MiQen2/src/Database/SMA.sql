@@ -51,7 +51,7 @@
 --       40151-40152  maximum demand: interval (min), mode
 --       40161-40180  description, 40 characters (gama Desc_Reg/Desc_Len)
 --       40181-40200  location, 40 characters    (gama Loc_Reg/Loc_Len)
---       40201-40210  GSM number, 20 characters; 40211-40230 user text, 40 characters
+--       40241-40250  GSM number, 20 characters; 40620-40621 voltage limits (Q_Limit)
 --       40301-40302  password entry, 4 letters; writing the right one unlocks (gama Pass_Write, FC16)
 --       40303-40304  password level 1; 40305-40306 password level 2 (4 letters, "AAAA" = none)
 --       40350        alarm enable bits (bit n-1 = alarm n); 40351-40353 alarm 1, 40354-40356 alarm 2:
@@ -173,7 +173,7 @@ INSERT INTO Sett_MX VALUES (50, 'S_DateTime', 'DateTime', 40141, 4, 'Int', 'Date
 -- memory type 2: S_Desc5 is the description, S_Desc1 the location (objPageReport)
 INSERT INTO Sett_MX VALUES (60, 'S_Desc5', 'General', 40161, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (61, 'S_Desc1', 'General', 40181, 20, 'Str', 'Text', 0, 1, 'Text', 0, 40, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (62, 'S_GsmNo', 'General', 40201, 10, 'Str', 'GsmNo', 0, 1, 'S_TxtCmb', 0, 20, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
+INSERT INTO Sett_MX VALUES (62, 'S_GsmNo', 'General', 40241, 10, 'Str', 'GsmNo', 0, 1, 'S_TxtCmb', 0, 20, 0, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 5, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (117, 'Q_Limit', 'Quality', 40620, 2, 'Int', 'Q_Limit', 0, 1, 'S_Txt2', 0, 100, 2, 1, 16, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 -- passwords
 INSERT INTO Sett_MX VALUES (70, 'P_Pass1', 'Security', 40303, 2, 'Str', 'Password', 0, 1, 'S_Pass', 0, 4, 0, 1, 16, 0, 0, NULL, NULL, NULL, NULL, 6, 1, 0, 0, 0, 0, 0, 0, 1);

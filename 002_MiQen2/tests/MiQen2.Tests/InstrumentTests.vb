@@ -86,7 +86,7 @@ Public Class InstrumentTests
         Refresh("RefreshButton")
 
         Assert.Equal("MX350", MyDevices.ActiveDeviceOnComm.Type)
-        Assert.Equal("12345678", MyDevices.ActiveDeviceOnComm.SerNo)
+        Assert.Equal("00012345", MyDevices.ActiveDeviceOnComm.SerNo)
         Assert.Equal("MX350", Forms.MDIForm1.lblDevice.Text)
     End Sub
 
@@ -149,7 +149,7 @@ Public Class InstrumentTests
         Answerer.Stop()
 
         Assert.Empty(Messages)
-        Dim Found As objPropertiesIP = MyExplorer.SearchResults("12345678")
+        Dim Found As objPropertiesIP = MyExplorer.SearchResults("00012345")
         Assert.Equal("MX350", Found.Type)
         Assert.Equal(MyComms.ComObj("IP").IP_Port, CStr(Found.IpPort))
     End Sub
@@ -166,11 +166,11 @@ Public Class InstrumentTests
 
         Answerer.Start()
         Komunikacija.BrowseIP()
-        Komunikacija.AssignIP(MyExplorer.SearchResults("12345678").MAC, "127.0.0.1", CStr(NewPort), False)
+        Komunikacija.AssignIP(MyExplorer.SearchResults("00012345").MAC, "127.0.0.1", CStr(NewPort), False)
         Answerer.Stop()
 
         Assert.Empty(Messages)
-        Assert.Equal(CStr(NewPort), CStr(MyExplorer.SearchResults("12345678").IpPort))
+        Assert.Equal(CStr(NewPort), CStr(MyExplorer.SearchResults("00012345").IpPort))
         Using Client As New Net.Sockets.TcpClient("127.0.0.1", NewPort)
         End Using
     End Sub
