@@ -164,8 +164,9 @@ Public Class frmNaprave
     Private Delegate Sub AddToListDelegate(ByVal ListItem As ListViewItem)
     Private Sub AddToList(ByVal ListItem As ListViewItem)
 
-        If lstSearch.InvokeRequired Then
-            lstSearch.Invoke(New AddToListDelegate(AddressOf AddToList), New Object() {ListItem})
+        ' Asked of the form: a list whose handle is not made yet reports no Invoke needed.
+        If Me.InvokeRequired Then
+            Me.Invoke(New AddToListDelegate(AddressOf AddToList), New Object() {ListItem})
         Else
             ' A device already listed updates only its colour and communication column
             ' (SubItems(4)). Description and location keep their first values.

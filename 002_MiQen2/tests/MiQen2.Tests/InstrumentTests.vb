@@ -69,8 +69,7 @@ Public Class InstrumentTests
                 Forms.frmGeslo.txtGeslo.Text = PasswordToType
                 Forms.frmGeslo.OK_Button.PerformClick()
             ElseIf F Is Forms.frmStatusDownload AndAlso F.Modal Then
-                ' Its Close button's Me.Close() leaves this form open under Mono.
-                F.DialogResult = DialogResult.OK
+                F.GetType.GetMethod("CloseButton_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {F, EventArgs.Empty})
             ElseIf F.GetType.Name = "MessageBoxForm" Then
                 ' Mono's message box draws its text itself and keeps it in a private field.
                 Dim TextField = F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -78,6 +77,27 @@ Public Class InstrumentTests
                 F.Close()
             End If
         Next
+    End Sub
+
+    <Fact>
+    Public Sub PickingAFavouriteConnectsThroughIt()
+        Connect()
+        Dim Fav As New FavCommPortObj With {.CommPort = (New CommPortobjClone).Clone(MyComms.ComObj("IP")), .DeviceDescription = "Stand-in"}
+        Fav.CommPort.DeviceAddress = "33"
+        Forms.MDIForm1.txtAddress.Text = "1"
+        MyComms.ComObj("IP").IP_Port = "1"
+        With Forms.MDIForm1
+            .RefreshFavorites = False
+            .cmbFavorites.Items.Clear()
+            .cmbFavorites.Items.Add(Fav)
+            .RefreshFavorites = True
+            Answerer.Start()
+            .cmbFavorites.SelectedIndex = 0
+            Answerer.Stop()
+            Assert.Equal("33", .txtAddress.Text)
+        End With
+        Assert.Equal(Fav.CommPort.IP_Port, MyComms.ComObj("IP").IP_Port)
+        Assert.Equal("00012345", MyDevices.ActiveDeviceOnComm.SerNo)
     End Sub
 
     <Fact>
