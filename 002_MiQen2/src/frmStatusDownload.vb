@@ -51,10 +51,13 @@ Public Class frmStatusDownload
 
     End Sub
 
+    ' Shown modally after a modeless showing, Mono's ShowDialog disables this form together with
+    ' the other open forms; the dialog itself must stay usable.
+    Private Sub frmStatusDownload_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Visible And Modal Then Enabled = True
+    End Sub
+
     Private Sub CloseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseButton.Click
-        ' Ends the modal showing too: under Mono, Close alone leaves a dialog open that was first
-        ' shown modeless.
-        Me.DialogResult = DialogResult.Cancel
         Me.Close()
         MDIForm1.BringToFront()
     End Sub

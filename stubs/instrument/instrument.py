@@ -333,7 +333,7 @@ class Instrument:
                     self.regs[comm + 1 + i] = v
         self.put('K_Adr_IP', [127 << 8 | 0, 0 << 8 | 1])
         self.put('K_Port_IP', [a.tcp[0] if a.tcp else 502])
-        for key, text in (('S_Desc1', a.description), ('S_Desc2', a.location)):
+        for key, text in (('S_Desc5', a.description), ('S_Desc1', a.location)):
             s = self.setting(key)
             if s:
                 self.put(key, text_regs(text, int(s['Len'])))

@@ -7,7 +7,8 @@
 #   COM_PORT (default /dev/ttyUSB90, listed by Mono's GetPortNames; else $RUN_DIR/ttyV0),
 #   UDP_PORT (33333); further arguments go to instrument.py (e.g. --pass1 ABCD --pass2 WXYZ).
 # It also sets the program's Options value BrowseAddress to 127.0.0.1 in Mono's registry
-# (~/.mono/registry), so that Ethernet browse and assign go to this machine, not the broadcast.
+# (~/.mono/registry), so that Ethernet browse and assign go to this machine, not the broadcast,
+# and, where no link is saved yet, points the program's IP link at the stand-in.
 HERE=$(cd "$(dirname "$0")" && pwd)
 RUN_DIR=${RUN_DIR:-/tmp/miqen2-instrument}
 TCP_PORTS=${TCP_PORTS:-"5020 5502"}
@@ -41,17 +42,25 @@ python3 "$HERE/instrument.py" --tcp $TCP_PORTS --udp-port "$UDP_PORT" --serial "
 echo $! > "$RUN_DIR/instrument.pid"
 i=0; while ! grep -q ready "$RUN_DIR/instrument.out" 2>/dev/null && [ $i -lt 50 ]; do sleep 0.1; i=$((i+1)); done
 
-python3 - "$HOME/.mono/registry/CurrentUser/software/miqen2/options/values.xml" <<'PY'
+python3 - "$HOME/.mono/registry/CurrentUser/software/miqen2" "$(echo $TCP_PORTS | cut -d' ' -f2)" <<'PY'
 import os, sys, xml.etree.ElementTree as ET
-path = sys.argv[1]
-os.makedirs(os.path.dirname(path), exist_ok=True)
-root = ET.parse(path).getroot() if os.path.exists(path) else ET.Element('values')
-for v in root.findall("value[@name='BrowseAddress']"):
-    root.remove(v)
-ET.SubElement(root, 'value', name='BrowseAddress', type='string').text = '127.0.0.1'
-ET.ElementTree(root).write(path)
+key, port = sys.argv[1], sys.argv[2]
+def put(sub, values, keep):
+    path = os.path.join(key, sub, 'values.xml')
+    if keep and os.path.exists(path):
+        return                      # the user's own link settings stay
+    os.makedirs(os.path.dirname(path), exist_ok=True)
+    root = ET.parse(path).getroot() if os.path.exists(path) else ET.Element('values')
+    for name, value in values:
+        for v in root.findall("value[@name='%s']" % name):
+            root.remove(v)
+        ET.SubElement(root, 'value', name=name, type='string').text = value
+    ET.ElementTree(root).write(path)
+put('options', [('BrowseAddress', '127.0.0.1')], False)
+# A first start finds the IP link pointed at this stand-in (Modbus TCP, address 33).
+put('comm/ip', [('IP_Address', '127.0.0.1'), ('IP_Port', port), ('IP_Protocol', '2'), ('IP_Delay', '0')], True)
+put('comm', [('SelectedComm', 'IP'), ('DeviceAddress', '33')], True)
 PY
-
 echo "instrument stand-in running (log $RUN_DIR/instrument.log)"
 echo "  IP link:     127.0.0.1, port $(echo $TCP_PORTS | cut -d' ' -f1) (protocol 1, RTU frame) or $(echo $TCP_PORTS | cut -d' ' -f2) (protocol 2, Modbus TCP); address 33"
 echo "  serial link: port $COM_PORT; run the program with LD_PRELOAD=$SHIM"
