@@ -152,15 +152,16 @@ class Display:
             x += 8
 
     def frame(self):
-        """8 bands of 128 column bytes; bit b of a byte is line b of the band (as MBkeyLCD reads)."""
+        """8 bands of 128 column bytes, as MBkeyLCD and DecodeImage turn them into the picture:
+        bit 7 of a byte is the top line of its band, and the last byte is the leftmost column."""
         out = bytearray(1024)
         for band in range(8):
             for col in range(128):
                 v = 0
                 for bit in range(8):
                     if self.px[band * 8 + bit][col]:
-                        v |= 1 << bit
-                out[band * 128 + col] = v
+                        v |= 0x80 >> bit
+                out[band * 128 + 127 - col] = v
         return bytes(out)
 
 
