@@ -117,7 +117,7 @@ Public Class InstrumentTests
 
         Assert.Equal("MX350", MySettings.Info.DeviceTypeOM)
         Assert.Equal("230", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
-        Assert.Equal("Stand-in instrument", Trim(MySettings.Settings("S_Desc1").Text))
+        Assert.Equal("Stand-in instrument", Trim(MySettings.Settings("S_Desc5").Text))
         Assert.Empty(Messages)
     End Sub
 
