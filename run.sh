@@ -15,5 +15,7 @@ trap 'kill "${pids[@]}" 2>/dev/null; bash "$top/stubs/instrument/start.sh" stop'
 top=$PWD
 export LD_PRELOAD=/tmp/miqen2-instrument/libptyshim.so
 export PATH="$PWD/stubs/bin:$PATH"
+# Find USB lists the instrument stand-in's serial port as the measuring device.
+export MIQEN2_SERIAL_PORTS=/dev/ttyUSB90
 cd 002_MiQen2/src/bin/Debug/net48
 if [ -n "${DISPLAY:-}" ]; then mono MiQen2.exe "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" mono MiQen2.exe "$@"; fi

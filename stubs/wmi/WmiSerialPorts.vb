@@ -38,6 +38,7 @@ Public Class WmiServices
         For Each Entry In (Environment.GetEnvironmentVariable("MIQEN2_SERIAL_PORTS") & "").Split(";"c)
             Dim Parts = Entry.Split({"="c}, 2)
             If Parts(0).Trim() <> "" AndAlso IO.File.Exists(Parts(0).Trim()) Then
+                Ports.RemoveAll(Function(p) p.DeviceID = Parts(0).Trim())
                 Ports.Add(New WmiSerialPort(Parts(0).Trim(), If(Parts.Length = 2, Parts(1).Trim(), "Measuring Device")))
             End If
         Next
