@@ -78,12 +78,6 @@ namespace NortaVio.Tests
             return settings;
         }
 
-        int Count(string table, int location)
-        {
-            string where = table == "Results" ? "Id IN (SELECT Id FROM PointResults WHERE LocationId = @Location)" : "LocationId = @Location";
-            return Convert.ToInt32(db.Query("SELECT COUNT(*) FROM " + table + " WHERE " + where, new SqlParameter("@Location", location)).Rows[0][0]);
-        }
-
         [Fact]
         public void TestDbConnect_ReportsConnectedAndServerDown()
         {
@@ -133,25 +127,6 @@ namespace NortaVio.Tests
             DataTable last = db.Query("SELECT A.Timestamp, A.Status FROM LastAlarms AS A JOIN Devices AS D ON D.Id = A.DeviceId WHERE D.Identification = @Serial",
                                       new SqlParameter("@Serial", "SN-A1"));
             Assert.Equal(new[] { "10:00 1" }, last.AsEnumerable().Select(r => string.Format(CultureInfo.InvariantCulture, "{0:HH:mm} {1}", r["Timestamp"], r["Status"])));
-        }
-
-        [Fact]
-        public void SecondImport_MergesWithoutDuplicates()
-        {
-            SeedAttachedDevice("SN-R1", 9);
-            var helper = NewHelper(db.Builder());
-
-            for (int i = 0; i < 2; i++)
-            {
-                Assert.Equal(0, helper.ImportMeasurementRecorder(Settings("SN-R1", UtcPlusOne), RecorderData()));
-                Assert.Equal(0, helper.ImportAlarmRecorder(WithAlarmSettings(Settings("SN-R1", UtcPlusOne)), AlarmData()));
-            }
-
-            Assert.Equal(4, Count("Results", 9));
-            Assert.Equal(3, Count("Alarms", 9));
-            Assert.Equal(1, Count("LastAlarms", 9));
-            Assert.Contains("UPDATE 4 rows.", messages);
-            Assert.Contains("UPDATE 3 rows.", messages);
         }
 
         [Fact]

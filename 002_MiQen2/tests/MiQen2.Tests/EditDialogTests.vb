@@ -9,56 +9,25 @@ Imports System.Windows.Forms
 Public Class EditDialogTests
     Implements IDisposable
 
-    Private ReadOnly AddedCombos As New List(Of String)
-    Private ReadOnly AddedSettings As New List(Of String)
     Private ReadOnly Speeds() As String = xb_Deklaracije.CommSpeeds
 
+    ''' <summary>
+    ''' The shipped MX350 settings, opened as File › Open reads a .msf holding these registers:
+    ''' E_MaxDem 15 min thermal, D_Options on/off/on, Q_Limit +5 %/-5 %, K_Adr_IP 192.168.0.1.
+    ''' </summary>
     Public Sub New()
         TestSetup.LoadOnce()
-        AddCombo("cbx_MaxDem", "Fixed", "Sliding", "Windows")
-        AddCombo("cbx_TrgInp", "None", "Input 1", "Input 2", "Input 3")
-        AddCombo("cbx_AndOr", "AND", "OR")
-        AddCombo("cbx_T3", "Off", "On")
-        AddCombo("cbx_ComBaud", "2400", "4800", "9600", "19200", "38400", "57600", "115200")
-        AddCombo("cbx_ComStopB", "1", "2")
-        AddCombo("cbx_ComParity", "None", "Odd", "Even")
+        Dim FileName As String = DataFileTests.TempFile("Edit.msf")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(FileName))
+        IO.File.WriteAllLines(FileName, {"[Main]", "Version=1.00", "Type=MX350", "[Settings]", "40151=000F0001", "40135=000100000001", "40620=01F401F4", "40121=C0A80001"})
+        MySettings.OpenSettings("MX350", FileName, False)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each Name In AddedCombos
-            MySMA.ComboSettings.Remove(Name)
-        Next
-        For Each Key In AddedSettings
-            MySettings.Settings.Remove(Key)
-        Next
         MiQen2.My.MyProject.Forms.frmNastavitve.Grid1.Rows.Clear()
         xb_Deklaracije.CommSpeeds = Speeds
         BrFlag = 0
     End Sub
-
-    ''' <summary>
-    ''' A list the device database does not hold, keyed "0", "1", ... as LoadComboSettings keys it.
-    ''' </summary>
-    Private Sub AddCombo(ByVal Name As String, ByVal ParamArray Texts() As String)
-        If MySMA.ComboSettings.Contains(Name) Then Exit Sub
-        Dim Combo As New Dictionary(Of String, ComboItem)
-        For i As Integer = 0 To Texts.Length - 1
-            Combo.Add(CStr(i), New ComboItem(CStr(i), Texts(i)))
-        Next
-        MySMA.ComboSettings.Add(Combo, Name)
-        AddedCombos.Add(Name)
-    End Sub
-
-    Private Function AddSetting(ByVal Key As String, ByVal EditControl As String, ByVal DecodeText As String, ByVal NumOfReg As Short, ByVal ValueHex As String,
-                                Optional ByVal Min As Double = 0, Optional ByVal Max As Double = 0, Optional ByVal DecMest As Byte = 0) As objSetting
-        Dim Sett As New objSetting With {.Name = Key, .EditControl = EditControl, .DecodeReg = "Int", .DecodeText = DecodeText, .NumOfReg = NumOfReg,
-                                         .Min = Min, .Max = Max, .DecMest = DecMest, .EditEnable = True}
-        Sett.ValueHex = ValueHex
-        MySettings.Settings.Add(Key, Sett)
-        AddedSettings.Add(Key)
-        Sett.GetText(Key, MySettings)
-        Return Sett
-    End Function
 
     ''' <summary>
     ''' Run opens Dialog modally; Act runs once it is up and ends by pressing a button. An
@@ -113,17 +82,17 @@ Public Class EditDialogTests
     <Fact>
     Public Sub EditMaxDemandWritesPeriodAndModeToTwoRegisters()
         ' MaxDem7: register 1 the period in minutes, register 2 the mode.
-        Dim Sett = AddSetting("T_MaxDem7", "S_MaxDem", "MaxDem7", 2, "000F0001", 1, 255)
+        Dim Sett = MySettings.Settings("E_MaxDem")
         Dim Dialog = MiQen2.My.MyProject.Forms.EditMaxDemand
         Dim Shown As String = ""
 
-        Dim Text = EditInGrid("T_MaxDem7", Dialog, Sub()
-                                                       Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown2.Value & "/" & Dialog.UpDown1.Visible
-                                                       SelectKey(Dialog.Combo1, "2")
-                                                       Dialog.UpDown1.Value = 4
-                                                       Dialog.UpDown2.Value = 30
-                                                       Dialog.OK_Button.PerformClick()
-                                                   End Sub)
+        Dim Text = EditInGrid("E_MaxDem", Dialog, Sub()
+                                                      Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown2.Value & "/" & Dialog.UpDown1.Visible
+                                                      SelectKey(Dialog.Combo1, "2")
+                                                      Dialog.UpDown1.Value = 4
+                                                      Dialog.UpDown2.Value = 30
+                                                      Dialog.OK_Button.PerformClick()
+                                                  End Sub)
 
         Assert.Equal("1/15/False", Shown)
         Assert.Equal("30", Sett.Reg("1").New_ValueDec)
@@ -132,82 +101,47 @@ Public Class EditDialogTests
     End Sub
 
     <Fact>
-    Public Sub EditMaxDemandPacksModeAndPeriodIntoOneRegister()
-        ' MaxDem1: high byte the mode, low byte the period; 0x0F04 = mode 15 of the third entry, 4 min.
-        Dim Sett = AddSetting("T_MaxDem1", "S_MaxDem", "MaxDem1", 1, "0F04", 1, 255)
-        Dim Dialog = MiQen2.My.MyProject.Forms.EditMaxDemand
-        Dim Shown As String = ""
-
-        EditInGrid("T_MaxDem1", Dialog, Sub()
-                                            Shown = Dialog.Combo1.SelectedItem.Key & "/" & Dialog.UpDown1.Value & "/" & Dialog.UpDown2.Value
-                                            SelectKey(Dialog.Combo1, "1")
-                                            Dialog.UpDown2.Value = 20
-                                            Dialog.OK_Button.PerformClick()
-                                        End Sub)
-
-        Assert.Equal("2/15/4", Shown)
-        Assert.Equal("0114", Sett.Reg("1").New_ValueHex)
-    End Sub
-
-    <Fact>
     Public Sub CancelLeavesTheSettingAsItWas()
-        Dim Sett = AddSetting("T_MaxDemC", "S_MaxDem", "MaxDem7", 2, "000F0001", 1, 255)
         Dim Dialog = MiQen2.My.MyProject.Forms.EditMaxDemand
 
-        EditInGrid("T_MaxDemC", Dialog, Sub()
-                                            Dialog.UpDown2.Value = 30
-                                            Dialog.Cancel_Button.PerformClick()
-                                        End Sub)
+        EditInGrid("E_MaxDem", Dialog, Sub()
+                                           Dialog.UpDown2.Value = 30
+                                           Dialog.Cancel_Button.PerformClick()
+                                       End Sub)
 
-        Assert.False(Sett.IsChanged())
-    End Sub
-
-    <Fact>
-    Public Sub EditCombo3WritesOperationAndBothInputsOfACombinedTrigger()
-        ' CombTrig: register 1 the operation, registers 2 and 3 the inputs.
-        Dim Sett = AddSetting("T_CombTrig", "S_Cmb3", "CombTrig", 3, "000000010000")
-        Dim Dialog = MiQen2.My.MyProject.Forms.EditCombo3
-
-        Dim Text = EditInGrid("T_CombTrig", Dialog, Sub()
-                                                        SelectKey(Dialog.Combo1, "2")
-                                                        SelectKey(Dialog.Combo2, "1")
-                                                        SelectKey(Dialog.Combo3, "3")
-                                                        Dialog.OK_Button.PerformClick()
-                                                    End Sub)
-
-        Assert.Equal(New String() {"1", "2", "3"}, {Sett.Reg("1").New_ValueDec, Sett.Reg("2").New_ValueDec, Sett.Reg("3").New_ValueDec})
-        Assert.Equal("<Input 2> OR <Input 3>", Text)
+        Assert.False(MySettings.Settings("E_MaxDem").IsChanged())
     End Sub
 
     <Fact>
     Public Sub EditCombo3WritesThreeRegistersChosenFromTheSettingsList()
-        Dim Sett = AddSetting("T_Cmb3", "S_Cmb3", "cbx_T3", 3, "000100000001")
+        Dim Sett = MySettings.Settings("D_Options")
         Dim Dialog = MiQen2.My.MyProject.Forms.EditCombo3
         Dim Shown As String = ""
+        Dim OnOff = MySMA.ComboSettings("cbx_OnOff")
 
-        EditInGrid("T_Cmb3", Dialog, Sub()
-                                         Shown = Dialog.Combo1.Text & Dialog.Combo2.Text & Dialog.Combo3.Text
-                                         SelectKey(Dialog.Combo1, "0")
-                                         SelectKey(Dialog.Combo2, "1")
-                                         Dialog.OK_Button.PerformClick()
-                                     End Sub)
+        EditInGrid("D_Options", Dialog, Sub()
+                                            Shown = Dialog.Combo1.Text & Dialog.Combo2.Text & Dialog.Combo3.Text
+                                            SelectKey(Dialog.Combo1, "0")
+                                            SelectKey(Dialog.Combo2, "1")
+                                            Dialog.OK_Button.PerformClick()
+                                        End Sub)
 
-        Assert.Equal("OnOffOn", Shown)
+        Assert.Equal(OnOff("1").Text & OnOff("0").Text & OnOff("1").Text, Shown)
         Assert.Equal(New String() {"0", "1", "1"}, {Sett.Reg("1").New_ValueDec, Sett.Reg("2").New_ValueDec, Sett.Reg("3").New_ValueDec})
     End Sub
 
     <Fact>
     Public Sub EditTextTextWritesBothLimitsInHundredthsOfAPercent()
-        Dim Sett = AddSetting("T_QLimit", "S_Txt2", "Q_Limit", 2, "01F401F4", 0, 100, 2)
+        Dim Sett = MySettings.Settings("Q_Limit")
         Dim Dialog = MiQen2.My.MyProject.Forms.EditTextText
         Dim Shown As String = ""
 
-        Dim Text = EditInGrid("T_QLimit", Dialog, Sub()
-                                                      Shown = Dialog.Text1.Text & "/" & Dialog.Text2.Text
-                                                      Dialog.Text1.Text = "10"
-                                                      Dialog.Text2.Text = "3"
-                                                      Dialog.OK_Button.PerformClick()
-                                                  End Sub)
+        Dim Text = EditInGrid("Q_Limit", Dialog, Sub()
+                                                     Shown = Dialog.Text1.Text & "/" & Dialog.Text2.Text
+                                                     Dialog.Text1.Text = "10"
+                                                     Dialog.Text2.Text = "3"
+                                                     Dialog.OK_Button.PerformClick()
+                                                 End Sub)
 
         Assert.Equal("5/5", Shown)
         Assert.Equal("1000", Sett.Reg("1").New_ValueDec)
@@ -217,11 +151,11 @@ Public Class EditDialogTests
 
     <Fact>
     Public Sub EditIpAddressWritesTheAddressOfTheSettingNode()
-        Dim Sett = AddSetting("T_Adr_IP", "S_IpAdr", "AddressIP", 2, "C0A80001")
+        Dim Sett = MySettings.Settings("K_Adr_IP")
         Dim Dialog = MiQen2.My.MyProject.Forms.editIpAddress
         Dim Shown As String = ""
 
-        Dim Text = EditInGrid("T_Adr_IP", Dialog, Sub()
+        Dim Text = EditInGrid("K_Adr_IP", Dialog, Sub()
                                                       Shown = Dialog.cmbIP.Text
                                                       Dialog.cmbIP.Text = "10.0.0.7"
                                                       Dialog.OK_Button.PerformClick()

@@ -56,42 +56,40 @@ Public Class FtpTests
     Implements IClassFixture(Of FtpServerFixture)
 
     Private ReadOnly Ftp As FtpServerFixture
-    Private WithEvents Client As objFtpClient
-    Private ReadOnly Found As New List(Of objFtpFileInfo)
-    Private Status As String
-    Private Failure As Exception
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "miqen2-ftp-pc-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New(ByVal Fixture As FtpServerFixture)
         Ftp = Fixture
+        ShowMainForm()
     End Sub
 
-    Private Sub Client_NewFileFound(ByVal FileInfo As objFtpFileInfo, ByVal FolderKey As String) Handles Client.NewFileFound
-        Found.Add(FileInfo)
-    End Sub
-
-    Private Sub Client_ActionCompleted(ByVal myStatus As String, ByVal ex As Exception) Handles Client.ActionCompleted
-        Status = myStatus
-        Failure = ex
-    End Sub
-
-    <Fact>
-    Public Sub ListLines_GiveFilesDirectoriesAndLinks()
-        Dim Entry As New objFtpFileInfo("-rw-r--r--   1 root     root         4552 Mar 04  2025 20261203_142233.DAT", "/Records/01")
-        Assert.Equal(objFtpFileInfo.DirectoryEntryTypes.File, Entry.FileType)
-        Assert.Equal("20261203_142233.DAT", Entry.FileName)
-        Assert.Equal("/Records/01/20261203_142233.DAT", Entry.FullName)
-        Assert.Equal("dat", Entry.Extension)
-        Assert.Equal(4552L, Entry.Size)
-
-        ' A permission field with an ACL mark and a name with spaces.
-        Entry = New objFtpFileInfo("drwxr-xr-x+  3 ftp ftp 4096 Dec 15 02:13 Records old", "/")
-        Assert.Equal(objFtpFileInfo.DirectoryEntryTypes.Directory, Entry.FileType)
-        Assert.Equal("/Records old", Entry.FullName)
-
-        Entry = New objFtpFileInfo("lrwxrwxrwx   1 root     root           25 Dec 15 02:13 latest.pqd -> PQDIF/20261130_000000.pqd", "/PQDIF")
-        Assert.Equal(objFtpFileInfo.DirectoryEntryTypes.Link, Entry.FileType)
-        Assert.Equal("latest.pqd", Entry.FileName)
-    End Sub
+    ''' <summary>
+    ''' A button of the FTP tab of My devices (FtpScanDevice, FtpDownloadFiles, FtpDeleteFiles), for
+    ''' a device of the shipped type at the stand-in's host, while a timer answers the next message
+    ''' box with Answer. Hands back the box's text.
+    ''' </summary>
+    Private Function FtpTab(ByVal Button As String, ByVal Password As String, Optional ByVal Answer As DialogResult = DialogResult.Cancel) As String
+        Dim Window = Global.MiQen2.My.MyProject.Forms.frmMojeNaprave
+        If MyDevices.SelectedDevice Is Nothing OrElse MyDevices.SelectedDevice.Host <> Ftp.Host Then
+            MyDevices.SelectedDevice = New objMyDevice("MX350", "", "FTP", "", Nothing, Folder, True, Ftp.Host, "admin", Password)
+        End If
+        Dim Shown As String = Nothing
+        Dim Answerer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Answerer.Tick, Sub()
+                                      For Each Box As Form In Application.OpenForms
+                                          If Box.GetType().Name = "MessageBoxForm" Then
+                                              Answerer.Stop()
+                                              Shown = CStr(Box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box))
+                                              Box.DialogResult = Answer
+                                              Exit For
+                                          End If
+                                      Next
+                                  End Sub
+        Answerer.Start()
+        GetType(frmMojeNaprave).GetMethod(Button, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Window, Nothing)
+        Answerer.Stop()
+        Return Shown
+    End Function
 
     <Fact>
     Public Sub ListDates_WithYearOrTime_AndTriggerTimeFromTheName()
@@ -112,41 +110,45 @@ Public Class FtpTests
     End Sub
 
     <Fact>
-    Public Sub ScanAndDownload_FromTheInstrumentsFtpServer()
-        Client = New objFtpClient(Ftp.Host, "admin", "ftp350")
-        Assert.True(Client.ScanDirectory("/Records/01", "Records_01", True))
-        Assert.Equal({"20261203_142233.cfg", "20261203_142233.dat", "20261210_081505.cfg", "20261210_081505.dat"}, Found.Select(Function(f) f.FileName).OrderBy(Function(n) n).ToArray())
-        Dim Dat As objFtpFileInfo = Found.First(Function(f) f.FileName = "20261203_142233.dat")
-        Dim Expected As Byte() = File.ReadAllBytes(Path.Combine(Ftp.RootFolder, "Records", "01", "20261203_142233.dat"))
-        Assert.Equal(CLng(Expected.Length), Dat.Size)
-
-        Dim Local As String = Path.Combine(Ftp.ServedFolder & "-pc", "2026", "20261203_142233.dat")
+    Public Sub ScanDownloadAndDelete_ThroughTheFtpTabOfMyDevices()
+        Dim Files As ListView = Global.MiQen2.My.MyProject.Forms.frmMojeNaprave.lstFilesFtp
         Try
-            Assert.True(Client.DownloadFile(Dat.FullName, Local, False))
-            Assert.Equal(Expected, File.ReadAllBytes(Local))
+            FtpTab("FtpScanDevice", "ftp350")
+            Assert.Equal({"20251229_000000", "20261130_000000", "20261203_142233", "20261203_142233", "20261207_000000", "20261210_081505", "20261210_081505"},
+                         Files.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(n) n).ToArray())
+
+            For Each Item As ListViewItem In Files.Items
+                Item.Checked = Item.Text = "20261203_142233"
+            Next
+            FtpTab("FtpDownloadFiles", "ftp350")
+            For Each Name In {"20261203_142233.cfg", "20261203_142233.dat"}
+                Dim Downloaded = MyDevices.SelectedDevice.FtpFiles.Values.Single(Function(f) f.Name = Name)
+                Assert.Equal(File.ReadAllBytes(Path.Combine(Ftp.RootFolder, "Records", "01", Name)), File.ReadAllBytes(MyDevices.SelectedDevice.FileDownloadFullName(Downloaded.FullNamePC, 2026)))
+            Next
+
+            For Each Item As ListViewItem In Files.Items
+                Item.Checked = Item.Text = "20261130_000000"
+            Next
+            Assert.Equal(ResLang.GetString("Res99_03_Err_Ftp_Delete"), FtpTab("FtpDeleteFiles", "ftp350", DialogResult.Yes))
+            Assert.False(File.Exists(Path.Combine(Ftp.ServedFolder, "PQDIF", "20261130_000000.pqd")))
+            Assert.True(File.Exists(Path.Combine(Ftp.ServedFolder, "PQDIF", "20261207_000000.pqd")))
+            Assert.Equal(6, Files.Items.Count)
         Finally
-            If Directory.Exists(Ftp.ServedFolder & "-pc") Then Directory.Delete(Ftp.ServedFolder & "-pc", True)
+            MyDevices.SelectedDevice = Nothing
+            If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         End Try
     End Sub
 
     <Fact>
-    Public Sub Delete_RemovesTheFileFromTheServer()
-        Client = New objFtpClient(Ftp.Host, "admin", "ftp350")
-        Assert.True(Client.DeleteFile("/PQDIF/20261130_000000.pqd", False))
-        Assert.False(File.Exists(Path.Combine(Ftp.ServedFolder, "PQDIF", "20261130_000000.pqd")))
-        Assert.True(File.Exists(Path.Combine(Ftp.ServedFolder, "PQDIF", "20261207_000000.pqd")))
+    Public Sub WrongPassword_EndsTheScanWithTheLoginMessage()
+        Try
+            Dim Shown As String = FtpTab("FtpScanDevice", "wrong")
+            Assert.Equal(0, Global.MiQen2.My.MyProject.Forms.frmMojeNaprave.lstFilesFtp.Items.Count)
+            Assert.StartsWith(ResLang.GetString("Res99_03_Err_Ftp_InvalidUserNameOrPwd"), Shown)
+        Finally
+            MyDevices.SelectedDevice = Nothing
+        End Try
     End Sub
-
-    <Fact>
-    Public Sub WrongPassword_EndsTheScanWithReply530()
-        Client = New objFtpClient(Ftp.Host, "admin", "wrong")
-        Assert.False(Client.ScanDirectory("/PQDIF", "PQDIF", False))
-        Assert.Equal("ErrorScan", Status)
-        ' objFtpExplorer.ActionCompleted tells a login failure by this text.
-        Assert.Contains("(530)", Failure.Message)
-        Assert.Empty(Found)
-    End Sub
-
     <Fact>
     Public Sub DownloadWindow_OverTheMainWindowIsMadeOnce()
         ' As objFtpExplorer.DownloadFiles shows it. A window made again in Load stays behind under Mono

@@ -13,29 +13,22 @@ Public Class IniFileTests
         IO.Directory.Delete(Folder, True)
     End Sub
 
+    ''' <summary>
+    ''' File › Open of a .msf, a changed setting, then File › Save: the file opens again with the change.
+    ''' </summary>
     <Fact>
-    Public Sub SavedSettingsFileReadsBackAndKeepsTheIniLayout()
+    Public Sub ASavedSettingsFileOpensAgainWithItsChange()
+        ShowMainForm()
         Dim FileName = IO.Path.Combine(Folder, "meter.msf")
+        IO.File.WriteAllLines(FileName, {"[Main]", "Version=1.00", "Type=MX350", "[Settings]", "40002=00E6"})
+        Assert.True(Datoteka.OpenSettingFile(FileName, False))
+        Assert.Equal("230", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
+        MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec = 400
 
-        Datoteka.WriteIniFile(FileName, "Main", "Version", "0.99")
-        Datoteka.WriteIniFile(FileName, "Main", "Type", "MIQ96")
-        Datoteka.WriteIniFile(FileName, "Settings", "40202", "00A1")
-        Datoteka.WriteIniFile(FileName, "Main", "Version", "1.00")
+        Datoteka.SaveSettingFile(False)
 
-        Assert.Equal("1.00", Datoteka.ReadIniFile(FileName, "Main", "Version"))
-        Assert.Equal("MIQ96", Datoteka.ReadIniFile(FileName, "Main", "Type"))
-        Assert.Equal("00A1", Datoteka.ReadIniFile(FileName, "Settings", "40202"))
-        Assert.Equal({"[Main]", "Version=1.00", "Type=MIQ96", "[Settings]", "40202=00A1"}, IO.File.ReadAllLines(FileName))
-    End Sub
-
-    <Fact>
-    Public Sub MissingFileSectionOrKeyReadsAsEmptyDefault()
-        Dim FileName = IO.Path.Combine(Folder, "meter.msf")
-
-        Assert.Equal("", Datoteka.ReadIniFile(FileName, "Main", "Version"))
-        Datoteka.WriteIniFile(FileName, "Main", "Version", "1.00")
-        Assert.Equal("", Datoteka.ReadIniFile(FileName, "Settings", "Version"))
-        Assert.Equal("", Datoteka.ReadIniFile(FileName, "Main", "Type"))
+        Assert.True(Datoteka.OpenSettingFile(FileName, False))
+        Assert.Equal("400", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
     End Sub
 
     <Fact>

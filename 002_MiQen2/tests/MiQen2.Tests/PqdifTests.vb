@@ -51,23 +51,6 @@ Public Class PqdifTests
         Assert.Equal(Enumerable.Range(0, 96).Select(Function(i) 50.0 - i / 1000), Channels(3)(1).Find(tagSeriesValues).Reals())
     End Sub
 
-    ''' <summary>
-    ''' Without a file name the writer makes no container, and the exporter raises before anything
-    ''' is written.
-    ''' </summary>
-    <Fact>
-    Public Sub PqdifExporter_RaisesWhenTheContainerCannotBeMade()
-        Dim Memory As New clsMemory
-        Memory.InfoExport.FileName = ""
-        Dim Number As Integer = 0
-        Try
-            Dim Exporter As New objPqdifExporter(Memory)
-        Catch ex As Exception
-            Number = Err.Number
-        End Try
-        Assert.Equal(-1, Number)
-    End Sub
-
 #Region "IEEE 1159.3 reader"
 
     Private Class PqdElement

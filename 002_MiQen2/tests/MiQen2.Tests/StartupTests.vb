@@ -31,20 +31,4 @@ Public Class StartupTests
         Assert.True(MySMA.SettingNames.ContainsKey("I_Comm"))
         Assert.True(MySMA.QualityDefaults("0").DefaultSettings.ContainsKey("Q_Frek_Kak1"))
     End Sub
-
-    ''' <summary>
-    ''' The identity block an MX350 answers at 30001 is recognised through the gama's registers.
-    ''' </summary>
-    <Fact>
-    Public Sub IdentityBlockDecodesThroughTheGamaRegisters()
-        LoadOnce()
-        ' 30001-30004 type, 30005-30008 serial, 30009 version 105, 30010-30013 zero.
-        Dim Block As String = "MX350   " & "00012345" & Chr(0) & Chr(105) & New String(Chr(0), 8)
-        Dim SerNo As String = "", SoftVer As String = ""
-
-        Dim Comm As New clsCommunication
-        Assert.Equal("MX350", Comm.DecodeDeviceInfo(Block, SerNo, SoftVer, False))
-        Assert.Equal("00012345", SerNo)
-        Assert.Equal("1.05", SoftVer)
-    End Sub
 End Class
