@@ -21,7 +21,8 @@ Public Class ChartTests
         ShowMainForm()
         Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Chart.dd2"))))
         Dim Window As frmGrafAnalize = Global.MiQen2.My.MyProject.Forms.frmGrafAnalize
-        Global.MiQen2.My.MyProject.Forms.MDIForm1.mnuChart.PerformClick()
+        ' What View › Graphical analysis runs.
+        GetType(MDIForm1).GetMethod("mnuChart_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Global.MiQen2.My.MyProject.Forms.MDIForm1, {Nothing, EventArgs.Empty})
         Application.DoEvents()
         Try
             Dim Pages = Window.TabCharts.TabPages.Cast(Of TabPage).SelectMany(Function(p) p.Controls.Cast(Of Control)).ToList()
