@@ -60,8 +60,10 @@ Public Class frmExport
             'Seznam delov za izbiro
             Dim lvi As New DisabledListItem(izpis_part.Value.Text, True)
             lvi.Tag = izpis_part.Key
-            lvi.Checked = True
             lstPart.Items.Add(lvi)
+            ' Checked once in the list, so that ItemChecked marks the part for export (Mono raises
+            ' none for an item added checked).
+            lvi.Checked = True
 
             'Poiščemo prvi in zadnji datum v delih
             If izpis_part.Value.ReportInfo.FirstDate <> "" AndAlso _
@@ -121,14 +123,13 @@ Public Class frmExport
         If RV = "" Then RV = CStr(False)
         chkOpenFile.Checked = RV
 
-        ' ToDictionary throws if two system time zones share a display name.
-        TimeZones = TimeZoneInfo.GetSystemTimeZones().ToDictionary(Function(tzid) tzid.DisplayName)
+        TimeZones = TimeZoneInfo.GetSystemTimeZones().ToDictionary(Function(tzid) tzid.Id)
 
         For Each tz In TimeZones
             cmbTimeZone.Items.Add(tz.Key)
         Next
 
-        cmbTimeZone.SelectedItem = TimeZoneInfo.Local.DisplayName
+        cmbTimeZone.SelectedItem = TimeZoneInfo.Local.Id
 
     End Sub
 

@@ -77,18 +77,30 @@ Public Class objDataExport
         Select Case MainMemoObj.InfoExport.FileType
             Case FileType.Excel
                 ExportExcel()
-                If OpenExportedFile Then Process.Start(MainMemoObj.InfoExport.FileName)
+                If OpenExportedFile Then OpenFile(MainMemoObj.InfoExport.FileName)
             Case FileType.DD2
                 ExportDD2()
                 If OpenExportedFile Then Datoteka.OpenDataFile(MainMemoObj.InfoExport.FileName)
             Case FileType.PQDif
                 ExportPQdif_Binary()
-                If OpenExportedFile Then Process.Start(MainMemoObj.InfoExport.FileName)
+                If OpenExportedFile Then OpenFile(MainMemoObj.InfoExport.FileName)
             Case FileType.NortaVio
                 ' NortaVio writes to a database, so there is no file to open; the result is
                 ' reported by message instead.
                 ExportNortaVio()
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' Opens the exported file with its program. Mono's shell start on Linux gives up before it
+    ''' hands a document to xdg-open, so xdg-open is started there, on the path with "/".
+    ''' </summary>
+    Private Sub OpenFile(ByVal FileName As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & FileName.Replace("\", "/") & """")
+        Else
+            Process.Start(FileName)
+        End If
     End Sub
 #End Region
 #Region "Export Excel"
