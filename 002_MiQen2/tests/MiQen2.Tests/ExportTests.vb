@@ -1,20 +1,47 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
 Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Spreadsheet
 
 ''' <summary>
-''' File › Export (issue 15) through Datoteka.ExportAnalyzes, as frmExport leaves MyAnalyzes.InfoExport.
+''' File › Export (issues 15, 23) as MDIForm1.mnuExport_Click runs it on a .dd2: frmExport opens, the
+''' type is chosen and its Export button pressed, then Datoteka.ExportAnalyzes writes the file.
 ''' </summary>
 Public Class ExportTests
 
-    Private Shared Sub Export(ByVal Type As FileType, ByVal Name As String, ByVal StartDate As Date, ByVal EndDate As Date, ParamArray Parts() As String)
+    ''' <summary>Opens the test .dd2 and exports it through the dialog; Pick sets the dialog up before Export.</summary>
+    Private Shared Sub ExportFromDialog(ByVal Type As FileType, ByVal Pick As Action(Of frmExport))
         Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Export.dd2"))))
-        For Each Part In MyAnalyzes.Parts
-            Part.Value.CheckedForExport = Parts.Contains(Part.Key)
+        Dim Dialog = MiQen2.My.MyProject.Forms.frmExport
+        Dim Failure As Exception = Nothing
+        Dim Act As EventHandler = Sub()
+                                      If Not Dialog.Visible Then Exit Sub
+                                      Dialog.BeginInvoke(Sub()
+                                                             Try
+                                                                 Dialog.cmbTemplate.SelectedItem = Dialog.cmbTemplate.Items.Cast(Of ComboItem).Single(Function(i) i.Key = Type)
+                                                                 Dialog.chkOpenFile.Checked = False
+                                                                 Pick(Dialog)
+                                                                 IO.File.Delete(Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text)
+                                                                 Dialog.btnExport.PerformClick()
+                                                             Catch ex As Exception
+                                                                 Failure = ex
+                                                                 Dialog.Close()
+                                                             End Try
+                                                         End Sub)
+                                  End Sub
+        AddHandler Dialog.VisibleChanged, Act
+        Try
+            GetType(MDIForm1).GetMethod("mnuExport_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MiQen2.My.MyProject.Forms.MDIForm1, {Nothing, EventArgs.Empty})
+        Finally
+            RemoveHandler Dialog.VisibleChanged, Act
+        End Try
+        If Failure IsNot Nothing Then Throw New Exception("in the dialog", Failure)
+    End Sub
+
+    Private Shared Sub Uncheck(ByVal Dialog As frmExport, ParamArray Parts() As String)
+        For Each Item As ListViewItem In Dialog.lstPart.Items
+            If Parts.Contains(CStr(Item.Tag)) Then Item.Checked = False
         Next
-        With MyAnalyzes.InfoExport
-            .FileType = Type : .FileName = DataFileTests.TempFile(Name) : .StartDate = StartDate : .EndDate = EndDate
-        End With
-        Datoteka.ExportAnalyzes()
     End Sub
 
     ''' <summary>The text of each sheet's rows, by sheet name.</summary>
@@ -31,9 +58,9 @@ Public Class ExportTests
 
     <Fact>
     Public Sub TwoPartsExportToExcelSheetsHoldingTheirRecords()
-        Export(FileType.Excel, "Two parts.xlsx", #3/1/2024#, #3/4/2024#, "1", "5")
+        ExportFromDialog(FileType.Excel, Sub(Dialog) Uncheck(Dialog, "6", "8"))
 
-        Dim Book = Sheets(DataFileTests.TempFile("Two parts.xlsx"))
+        Dim Book = Sheets(MyAnalyzes.InfoExport.FileName)
         Assert.Equal({MyAnalyzes.Parts("1").Text, MyAnalyzes.Parts("5").Text}, Book.Keys)
         Dim Recorder = Book(MyAnalyzes.Parts("1").Text)
         ' Two header rows, then one row a record: time, U1, U2, U3, f.
@@ -41,27 +68,60 @@ Public Class ExportTests
         Assert.Equal(5, Recorder(2).Length)
         Assert.Equal(230.0, Double.Parse(Recorder(2)(1), Globalization.CultureInfo.InvariantCulture))
         Assert.Equal(49.905, Double.Parse(Recorder(97)(4), Globalization.CultureInfo.InvariantCulture))
-        ' Alarm 2 from 2 March and the supply interruption of 3 March; alarm 1 (February) is outside.
-        Assert.Equal(1 + 2, Book(MyAnalyzes.Parts("5").Text).Count)
+        ' All data: alarm 1 of February, alarm 2 and the supply interruption of March.
+        Assert.Equal(1 + 3, Book(MyAnalyzes.Parts("5").Text).Count)
     End Sub
 
     <Fact>
-    Public Sub ARangeWithoutRecordsGivesSheetsWithTheHeadersOnly()
-        Export(FileType.Excel, "Empty.xlsx", #1/1/2024#, #1/31/2024#, "1", "5")
+    Public Sub ChosenPartsAndDatesExportToADataFileThatOpens()
+        ExportFromDialog(FileType.DD2, Sub(Dialog)
+                                           Uncheck(Dialog, "5")
+                                           Dialog.optFilter.Checked = True
+                                           Dialog.cmbDateFrom.Value = #3/2/2024#
+                                           Dialog.cmbDateTo.Value = #3/3/2024#
+                                           Dialog.chkOpenFile.Checked = True
+                                       End Sub)
 
-        Dim Book = Sheets(DataFileTests.TempFile("Empty.xlsx"))
-        Assert.Equal(2, Book(MyAnalyzes.Parts("1").Text).Count)
-        Assert.Equal(1, Book(MyAnalyzes.Parts("5").Text).Count)
-    End Sub
-
-    <Fact>
-    Public Sub ADateRangeExportsToADataFileWithOnlyThoseRecords()
-        Export(FileType.DD2, "Range.dd2", #3/2/2024#, #3/3/2024#, "1", "5")
-
-        Assert.True(Datoteka.OpenDataFile(DataFileTests.TempFile("Range.dd2")))
+        Assert.EndsWith("Export(1).dd2", MyAnalyzes.FileName)
         Assert.Equal(48, MyAnalyzes.Parts("1").ReportInfo.RecordCount)
         Assert.Equal(#3/2/2024#, CDate(MyAnalyzes.Parts("1").ReportInfo.FirstDate))
-        Assert.Equal(2, MyAnalyzes.Parts("5").ReportInfo.RecordCount)
-        Assert.Equal(0, MyAnalyzes.Parts("8").ReportInfo.RecordCount)
+        Assert.Equal(0, MyAnalyzes.Parts("5").ReportInfo.RecordCount)
+    End Sub
+
+    <Fact>
+    Public Sub PqdifTakesTheRecorderPartOnly()
+        Dim Checked As String() = Nothing
+        ExportFromDialog(FileType.PQDif, Sub(Dialog) Checked = Dialog.lstPart.CheckedItems.Cast(Of ListViewItem).Select(Function(i) CStr(i.Tag)).ToArray())
+
+        Assert.Equal({"1"}, Checked)
+        ' The file holds an observation record (the recorder's values).
+        Dim Observation = BitConverter.ToString(New Guid("8973861a-f1c3-11cf-9d89-0080c72e70a3").ToByteArray())
+        Assert.Contains(Observation, BitConverter.ToString(IO.File.ReadAllBytes(MyAnalyzes.InfoExport.FileName)))
+    End Sub
+
+    ''' <summary>The zone picked in the dialog converts the records to UTC: 1 March 00:00 in Ljubljana is 23:00 UTC.</summary>
+    <Fact>
+    Public Sub NortaVioTakesTheRecordsInThePickedTimeZone()
+        Dim Port As Integer = FreePort()
+        Dim DbFile As String = DataFileTests.TempFile("NortaVioDialog.sqlite3")
+        IO.File.Delete(DbFile)
+        Dim Server As Process = StartStandIn("stubs/sqlserver/tds_server.py --port " & Port & " --db " & DbFile, Port)
+        Try
+            With MyOptions.NortaVio
+                .DataSource = "127.0.0.1," & Port : .UserID = "sa" : .Password = "pw" : .InitialCatalog = "NortaVio"
+            End With
+            Using Db As New SqlConnection("Data Source=127.0.0.1," & Port & ";User ID=sa;Password=pw;Initial Catalog=NortaVio")
+                Db.Open()
+                Call New SqlCommand("INSERT INTO DeviceTypes (DeviceTypeIdentifier, DeviceTypeDescription, IsDefault) VALUES ('MX350', 'MX350', 0);" &
+                                    "INSERT INTO Devices (Name, Identification, Type, SerialNo, DataUploadAllowed) VALUES ('00012345', '00012345', scope_identity(), '00012345', 1);" &
+                                    "INSERT INTO LocationDevices (LocationId, DeviceId) VALUES (1, scope_identity())", Db).ExecuteNonQuery()
+
+                Assert.EndsWith("successfully.", AnswerMessageBox(Sub() ExportFromDialog(FileType.NortaVio, Sub(Dialog) Dialog.cmbTimeZone.SelectedItem = "Europe/Ljubljana")))
+
+                Assert.Equal(#2/29/2024 11:00:00 PM#, CDate(New SqlCommand("SELECT MIN(Timestamp) FROM Results", Db).ExecuteScalar()))
+            End Using
+        Finally
+            Server.Kill()
+        End Try
     End Sub
 End Class
