@@ -10,7 +10,7 @@ Imports DocumentFormat.OpenXml.Spreadsheet
 Public Class ExportTests
 
     ''' <summary>Opens the test .dd2 and exports it through the dialog; Pick sets the dialog up before Export.</summary>
-    Private Shared Sub ExportFromDialog(ByVal Type As FileType, ByVal Pick As Action(Of frmExport))
+    Friend Shared Sub ExportFromDialog(ByVal Type As FileType, ByVal Pick As Action(Of frmExport))
         Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Export.dd2"))))
         Dim Dialog = MiQen2.My.MyProject.Forms.frmExport
         Dim Failure As Exception = Nothing
@@ -21,11 +21,11 @@ Public Class ExportTests
                                                                  Dialog.cmbTemplate.SelectedItem = Dialog.cmbTemplate.Items.Cast(Of ComboItem).Single(Function(i) i.Key = Type)
                                                                  Dialog.chkOpenFile.Checked = False
                                                                  Pick(Dialog)
-                                                                 IO.File.Delete(Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text)
+                                                                 If Type <> FileType.NortaVio Then IO.File.Delete(Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text)
                                                                  Dialog.btnExport.PerformClick()
                                                              Catch ex As Exception
                                                                  Failure = ex
-                                                                 Dialog.Close()
+                                                                 Dialog.DialogResult = DialogResult.Cancel
                                                              End Try
                                                          End Sub)
                                   End Sub
@@ -88,18 +88,10 @@ Public Class ExportTests
         Assert.Equal(0, MyAnalyzes.Parts("5").ReportInfo.RecordCount)
     End Sub
 
-    <Fact>
-    Public Sub PqdifTakesTheRecorderPartOnly()
-        Dim Checked As String() = Nothing
-        ExportFromDialog(FileType.PQDif, Sub(Dialog) Checked = Dialog.lstPart.CheckedItems.Cast(Of ListViewItem).Select(Function(i) CStr(i.Tag)).ToArray())
-
-        Assert.Equal({"1"}, Checked)
-        ' The file holds an observation record (the recorder's values).
-        Dim Observation = BitConverter.ToString(New Guid("8973861a-f1c3-11cf-9d89-0080c72e70a3").ToByteArray())
-        Assert.Contains(Observation, BitConverter.ToString(IO.File.ReadAllBytes(MyAnalyzes.InfoExport.FileName)))
-    End Sub
-
-    ''' <summary>The zone picked in the dialog converts the records to UTC: 1 March 00:00 in Ljubljana is 23:00 UTC.</summary>
+    ''' <summary>
+    ''' The zone picked in the dialog converts the records to UTC: 1 March 00:00 in Ljubljana is 23:00 UTC;
+    ''' recorder and alarm parts land in the result and alarm tables once.
+    ''' </summary>
     <Fact>
     Public Sub NortaVioTakesTheRecordsInThePickedTimeZone()
         Dim Port As Integer = FreePort()
@@ -116,8 +108,15 @@ Public Class ExportTests
                                     "INSERT INTO Devices (Name, Identification, Type, SerialNo, DataUploadAllowed) VALUES ('00012345', '00012345', scope_identity(), '00012345', 1);" &
                                     "INSERT INTO LocationDevices (LocationId, DeviceId) VALUES (1, scope_identity())", Db).ExecuteNonQuery()
 
-                Assert.EndsWith("successfully.", AnswerMessageBox(Sub() ExportFromDialog(FileType.NortaVio, Sub(Dialog) Dialog.cmbTimeZone.SelectedItem = "Europe/Ljubljana")))
+                ' A second export merges into the rows of the first.
+                Dim Counts As New List(Of Integer)
+                For Each Round In {1, 2}
+                    Assert.EndsWith("successfully.", AnswerMessageBox(Sub() ExportFromDialog(FileType.NortaVio, Sub(Dialog) Dialog.cmbTimeZone.SelectedItem = "Europe/Ljubljana")))
+                    Counts.AddRange({CInt(New SqlCommand("SELECT COUNT(*) FROM Results", Db).ExecuteScalar()), CInt(New SqlCommand("SELECT COUNT(*) FROM Alarms", Db).ExecuteScalar())})
+                Next
 
+                Assert.True(Counts(0) > 0 And Counts(1) > 0)
+                Assert.Equal(Counts.Take(2), Counts.Skip(2))
                 Assert.Equal(#2/29/2024 11:00:00 PM#, CDate(New SqlCommand("SELECT MIN(Timestamp) FROM Results", Db).ExecuteScalar()))
             End Using
         Finally

@@ -25,17 +25,10 @@ Public Class PqdifTests
     ''' </summary>
     <Fact>
     Public Sub PqdifExport_WritesTheRecorderChannelsAndValues()
-        Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Pqdif.dd2"))))
-        For Each Part In MyAnalyzes.Parts
-            Part.Value.CheckedForExport = Part.Key = "1"
-        Next
-        With MyAnalyzes.InfoExport
-            .FileType = FileType.PQDif : .FileName = DataFileTests.TempFile("Recorder.pqd") : .StartDate = #3/1/2024# : .EndDate = #3/4/2024#
-        End With
-        IO.File.Delete(MyAnalyzes.InfoExport.FileName)
+        Dim Checked As String() = Nothing
+        ExportTests.ExportFromDialog(FileType.PQDif, Sub(Dialog) Checked = Dialog.lstPart.CheckedItems.Cast(Of ListViewItem).Select(Function(i) CStr(i.Tag)).ToArray())
 
-        Datoteka.ExportAnalyzes()
-
+        Assert.Equal({"1"}, Checked)
         Dim Records = ReadRecords(MyAnalyzes.InfoExport.FileName)
         Assert.Equal({tagContainer, tagRecDataSource, tagRecMonitorSettings, tagRecObservation}, Records.Select(Function(r) r.Key))
         Dim Names = Records(1).Value.Find(tagChannelDefns).All(tagOneChannelDefn).Select(Function(c) c.Find(tagChannelName).Text())
