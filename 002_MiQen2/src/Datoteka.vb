@@ -120,7 +120,7 @@ Module Datoteka
 
         On Error GoTo Err_Renamed
 
-        frmNastavitve.BringToFront()
+        frmNastavitve.Activate()
 
         ' Unsaved changes are confirmed first. Answering No leaves the current settings untouched.
         If MySettings.Changes = True Then

@@ -73,7 +73,7 @@ Module Komunikacija
                 End If
                 If MDIForm1.ActiveMdiChild.Name = "frmMeritve" Then StartMeasurements(ResultIP, MyComm.SerNo, SoftV_Str, False)
             Case "ReadSettings"
-                frmNastavitve.BringToFront()
+                frmNastavitve.Activate()
                 ReadSettings(ResultIP, SoftV_Str, MyComm.SerNo)
             Case "DownloadSettings"
                 DownloadSettings(ResultIP, SoftV_Str, False, False, SerNo)

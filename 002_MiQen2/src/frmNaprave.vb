@@ -416,7 +416,7 @@ Public Class frmNaprave
 
         If frmMyNewDevice.ShowDialog = DialogResult.Cancel Then Exit Sub
 
-        frmMojeNaprave.BringToFront()
+        frmMojeNaprave.Activate()
 
         ' Selects the newly added device, matched by serial number in the item Tag.
         For Each mySubItem In frmMojeNaprave.lstDevices.Items

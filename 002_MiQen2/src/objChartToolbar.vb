@@ -126,7 +126,7 @@ Public Class objChartToolbar
         ' Closes the whole chart window, not just this page, and returns to the analysis
         ' window.
         frmGrafAnalize.Close()
-        frmAnalize.BringToFront()
+        frmAnalize.Activate()
     End Sub
 #End Region
 

@@ -37,7 +37,7 @@ Public Class objUpgrades
             objSoftVer.VerText = Application.ProductVersion
             If (objSoftVer.ToNumber < objUpg.VersionAvailable.ToNumber) Then
                 frmPosodobitve.lstTypes.Visible = True
-                frmPosodobitve.BringToFront()
+                frmPosodobitve.Activate()
                 Dim litem As ListViewItem = frmPosodobitve.lstTypes.Items(0)
                 Dim tipx As Integer = MDIForm1.ToolGeneral.Width + frmPosodobitve.lstTypes.Left + frmPosodobitve.lstTypes.Columns(0).Width + 50
                 Dim tipy As Integer = litem.Bounds.Top + (MDIForm1.ToolCommands.Height * 4) + frmPosodobitve.lstTypes.Top + 25

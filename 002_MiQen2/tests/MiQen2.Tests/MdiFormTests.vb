@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The main window's own handlers: the favourites list, the address box and closing.
+''' The main window's own handlers: the favourites list, the address box, the menus and closing.
 ''' </summary>
 Public Class MdiFormTests
     Private Shared ReadOnly Property MDIForm1 As MDIForm1
@@ -36,7 +36,8 @@ Public Class MdiFormTests
             .RefreshFavorites = True
 
             .txtRename.Text = "Renamed"
-            Handle("txtRename_KeyPress", .txtRename, New KeyPressEventArgs(ChrW(Keys.Enter)))
+            ' Enter as Mono delivers it from the drop-down's text box: KeyUp only.
+            GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(.txtRename.TextBox, {New KeyEventArgs(Keys.Enter)})
             Assert.Equal("Renamed", .cmbFavorites.Items(1).DeviceDescription)
             Assert.StartsWith("Renamed ", .cmbFavorites.Items(1).ToString)
             Assert.Equal(1, .cmbFavorites.SelectedIndex)
@@ -49,6 +50,28 @@ Public Class MdiFormTests
             .CmdConnectionsAll.PerformClick()
             Assert.Equal(0, .cmbFavorites.Items.Count)
         End With
+    End Sub
+
+    ' Read settings from the Connection window brings the settings window to the front with its
+    ' menus unlocked.
+    <Fact>
+    Public Sub ReadSettingsUnlocksTheSettingsMenus()
+        ShowMainForm()
+        Dim Port As Integer = FreePort()
+        Using Instrument As Process = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet --parent " & Process.GetCurrentProcess().Id, Port)
+            With MyComms.ComObj("IP")
+                .IP_Address = "127.0.0.1"
+                .IP_Port = CStr(Port)
+                .IP_Protocol = MyComms.IP_Protocols(2)
+            End With
+            MyComms.Selected = "IP"
+            MDIForm1.txtAddress.Text = "33"
+            MDIForm1.cmdDevices.PerformClick()
+            MDIForm1.mnuReadSettings.PerformClick()
+            Instrument.Kill()
+        End Using
+        Assert.Equal("frmNastavitve", MDIForm1.ActiveChildName)
+        Assert.True(MDIForm1.mnuDownload.Enabled And MDIForm1.mnuSave.Enabled And MDIForm1.mnuPreview.Enabled)
     End Sub
 
     <Fact>
