@@ -8,6 +8,8 @@ pids=()
 python3 stubs/sqlserver/tds_server.py --port 1433 --db "${TMPDIR:-/tmp}/NortaVio.sqlite3" & pids+=($!)
 python3 -m http.server 8080 --bind 127.0.0.1 --directory stubs/upgrades >/dev/null 2>&1 & pids+=($!)
 bash stubs/ftp/start.sh 2121 >/dev/null 2>&1 & pids+=($!)
+# The printer: CUPS with the cups-pdf queue (pages as PDFs in ~/PDF), started where none runs.
+bash stubs/printer/start.sh >/dev/null 2>&1
 exe=002_MiQen2/src/bin/Debug/net48
 [ -f $exe/MyDevices.xml ] || sed "s|<Path>.*</Path>|<Path>$PWD/$exe/Data/00012345</Path>|" stubs/ftp/MyDevices.xml > $exe/MyDevices.xml
 bash stubs/instrument/start.sh >/dev/null

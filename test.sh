@@ -9,6 +9,8 @@ out=$(mktemp -d)
 for p in 001_NortaVio/tests/NortaVio.Tests/NortaVio.Tests.csproj 002_MiQen2/tests/MiQen2.Tests/MiQen2.Tests.vbproj; do
   dotnet build -nologo -v q "$p" || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
 done
+# The print test prints to CUPS's default queue (cups-pdf): cupsd started where none runs.
+bash stubs/printer/start.sh >/dev/null 2>&1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 for dll in 001_NortaVio/tests/NortaVio.Tests/bin/Debug/net48/NortaVio.Tests.dll 002_MiQen2/tests/MiQen2.Tests/bin/Debug/net48/MiQen2.Tests.dll; do
   name=$(basename "$dll" .dll)

@@ -28,7 +28,8 @@ Public Class frmPrintPreview
 
     Private Sub PrintButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintButton.Click
         MDIForm1.Cursor = Cursors.WaitCursor
-        Preview.Document.Print()
+        ' A new job: the previewed document's rows are marked printed, so printing it again never ends.
+        PrintDocument("Print", MDIActiveForm, Nothing)
         MDIForm1.Cursor = Cursors.Default
     End Sub
 
@@ -77,15 +78,15 @@ Public Class frmPrintPreview
         ' Names not listed here leave the child window order unchanged.
         Select Case MDIActiveForm
             Case "frmNaprave"
-                frmNaprave.BringToFront()
+                frmNaprave.Activate()
             Case "frmNastavitve"
-                frmNastavitve.BringToFront()
+                frmNastavitve.Activate()
             Case "frmMeritve"
-                frmMeritve.BringToFront()
+                frmMeritve.Activate()
             Case "frmAnalize"
-                frmAnalize.BringToFront()
+                frmAnalize.Activate()
             Case "frmPosodobitve"
-                frmPosodobitve.BringToFront()
+                frmPosodobitve.Activate()
         End Select
     End Sub
 End Class

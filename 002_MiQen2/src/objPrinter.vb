@@ -53,6 +53,8 @@ Public Class objPrinter
         ' The wait cursor covers only building the document; the preview renders pages after Show.
         MDIForm1.Cursor = Cursors.WaitCursor
         frmPrintPreview.Preview.Document = PreparePrintDocument()
+        ' Set before Show: under Mono a window whose Load sets MdiParent stays blank.
+        frmPrintPreview.MdiParent = MDIForm1
         frmPrintPreview.Show()
         MDIForm1.Cursor = Cursors.Default
     End Sub
