@@ -96,8 +96,8 @@ Public Class objRecorderGridView
                                                  DataGridViewContentAlignment.MiddleCenter, DataGridViewContentAlignment.MiddleRight, DataGridViewColumnSortMode.Automatic, False))
 
             Me.Columns(ParameterList.Key).DataPropertyName = ParameterList.Value.FieldName
-            ' No rows are bound yet, so this width comes from the header text (on Mono GetPreferredWidth gives less than the minimum).
-            Me.AutoResizeColumn(Me.Columns(ParameterList.Key).Index, DataGridViewAutoSizeColumnMode.AllCells)
+            ' No rows are bound yet, so this width comes from the header (Mono's GetPreferredWidth gives less than the minimum).
+            Me.Columns(ParameterList.Key).Width = Me.Columns(ParameterList.Key).HeaderCell.PreferredSize.Width
             
             'Nema dovoljno mesta da se stavi i $ i 2 decimale... pa stavljam jednu vise sirine...
             If ParameterList.Value.MeasGroup = 100 Or ParameterList.Value.MeasGroup = 105 Then
