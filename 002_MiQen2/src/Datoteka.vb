@@ -617,8 +617,13 @@ Err_Renamed:
 
         ReportClass.SaveReport(FileName)
 
-        ' The PDF is opened with the program Windows associates with it.
-        System.Diagnostics.Process.Start(FileName)
+        ' The PDF is opened with the program Windows associates with it; on Linux, where Mono's
+        ' shell start gives up before it reaches xdg-open, xdg-open is started on the path with "/".
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & FileName.Replace("\", "/") & """")
+        Else
+            System.Diagnostics.Process.Start(FileName)
+        End If
 
 
         MDIForm1.Cursor = Cursors.Default

@@ -434,10 +434,11 @@ Public Class objExplorer
             Case 104, 204
                 ' Only replies whose byte 3 is 0x1B (27) are decoded; the request carries 26.
                 If ReceiveBytes(3).ToString("X") = "1B" Then  'Ime privatnega paketi je ok
-                    Response = BitArray2Unicode(ReceiveBytes, 28, 16) & BitArray2Unicode(ReceiveBytes, 43, 8) & BitArray2Unicode(ReceiveBytes, 51, 2)
+                    Response = BitArray2Unicode(ReceiveBytes, 28, 16) & BitArray2Unicode(ReceiveBytes, 44, 8) & BitArray2Unicode(ReceiveBytes, 52, 2)
                     Dim Vv = MyComm.DecodeDeviceInfo(Response, SerNo, Ver)
                     ' Only the 204-byte reply carries description and location (40 characters
-                    ' each) and the DHCP flag.
+                    ' each) and, in bytes 135-136, the Modbus address (held in DHCP, which goes
+                    ' to newModbus). DHCP on shows as a reported address other than the sender's.
                     If ReceiveBytes.Length = 204 Then
                         Description = Trim(BitArray2Unicode(ReceiveBytes, 55, 40))
                         Location = Trim(BitArray2Unicode(ReceiveBytes, 95, 40))

@@ -262,6 +262,8 @@ class Instrument:
         self.regs.setdefault(self.gama['VerS_Reg'] + 1, args.hw_version)
         for r in range(30001, 30014):
             self.regs.setdefault(r, 0)
+        if self.gama['Active_Port']:
+            self.regs[self.gama['Active_Port']] = 1    # port 1 is the active one: Comm_Reg1 holds its settings
 
         # settings of this type, with defaults from the database
         tsett = 'Sett_' + self.dev['TableSett']
@@ -384,18 +386,73 @@ class Instrument:
                 for i in range(12):
                     part.append(stamp7(t) + w(1 + i % 2))
                     t += datetime.timedelta(hours=11, minutes=rnd.randint(0, 59))
-            elif ptype == 3:                       # voltage dips
+            elif ptype == 3:                       # voltage dips of 20 s (code 75), every fourth a frequency deviation (71)
                 t = now - datetime.timedelta(days=5)
                 for i in range(8):
-                    part.append(stamp7(t) + w(0) + bytes([i % 3, 80]) + w((-1000) & 0xFFFF))
+                    code, value = (71, 120) if i % 4 == 3 else (75, -1000)
+                    part.append(stamp7(t) + w(10) + bytes([i % 3, code]) + w(value & 0xFFFF))
                     t += datetime.timedelta(hours=13)
-            else:                                  # weekly quality reports
+            else:                                  # weekly quality reports: period half, then year half
                 for k in range(4, 0, -1):
                     end = (now - datetime.timedelta(weeks=k - 1)).replace(hour=0, minute=0, second=0, microsecond=0)
                     start = end - datetime.timedelta(weeks=1)
-                    half = stamp7(end) + stamp7(start) + w(10080 // 10)
-                    half = half.ljust(size // 2, b'\0')
-                    part.append(half + half)
+                    head = stamp7(end) + stamp7(start) + w(10080 // 10)
+                    period, year = self.quality_values(rnd)
+                    part.append(head.ljust(10) + period.ljust(size // 2 - 10, b'\0') + head + year.ljust(size // 2 - 10, b'\0'))
+                self.running_report(now, size)
+
+    @staticmethod
+    def quality_values(rnd):
+        """Period and year values of a report: frequency in % of the time within limits, then
+        U1..U3 in % * 100 (the Q_Params binary positions 11, 13, 15, 17 of a half record)."""
+        period = [100] + [9900 + rnd.randint(0, 100) for _ in range(3)]
+        year = [100] + [9950 + rnd.randint(0, 50) for _ in range(3)]
+        return b''.join(w(v) for v in period), b''.join(w(v) for v in year)
+
+    def running_report(self, now, size):
+        """30601..: the report of this week so far (start and end date T10, then the period and year
+        value of each parameter in turn), as ReadFirstQualityReport reads it."""
+        start = now.replace(hour=0, minute=0, second=0, microsecond=0)
+        end = start + datetime.timedelta(weeks=1)
+        period, year = self.quality_values(random.Random(0))
+        regs = [0, 0, bcd(start.day) << 8 | bcd(start.month), start.year, bcd(end.day) << 8 | bcd(end.month), end.year, 0, 0, 0]
+        for i in range(0, len(period), 2):
+            regs += [period[i] << 8 | period[i + 1], year[i] << 8 | year[i + 1]]
+        for i in range(size // 2 - 1):
+            self.regs[30601 + i] = regs[i] if i < len(regs) else 0
+
+    def write_sd(self, path):
+        """The memory as an MMC/SD card image, in the layout clsMemory.ReadSD reads: version 1, type
+        (16 characters), device clock (4 registers), start date (T10, the day of the oldest record),
+        part count, records (4 bytes) and record size (2 bytes) of parts 1..8, 56 bytes of tariff
+        settings, the Memory settings (count, then per read index: index, first register, byte count,
+        registers), then each part: its number and all its records."""
+        with self.lock:
+            clock = [self.read(int(self.setting('RTClock')['Start']) + i) for i in range(4)]
+            used = [p for p in self.parts.values() if p.used]
+            first = min((p.data[(p.write_pos if p.roll else 0) * p.rec_size:][:4] for p in used), key=stamp_key, default=None)
+            t = self.now()
+            if first:
+                msw = (first[2] << 8 | first[3]) & 0x7FFF
+                t = datetime.date(2000 + (msw >> 10 & 15) + 16 * ((t.year - 2000) // 16), msw >> 6 & 15, msw >> 1 & 31)
+            out = w(1) + (self.dev['Type'] or self.type).encode('latin-1').ljust(16)[:16] + b''.join(w(v) for v in clock)
+            out += w(bcd(t.day) << 8 | bcd(t.month)) + w(t.year) + w(len(self.parts))
+            out += b''.join((self.parts[n].records if n in self.parts else 0).to_bytes(4, 'big') for n in range(1, 9))
+            out += b''.join(w(self.parts[n].rec_size if n in self.parts else 0) for n in range(1, 9)) + bytes(56)
+            blocks = {}
+            for st in self.settings.values():
+                if st['Memo'] and st['GroupKey'] != 'MemoryInfo' and st['Rindex']:
+                    lo, hi = int(st['Start']), int(st['Start']) + max(int(st['Len'] or 1), 1) - 1
+                    a, b = blocks.get(st['Rindex'], (lo, hi))
+                    blocks[st['Rindex']] = (min(a, lo), max(b, hi))
+            out += w(len(blocks))
+            for idx, (lo, hi) in sorted(blocks.items()):
+                out += w(idx) + w(lo) + w(2 * (hi - lo + 1)) + b''.join(w(self.read(r)) for r in range(lo, hi + 1))
+            for n, p in sorted(self.parts.items()):
+                out += w(n) + bytes(p.data)
+        with open(path, 'wb') as f:
+            f.write(out)
+        log('SD card image %s' % path)
 
     def reg_of(self, key, default):
         s = self.setting(key)
@@ -652,7 +709,7 @@ class Instrument:
         if long_form:
             r[55:95] = regs_text(text_regs(self.args.description, 20)).encode('latin-1')
             r[95:135] = regs_text(text_regs(self.args.location, 20)).encode('latin-1')
-            r[135:137] = w(1 if ip == [0, 0, 0, 0] else 0)
+            r[135:137] = w(self.address)        # the Modbus address; an address of 0.0.0.0 above means DHCP
         return bytes(r)
 
     def ip_address(self):
@@ -875,6 +932,7 @@ def main():
     ap.add_argument('--lock-after', type=float, default=300, help='seconds without requests before passwords lock again')
     ap.add_argument('--description', default='Stand-in instrument')
     ap.add_argument('--location', default='127.0.0.1')
+    ap.add_argument('--sd', default='', help='write the memory as an MMC/SD card image (.mmc) to this file at start')
     ap.add_argument('--quiet', action='store_true', help='no log on stderr')
     ap.add_argument('--parent', type=int, default=0, help='exit when the process with this id has ended')
     args = ap.parse_args()
@@ -882,6 +940,8 @@ def main():
     QUIET = args.quiet
     inst = Instrument(args)
     inst.password_entered('AAAA')
+    if args.sd:
+        inst.write_sd(args.sd)
     for p in args.tcp:
         start_tcp(inst, p)
     if args.serial:

@@ -6,6 +6,7 @@
 # Settings (environment): RUN_DIR (default /tmp/miqen2-instrument), TCP_PORTS (default "5020 5502"),
 #   COM_PORT (default /dev/ttyUSB90, listed by Mono's GetPortNames; else $RUN_DIR/ttyV0),
 #   UDP_PORT (33333); further arguments go to instrument.py (e.g. --pass1 ABCD --pass2 WXYZ).
+# At start the instrument writes its memory as an MMC/SD card image to $RUN_DIR/MX350.mmc.
 # It also sets the program's Options value BrowseAddress to 127.0.0.1 in Mono's registry
 # (~/.mono/registry), so that Ethernet browse and assign go to this machine, not the broadcast,
 # and, where no link is saved yet, points the program's IP link at the stand-in.
@@ -37,7 +38,7 @@ socat pty,raw,echo=0,link="$COM_PORT" pty,raw,echo=0,link="$RUN_DIR/ttyInstr" >/
 echo $! > "$RUN_DIR/socat.pid"
 i=0; while [ ! -e "$RUN_DIR/ttyInstr" ] && [ $i -lt 50 ]; do sleep 0.1; i=$((i+1)); done
 
-python3 "$HERE/instrument.py" --tcp $TCP_PORTS --udp-port "$UDP_PORT" --serial "$RUN_DIR/ttyInstr" "$@" \
+python3 "$HERE/instrument.py" --tcp $TCP_PORTS --udp-port "$UDP_PORT" --serial "$RUN_DIR/ttyInstr" --sd "$RUN_DIR/MX350.mmc" "$@" \
     >"$RUN_DIR/instrument.out" 2>"$RUN_DIR/instrument.log" &
 echo $! > "$RUN_DIR/instrument.pid"
 i=0; while ! grep -q ready "$RUN_DIR/instrument.out" 2>/dev/null && [ $i -lt 50 ]; do sleep 0.1; i=$((i+1)); done
@@ -65,3 +66,4 @@ echo "instrument stand-in running (log $RUN_DIR/instrument.log)"
 echo "  IP link:     127.0.0.1, port $(echo $TCP_PORTS | cut -d' ' -f1) (protocol 1, RTU frame) or $(echo $TCP_PORTS | cut -d' ' -f2) (protocol 2, Modbus TCP); address 33"
 echo "  serial link: port $COM_PORT; run the program with LD_PRELOAD=$SHIM"
 echo "  Ethernet browse/assign: 127.0.0.1:$UDP_PORT (registry Options\\BrowseAddress = 127.0.0.1)"
+echo "  SD card image: $RUN_DIR/MX350.mmc (File > Open > MMC/SD file)"

@@ -22,7 +22,9 @@
 --       30110-30112  angles U-I per phase in 0.1 deg (signed); 30113 P total in W (signed);
 --       30114        frequency in 0.01 Hz
 --       30301        password level now unlocked: 0 locked, 1 or 2   (gama Pass_Read)
---       30601-30681  the quality report running now (81 registers, half of a 164-character record)
+--       30601-30681  the quality report running now (81 registers): 30603-30604 start date, 30605-30606
+--                    end date (T10), from 30610 a period value and a year value per register pair
+--                    (frequency, then U1..U3 in % * 100), which become the two halves of a record
 --       31001        memory size; 31002-31005 device clock (T9 time 2 regs, T10 date 2 regs);
 --       31006-31009  date of the last official reading (same form); 31010 block size;
 --       31011        memory status flags (bit n-1 set = part n can't be formatted);
@@ -62,7 +64,8 @@
 --       40421        memory size (kB); 40422 blocks per kB; 40423-40427 memory division A, B, -, -, alarms
 --       40501        save command: 1 save, 4 restart communication   (device SaveCommandReg)
 --       40502        memory format: bit n-1 formats part n           (gama Memory_Clear)
---       40601        quality standard (0); 40602 quality period (weeks); 40603 frequency (0 = 50 Hz);
+--       40601        quality standard (1 EN 50160; 0 none, no reports are kept); 40602 quality period (weeks);
+--                    40603 frequency (0 = 50 Hz);
 --       40604        nominal voltage (V); 40605 quality connection; 40606 quality system (0..3);
 --       40607-40608  required quality of the frequency: % * 100, period; 40609-40610 the same of the voltage
 --   Parameters (RAO, used by alarms, recorder, analogue output, display): 1 U1, 2 U2, 3 U3, 4 I1,
@@ -90,7 +93,7 @@ CREATE TABLE Devices (TypeOM TEXT PRIMARY KEY, "Index" INTEGER, Type TEXT, Gama 
   QualityReportStyle INTEGER, Memory INTEGER, SaveCommandReg INTEGER, CheckAddress BIT,
   FTP_Download BIT, HTML_ToolTip BIT);
 INSERT INTO Devices VALUES ('MX350', 1, 'MX350', 'MXG', 'MX', 'MIQEN', 'MX', 'MX', 'MX', 'MX', '',
-  'MX', 'MX350', 'Stand-in', 'A', 'MiQen2', '', 1, 1, 31, 32, 1, 2, 40501, 1, 1, 0);
+  'MX', 'MX350', 'Stand-in', 'A', 'MIQEN2', 'MX350.txt', 1, 1, 31, 32, 1, 2, 40501, 1, 1, 0);
 
 -- Settings tree node kinds (image and whether a branch can be downloaded alone).
 CREATE TABLE SettTreeNodes (Key TEXT PRIMARY KEY, Image TEXT, GroupDownload BIT);
@@ -195,7 +198,7 @@ INSERT INTO Sett_MX VALUES (98, 'M_Memory', 'Memory', 40421, 1, 'Int', 'Reg', 0,
 INSERT INTO Sett_MX VALUES (99, 'I_Blocks', 'Memory', 40422, 1, 'Int', 'Reg', 0, 0, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (100, 'M_Div', 'Memory', 40423, 5, 'Int', 'MemDiv7', 0, 1, 'S_MemDiv', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 1, 0, 0, 0, 1, 1);
 -- power quality
-INSERT INTO Sett_MX VALUES (110, 'Q_Standard', 'Quality', 40601, 1, 'Int', 'cbx_Qstandard', 0, 1, 'Combo', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (110, 'Q_Standard', 'Quality', 40601, 1, 'Int', 'cbx_Qstandard', 0, 1, 'Combo', 1, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (111, 'Q_Period', 'Quality', 40602, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 52, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (112, 'Q_Frequency', 'Quality', 40603, 1, 'Int', 'cbx_Qfreq', 0, 1, 'Combo', 0, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (113, 'Q_Voltage', 'Quality', 40604, 1, 'Int', 'Reg', 0, 1, 'Text', 50, 1000, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
@@ -317,7 +320,7 @@ INSERT INTO ComboSettings VALUES (15, 3, 1, 'cbx_AnInRT', 0, 'AnInRT_PT100');
 INSERT INTO ComboSettings VALUES (15, 3, 2, 'cbx_AnInRT', 1, 'AnInRT_PT1000');
 INSERT INTO ComboSettings VALUES (16, 0, 1, 'cbx_APType', 0, 'APType_Normal');
 INSERT INTO ComboSettings VALUES (16, 0, 2, 'cbx_APType', 1, 'APType_Bipolar');
-INSERT INTO ComboSettings VALUES (17, 0, 1, 'cbx_Qstandard', 0, 'Qstandard_EN50160');
+INSERT INTO ComboSettings VALUES (17, 0, 1, 'cbx_Qstandard', 1, 'Qstandard_EN50160');
 INSERT INTO ComboSettings VALUES (17, 1, 1, 'cbx_Qfreq', 0, 'Qfreq_50Hz');
 INSERT INTO ComboSettings VALUES (17, 1, 2, 'cbx_Qfreq', 1, 'Qfreq_60Hz');
 INSERT INTO ComboSettings VALUES (17, 2, 1, 'cbx_QConnV', 0, 'QConnV_PhaseN');
@@ -444,16 +447,16 @@ CREATE TABLE Q_Params ("Index" INTEGER, Key TEXT, "Group" TEXT, Standard INTEGER
   SettKey TEXT, LimitKey TEXT, ReferenceKey1 TEXT, ReferenceKey2 TEXT, ChartKey TEXT,
   TableStyle INTEGER, Flagging BIT, Statistics INTEGER, Percent BIT, Bipolar BIT,
   Phase3 BIT, ShowPercent TEXT, UnitKey TEXT, ShowAbs TEXT, ShowCode BIT, P100 REAL);
-INSERT INTO Q_Params VALUES (1, '71', 'Freq', 0, 164, 5, 71, 71, 11, 0, 'Q_Frek_Kak1', 'Q_Frequency', NULL, NULL, 'f1', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
-INSERT INTO Q_Params VALUES (2, '75', 'Volt', 0, 164, 1, 75, 75, 13, 0, 'Q_Volt_Kak1', 'Q_Volt_Kak1', NULL, NULL, 'U1', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
+INSERT INTO Q_Params VALUES (1, '71', 'Freq', 1, 164, 5, 71, 71, 11, 0, 'Q_Frek_Kak1', 'Q_Frequency', NULL, NULL, 'f1', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
+INSERT INTO Q_Params VALUES (2, '75', 'Volt', 1, 164, 1, 75, 75, 13, 0, 'Q_Volt_Kak1', 'Q_Volt_Kak1', NULL, NULL, 'U1', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
 
 -- Default power-quality limits per standard (Default_0..3 per Q_System value).
 CREATE TABLE Q_Defaults ("Index" INTEGER, Standard INTEGER, Key TEXT, Flag TEXT, Validate BIT,
   Default_0 TEXT, Default_1 TEXT, Default_2 TEXT, Default_3 TEXT);
-INSERT INTO Q_Defaults VALUES (1, 0, 'Q_Frek_Kak1', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
-INSERT INTO Q_Defaults VALUES (4, 0, 'Q_Volt_Kak1', NULL, 1, '251C0002', '251C0002', '251C0002', '251C0002');
-INSERT INTO Q_Defaults VALUES (2, 0, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
-INSERT INTO Q_Defaults VALUES (3, 0, 'Q_Frequency', NULL, 1, '0000', '0000', '0000', '0000');
+INSERT INTO Q_Defaults VALUES (1, 1, 'Q_Frek_Kak1', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
+INSERT INTO Q_Defaults VALUES (4, 1, 'Q_Volt_Kak1', NULL, 1, '251C0002', '251C0002', '251C0002', '251C0002');
+INSERT INTO Q_Defaults VALUES (2, 1, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
+INSERT INTO Q_Defaults VALUES (3, 1, 'Q_Frequency', NULL, 1, '0000', '0000', '0000', '0000');
 
 -- Folders an instrument's FTP server offers, per device type column.
 CREATE TABLE Ftp_Folders ("Index" INTEGER, Key TEXT, Folder TEXT, "Group" TEXT, SubGroup TEXT,
