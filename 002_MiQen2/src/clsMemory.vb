@@ -147,8 +147,8 @@ Public Class clsMemory
             If InfoSett.Settings.ContainsKey("Part_Type" & list(I1)) Then
                 If InfoSett.Settings.Item("Part_Type" & list(I1)).Reg(1).New_ValueDec > 0 Then
                     ' Block size, interval, write position, used count and status are zero because
-                    ' the data comes from the image.
-                    Dim Part As New clsMemoryPart(Me, list(I1), InfoSett.Settings.Item("Part_Type" & list(I1)).Text, 0, InfoSett.Settings.Item("Records" & list(I1)).Text, InfoSett.Settings.Item("Rec_Size" & list(I1)).Text, 0, 0, 0, 0, 0, True)
+                    ' the data comes from the image; so no device is asked for a first record's date.
+                    Dim Part As New clsMemoryPart(Me, list(I1), InfoSett.Settings.Item("Part_Type" & list(I1)).Text, 0, InfoSett.Settings.Item("Records" & list(I1)).Text, InfoSett.Settings.Item("Rec_Size" & list(I1)).Text, 0, 0, 0, 0, 0, False)
                     Parts.Add(list(I1), Part)
                     Part.GetRecordedParameters()
                     Part.CreateDatabaseTable(DbConnection)

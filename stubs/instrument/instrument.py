@@ -396,7 +396,7 @@ class Instrument:
                 for k in range(4, 0, -1):
                     end = (now - datetime.timedelta(weeks=k - 1)).replace(hour=0, minute=0, second=0, microsecond=0)
                     start = end - datetime.timedelta(weeks=1)
-                    head = stamp7(end) + stamp7(start) + w(10080 // 10)
+                    head = stamp7(end, True) + stamp7(start) + w(10080 // 10)   # flag set: a complete report
                     period, year = self.quality_values(rnd)
                     part.append(head.ljust(10) + period.ljust(size // 2 - 10, b'\0') + head + year.ljust(size // 2 - 10, b'\0'))
                 self.running_report(now, size)

@@ -450,13 +450,18 @@ CREATE TABLE Q_Params ("Index" INTEGER, Key TEXT, "Group" TEXT, Standard INTEGER
 INSERT INTO Q_Params VALUES (1, '71', 'Freq', 1, 164, 5, 71, 71, 11, 0, 'Q_Frek_Kak1', 'Q_Frequency', NULL, NULL, 'f1', 1, 1, 1, 0, 1, 0, '', 'Hz', 'Freq', 0, 0.01);
 INSERT INTO Q_Params VALUES (2, '75', 'Volt', 1, 164, 1, 75, 75, 13, 0, 'Q_Volt_Kak1', 'Q_Volt_Kak1', NULL, NULL, 'U1', 1, 1, 1, 1, 1, 1, 'Volt', 'V', NULL, 0, 0.01);
 
--- Default power-quality limits per standard (Default_0..3 per Q_System value).
+-- Default power-quality limits per standard (Default_0..3 per Q_System value): EN 50160 (1), and the
+-- same for files of an instrument without a standard (0), which opening a data file also looks up.
 CREATE TABLE Q_Defaults ("Index" INTEGER, Standard INTEGER, Key TEXT, Flag TEXT, Validate BIT,
   Default_0 TEXT, Default_1 TEXT, Default_2 TEXT, Default_3 TEXT);
 INSERT INTO Q_Defaults VALUES (1, 1, 'Q_Frek_Kak1', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
 INSERT INTO Q_Defaults VALUES (4, 1, 'Q_Volt_Kak1', NULL, 1, '251C0002', '251C0002', '251C0002', '251C0002');
 INSERT INTO Q_Defaults VALUES (2, 1, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
 INSERT INTO Q_Defaults VALUES (3, 1, 'Q_Frequency', NULL, 1, '0000', '0000', '0000', '0000');
+INSERT INTO Q_Defaults VALUES (11, 0, 'Q_Frek_Kak1', NULL, 1, '26AC0002', '26AC0002', '26AC0002', '26AC0002');
+INSERT INTO Q_Defaults VALUES (14, 0, 'Q_Volt_Kak1', NULL, 1, '251C0002', '251C0002', '251C0002', '251C0002');
+INSERT INTO Q_Defaults VALUES (12, 0, 'Q_Voltage', NULL, 1, '00E6', '2710', '0000', '00E6');
+INSERT INTO Q_Defaults VALUES (13, 0, 'Q_Frequency', NULL, 1, '0000', '0000', '0000', '0000');
 
 -- Folders an instrument's FTP server offers, per device type column.
 CREATE TABLE Ftp_Folders ("Index" INTEGER, Key TEXT, Folder TEXT, "Group" TEXT, SubGroup TEXT,

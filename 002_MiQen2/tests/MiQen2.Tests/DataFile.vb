@@ -20,7 +20,7 @@ Module DataFile
                                     "C_A_Prim=0005 C_A_Sec=0005 C_V_Range=2710 C_A_Range=2710 I_V_Calib=00E6 I_A_Calib=0005 A_Flag=0003 " &
                                     "A_Alarm1=000100401F40 A_Alarm2=000800401388 M_Count_A=0004 M_Time_A=003C M_Rec_A1=00010004 " &
                                     "M_Rec_A2=00020004 M_Rec_A3=00030004 M_Rec_A4=00080004 M_Count_B=0000 M_Time_B=0000 M_Memory=0100 " &
-                                    "I_Blocks=0010 M_Div=00320014000000000014 Q_Standard=0000 Q_Period=0001 Q_Frequency=0000 " &
+                                    "I_Blocks=0010 M_Div=00320014000000000014 Q_Standard=0001 Q_Period=0001 Q_Frequency=0000 " &
                                     "Q_Voltage=00E6 Q_Connect=0000 Q_System=0000 Q_Frek_Kak1=26AC0002 Q_Volt_Kak1=251C0002").Split(" "c)
             Insert(Db, "Setting", Sett.Split("="c))
         Next

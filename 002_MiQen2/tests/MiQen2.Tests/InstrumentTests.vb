@@ -12,6 +12,8 @@ Public Class InstrumentTests
     Private Instrument As Process
     Private ReadOnly Answerer As New Timer With {.Interval = 100}
     Private PasswordToType As String = ""
+    ''' <summary>While set, message boxes are confirmed (OK) and the save dialog saves to it.</summary>
+    Private SaveAs As String = ""
     Private ReadOnly Messages As New List(Of String)
 
     ''' <summary>
@@ -70,6 +72,14 @@ Public Class InstrumentTests
                 Forms.frmGeslo.OK_Button.PerformClick()
             ElseIf F Is Forms.frmStatusDownload AndAlso F.Modal Then
                 F.GetType.GetMethod("CloseButton_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {F, EventArgs.Empty})
+            ElseIf SaveAs <> "" AndAlso F.Visible AndAlso F Is GetType(CommonDialog).GetField("form", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Forms.MDIForm1.SaveDataDlg) Then
+                ' Mono's save dialog: the file name typed into its box, then Save.
+                Dim Field = Function(Name As String) GetType(FileDialog).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Forms.MDIForm1.SaveDataDlg)
+                CType(Field("fileNameComboBox"), ComboBox).Text = SaveAs
+                SaveAs = ""
+                CType(Field("openSaveButton"), Button).PerformClick()
+            ElseIf SaveAs <> "" AndAlso F.GetType.Name = "MessageBoxForm" Then
+                F.Controls.OfType(Of Button).First().PerformClick()
             ElseIf F.GetType.Name = "MessageBoxForm" Then
                 ' Mono's message box draws its text itself and keeps it in a private field.
                 Dim TextField = F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -98,6 +108,75 @@ Public Class InstrumentTests
         End With
         Assert.Equal(Fav.CommPort.IP_Port, MyComms.ComObj("IP").IP_Port)
         Assert.Equal("00012345", MyDevices.ActiveDeviceOnComm.SerNo)
+    End Sub
+
+    <Fact>
+    Public Sub NewDeviceOffersTheShippedDeviceType()
+        Using Dialog As New frmMyNewDevice
+            Assert.Contains("MX350", Dialog.cmbType.Items.Cast(Of Object).Select(Function(Item) Item.ToString()))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Help › Help topics with the instrument connected hands its type's manual, shipped beside the
+    ''' program, to xdg-open (here a stand-in first on PATH that notes what it is given).
+    ''' </summary>
+    <Fact>
+    Public Sub HelpOpensTheManualOfTheConnectedType()
+        Connect()
+        Refresh("RefreshButton")
+        Dim Opened As String = CatchXdgOpen()
+
+        Forms.MDIForm1.mnuHelp.PerformClick()
+
+        Assert.Contains("Active_Port", IO.File.ReadAllText(WaitForText(Opened)))
+    End Sub
+
+    ''' <summary>
+    ''' A stand-in xdg-open put first on PATH; it writes the path it is handed to the returned file.
+    ''' </summary>
+    Public Shared Function CatchXdgOpen() As String
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "xdg-open" & Now.Ticks)
+        IO.Directory.CreateDirectory(Dir)
+        IO.File.WriteAllText(Dir & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" > """ & Dir & "/o"" && mv """ & Dir & "/o"" """ & Dir & "/opened""" & vbLf)
+        Process.Start("chmod", "+x """ & Dir & "/xdg-open""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", Dir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Dir & "/opened"
+    End Function
+
+    Public Shared Function WaitForText(ByVal FileName As String) As String
+        For i = 1 To 100
+            If IO.File.Exists(FileName) Then Return IO.File.ReadAllText(FileName).Trim()
+            Threading.Thread.Sleep(100)
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' File › Open › MMC/SD file on the card image the instrument writes (after a connection, as a
+    ''' user would have one): confirmed, saved as a .dd2, converted and opened with the parts a
+    ''' memory read gives.
+    ''' </summary>
+    <Fact>
+    Public Sub MemoryCardImageOpensAsADataFile()
+        Dim Image As String = DataFileTests.TempFile("Card" & Now.Ticks & ".mmc")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Image))
+        Connect("--sd", Image)
+        Refresh("RefreshButton")
+        SaveAs = IO.Path.ChangeExtension(Image, "dd2")
+
+        Answerer.Start()
+        Datoteka.OpenMenu(Image)
+        Answerer.Stop()
+
+        Assert.Equal(IO.Path.ChangeExtension(Image, "dd2"), MyAnalyzes.FileName)
+        Assert.Equal(4, MyAnalyzes.Parts.Count)
+        Using Db As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MyAnalyzes.FileName)
+            Db.Open()
+            For Each Table In {"RecordsA", "Alarms", "Q_Data", "Q_Report"}
+                Assert.True(CInt(New OleDb.OleDbCommand("SELECT COUNT(*) FROM " & Table, Db).ExecuteScalar()) > 0, Table)
+            Next
+        End Using
     End Sub
 
     <Fact>
@@ -171,6 +250,9 @@ Public Class InstrumentTests
         Assert.Empty(Messages)
         Dim Found As objPropertiesIP = MyExplorer.SearchResults("00012345")
         Assert.Equal("MX350", Found.Type)
+        Assert.Equal("1.05", Found.SoftVer)
+        Assert.Equal("33", Found.Modbus)
+        Assert.False(Found.DHCP)
         Assert.Equal(MyComms.ComObj("IP").IP_Port, CStr(Found.IpPort))
     End Sub
 

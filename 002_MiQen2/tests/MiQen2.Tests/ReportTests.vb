@@ -1,25 +1,43 @@
 ''' <summary>
-''' The quality page's report (issue 14): objReportGenerator as Datoteka.GeneratePqReport runs it, on
-''' the report the page has selected; the PDF read back with pdftotext (poppler-utils).
+''' The quality page's report (issues 14, 26): the instrument stand-in's memory read with all parts,
+''' as OK in the memory dialog starts it, opens in the Analyses window; Datoteka.GeneratePqReport,
+''' as the page's Create report button runs it, writes the PDF beside the data file and hands it to
+''' xdg-open; the PDF read back with pdftotext (poppler-utils).
 ''' </summary>
 Public Class ReportTests
     <Fact>
-    Public Sub TheQualityReportIsWrittenAsAPdf()
-        Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Report.dd2"))))
-        Dim Page As objPageQuality = Global.MiQen2.My.MyProject.Forms.frmAnalize.PageQuality
-        Dim Pdf As String = DataFileTests.TempFile("Report.pdf")
+    Public Sub TheQualityReportOfAReadIsWrittenAsAPdf()
+        ShowMainForm()
+        Dim Port As Integer = FreePort()
+        Dim Instrument As Process = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet --parent " & Process.GetCurrentProcess().Id, Port)
+        With MyComms.ComObj("IP")
+            .IP_Address = "127.0.0.1" : .IP_Port = CStr(Port) : .IP_Protocol = MyComms.IP_Protocols(2) : .IP_Delay = "0"
+        End With
+        MyComms.Selected = "IP"
+        Dim SoftVer As String = ""
+        MyComm.On_Start()
+        MyComm.ReadType("33", SoftVer)
+        MyFlash = New clsMemory
+        MyFlash.GetInfo("MX350", SoftVer, MyComm.SerNo)
+        MyComm.Off_Stop()
+        MyFlash.FileName = DataFileTests.TempFile("Read" & Now.Ticks & ".dd2")
+        MyFlash.ReadingTemplate = "Template2"
+        MyFlash.ReadingStartDate = New objMemoryTemplate("Template2").StartDate
+        For Each Part In MyFlash.Parts.Values
+            Part.Checked = True
+        Next
+        AnswerMessageBox(Sub() RefreshCommunication("ReadMemoryFlash", False))
+        Instrument.Kill()
+        Dim Opened As String = InstrumentTests.CatchXdgOpen()
 
-        Dim Generator As New objReportGenerator(Page.QualityReports.Reports(Page.SelectedReportKey))
-        Generator.CreateReport()
-        Generator.SaveReport(Pdf)
+        Datoteka.GeneratePqReport()
 
-        Dim Info = Process.Start(New ProcessStartInfo("pdfinfo", """" & Pdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Assert.Matches("Pages:\s+2\b", Info.StandardOutput.ReadToEnd())
+        Dim Pdf As String = InstrumentTests.WaitForText(Opened)
+        Assert.StartsWith(IO.Path.GetDirectoryName(MyAnalyzes.FileName), Pdf)
         Dim ToText = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim Text As String = ToText.StandardOutput.ReadToEnd()
-        Assert.Contains("MX350", Text)
         Assert.Contains("00012345", Text)
-        Assert.Contains("Feeder 3", Text)
         Assert.Contains(MyAnalyzes.QualityParams("75").Text, Text)
+        Assert.Contains("EN 50160", Text)
     End Sub
 End Class
