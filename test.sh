@@ -13,7 +13,8 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.conso
 for dll in 001_NortaVio/tests/NortaVio.Tests/bin/Debug/net48/NortaVio.Tests.dll 002_MiQen2/tests/MiQen2.Tests/bin/Debug/net48/MiQen2.Tests.dll; do
   name=$(basename "$dll" .dll)
   mkdir -p "$out/home-$name"
-  (cd "$(dirname "$dll")" && HOME="$out/home-$name" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -noappdomain -parallel none -xml "$out/$name.xml")
+  # The pty ioctl shim built beside the MiQen2 tests lets Mono open the serial test's pty (as run.sh does for the program).
+  (cd "$(dirname "$dll")" && HOME="$out/home-$name" LD_PRELOAD="$([ -f libptyshim.so ] && echo "$PWD/libptyshim.so")" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$(basename "$dll")" -noshadow -noappdomain -parallel none -xml "$out/$name.xml")
   [ -s "$out/$name.xml" ] || { echo "$name: no results (runner died)"; touch "$out/$name.died"; }
 done
 python3 - "$out" <<'PY'

@@ -179,6 +179,47 @@ Public Class InstrumentTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Devices › Browse the network on the serial link (a socat pty pair; test.sh preloads the pty
+    ''' shim, as run.sh does for the program): the search list shows the active port's settings, a
+    ''' new address downloaded from the list reaches the instrument, and a new search finds it there.
+    ''' Each search is stopped once the instrument is listed, as with Cancel.
+    ''' </summary>
+    <Fact>
+    Public Sub BusSearchChangesTheInstrumentsAddress()
+        Dim Com As String = "/dev/ttyUSB" & Process.GetCurrentProcess().Id
+        Dim Socat As Process = Process.Start("socat", "pty,raw,echo=0,link=" & Com & " pty,raw,echo=0,link=" & Com & "i")
+        Do Until IO.File.Exists(Com & "i") : Threading.Thread.Sleep(100) : Loop
+        Connect("--serial", Com & "i")
+        MyComms.Selected = "RS"
+        MyComms.ComObj("RS").Port = New ComboItem(Com, Com)
+        Dim Found As objExplorer.NewDeviceFoundEventHandler = Sub() BrFlag = 1
+        AddHandler MyExplorer.NewDeviceFound, Found
+        Dim Search = Function()
+                         Forms.frmNaprave.cmdSearch.PerformClick()
+                         For i = 1 To 600
+                             Application.DoEvents()
+                             If Forms.frmNaprave.lstSearch.Items.Count > 0 AndAlso Forms.frmNaprave.btnDownload.Visible Then Exit For
+                             Threading.Thread.Sleep(100)
+                         Next
+                         Forms.frmNaprave.lstSearch.Items(0).Selected = True
+                         Return Forms.frmNaprave.lstSearch.Items(0).SubItems(4).Text
+                     End Function
+        Try
+            Assert.Equal("#33, 115200,None,8,1", Search())
+            CType(Forms.frmNaprave.PropertyGrid.SelectedObject, objPropertiesRS).Address = "12"
+            Answerer.Start()
+            Forms.frmNaprave.btnDownload.PerformClick()
+            Answerer.Stop()
+            Assert.Equal("#12, 115200,None,8,1", Search())
+        Finally
+            RemoveHandler MyExplorer.NewDeviceFound, Found
+            Socat.Kill()
+            IO.File.Delete(Com)
+            IO.File.Delete(Com & "i")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RefreshIdentifiesTheInstrument()
         Connect()
