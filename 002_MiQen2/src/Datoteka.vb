@@ -617,13 +617,8 @@ Err_Renamed:
 
         ReportClass.SaveReport(FileName)
 
-        ' The PDF is opened with the program Windows associates with it; on Linux, where Mono's
-        ' shell start gives up before it reaches xdg-open, xdg-open is started on the path with "/".
-        If Environment.OSVersion.Platform = PlatformID.Unix Then
-            System.Diagnostics.Process.Start("xdg-open", """" & FileName.Replace("\", "/") & """")
-        Else
-            System.Diagnostics.Process.Start(FileName)
-        End If
+        ' The PDF is opened with the program Windows associates with it.
+        OpenFile(FileName)
 
 
         MDIForm1.Cursor = Cursors.Default
@@ -949,6 +944,18 @@ Err_Renamed:
             cmdSetting.ExecuteNonQuery()
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Opens a file with its program. Mono's shell start on Linux gives up before it hands a
+    ''' document to xdg-open, so xdg-open is started there, on the path with "/".
+    ''' </summary>
+    Public Sub OpenFile(ByVal FileName As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & FileName.Replace("\", "/") & """")
+        Else
+            Process.Start(FileName)
+        End If
     End Sub
 
     Public Function ReadIniFile(ByVal FileName As String, ByVal SectionName As String, ByVal KeyName As String) As String

@@ -90,18 +90,6 @@ Public Class objDataExport
                 ExportNortaVio()
         End Select
     End Sub
-
-    ''' <summary>
-    ''' Opens the exported file with its program. Mono's shell start on Linux gives up before it
-    ''' hands a document to xdg-open, so xdg-open is started there, on the path with "/".
-    ''' </summary>
-    Private Sub OpenFile(ByVal FileName As String)
-        If Environment.OSVersion.Platform = PlatformID.Unix Then
-            Process.Start("xdg-open", """" & FileName.Replace("\", "/") & """")
-        Else
-            Process.Start(FileName)
-        End If
-    End Sub
 #End Region
 #Region "Export Excel"
     Private Sub ExportExcel()

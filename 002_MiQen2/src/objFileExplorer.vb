@@ -114,7 +114,7 @@ Public Class objFileExplorer
                 Case Else
                     'start with standard windows application
                     Try
-                        System.Diagnostics.Process.Start(MyFile)
+                        OpenFile(MyFile)
                     Catch
                         MsgBox(xb_Deklaracije.ResLang.GetString("Res99_02_Err_File_02"), MsgBoxStyle.Information, xb_Deklaracije.MyApp.Name)
                     End Try
