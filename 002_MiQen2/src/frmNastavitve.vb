@@ -851,6 +851,8 @@ Public Class frmNastavitve
     Private Sub StartTreeClick_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartTreeClick.Tick
         ' Stopped first, so each selection loads the grid once.
         StartTreeClick.Stop()
+        ' Mono raises AfterSelect when the tree is cleared (File › Open); then no group is selected.
+        If Tree1.SelectedNode Is Nothing Then Exit Sub
         SettingGridLoad(Tree1.SelectedNode.Tag)
 
         'Start edit

@@ -21,13 +21,16 @@ Public Class IniFileTests
         ShowMainForm()
         Dim FileName = IO.Path.Combine(Folder, "meter.msf")
         IO.File.WriteAllLines(FileName, {"[Main]", "Version=1.00", "Type=MX350", "[Settings]", "40002=00E6"})
-        Assert.True(Datoteka.OpenSettingFile(FileName, False))
+        Dim Opened As Boolean
+        Assert.Null(AnswerMessageBox(Sub() Opened = Datoteka.OpenSettingFile(FileName, False)))
+        Assert.True(Opened)
         Assert.Equal("230", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
         MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec = 400
 
         Datoteka.SaveSettingFile(False)
 
-        Assert.True(Datoteka.OpenSettingFile(FileName, False))
+        Assert.Null(AnswerMessageBox(Sub() Opened = Datoteka.OpenSettingFile(FileName, False)))
+        Assert.True(Opened)
         Assert.Equal("400", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
     End Sub
 
