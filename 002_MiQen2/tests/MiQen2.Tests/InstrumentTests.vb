@@ -40,17 +40,7 @@ Public Class InstrumentTests
     ''' frmKomunikacija does (Modbus TCP framing, address 33).
     ''' </summary>
     Private Sub Connect(ParamArray Args() As String)
-        Dim Port As Integer = FreePort()
-        Instrument = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet --parent " & Process.GetCurrentProcess().Id & " " & String.Join(" ", Args), Port)
-
-        With MyComms.ComObj("IP")
-            .IP_Address = "127.0.0.1"
-            .IP_Port = CStr(Port)
-            .IP_Protocol = MyComms.IP_Protocols(2)
-            .IP_Delay = "0"
-        End With
-        MyComms.Selected = "IP"
-        Forms.MDIForm1.txtAddress.Text = "33"
+        Instrument = StartInstrument(Args)
         LastPasswordTime = Date.MinValue
     End Sub
 
@@ -326,12 +316,7 @@ Public Class InstrumentTests
     <Fact>
     Public Sub ReadMemoryStoresTheRecorderRecordsFromTheStartDate()
         Connect()
-        Dim SoftVer As String = ""
-        MyComm.On_Start()
-        MyComm.ReadType("33", SoftVer)
-        MyFlash = New clsMemory
-        MyFlash.GetInfo("MX350", SoftVer, MyComm.SerNo)
-        MyComm.Off_Stop()
+        ReadMemoryInfo()
         MyFlash.FileName = IO.Path.Combine(IO.Path.GetTempPath(), "InstrumentTests" & Now.Ticks & ".dd2")
         MyFlash.ReadingStartDate = Today.AddDays(-2)
         MyFlash.ReadingTemplate = "Template3"

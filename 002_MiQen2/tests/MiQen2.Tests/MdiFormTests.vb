@@ -57,15 +57,7 @@ Public Class MdiFormTests
     <Fact>
     Public Sub ReadSettingsUnlocksTheSettingsMenus()
         ShowMainForm()
-        Dim Port As Integer = FreePort()
-        Using Instrument As Process = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet --parent " & Process.GetCurrentProcess().Id, Port)
-            With MyComms.ComObj("IP")
-                .IP_Address = "127.0.0.1"
-                .IP_Port = CStr(Port)
-                .IP_Protocol = MyComms.IP_Protocols(2)
-            End With
-            MyComms.Selected = "IP"
-            MDIForm1.txtAddress.Text = "33"
+        Using Instrument As Process = StartInstrument()
             MDIForm1.cmdDevices.PerformClick()
             MDIForm1.mnuReadSettings.PerformClick()
             Instrument.Kill()

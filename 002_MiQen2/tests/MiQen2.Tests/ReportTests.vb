@@ -8,18 +8,8 @@ Public Class ReportTests
     <Fact>
     Public Sub TheQualityReportOfAReadIsWrittenAsAPdf()
         ShowMainForm()
-        Dim Port As Integer = FreePort()
-        Dim Instrument As Process = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet --parent " & Process.GetCurrentProcess().Id, Port)
-        With MyComms.ComObj("IP")
-            .IP_Address = "127.0.0.1" : .IP_Port = CStr(Port) : .IP_Protocol = MyComms.IP_Protocols(2) : .IP_Delay = "0"
-        End With
-        MyComms.Selected = "IP"
-        Dim SoftVer As String = ""
-        MyComm.On_Start()
-        MyComm.ReadType("33", SoftVer)
-        MyFlash = New clsMemory
-        MyFlash.GetInfo("MX350", SoftVer, MyComm.SerNo)
-        MyComm.Off_Stop()
+        Dim Instrument As Process = StartInstrument()
+        ReadMemoryInfo()
         MyFlash.FileName = DataFileTests.TempFile("Read" & Now.Ticks & ".dd2")
         MyFlash.ReadingTemplate = "Template2"
         MyFlash.ReadingStartDate = New objMemoryTemplate("Template2").StartDate

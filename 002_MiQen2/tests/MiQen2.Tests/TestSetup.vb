@@ -68,6 +68,35 @@ Public Module TestSetup
         Return Shown
     End Function
 
+    ''' <summary>
+    ''' Starts the instrument stand-in (stubs/instrument/instrument.py) on a free loopback port and
+    ''' points the IP link at it, as OK in frmKomunikacija does (Modbus TCP framing, address 33).
+    ''' </summary>
+    Public Function StartInstrument(ParamArray Args() As String) As Process
+        Dim Port As Integer = FreePort()
+        StartInstrument = StartStandIn("stubs/instrument/instrument.py --db """ & MyApp.Database_SMA & """ --tcp " & Port & " --udp-port 0 --quiet --parent " & Process.GetCurrentProcess().Id & " " & String.Join(" ", Args), Port)
+        With MyComms.ComObj("IP")
+            .IP_Address = "127.0.0.1"
+            .IP_Port = CStr(Port)
+            .IP_Protocol = MyComms.IP_Protocols(2)
+            .IP_Delay = "0"
+        End With
+        MyComms.Selected = "IP"
+        MiQen2.My.MyProject.Forms.MDIForm1.txtAddress.Text = "33"
+    End Function
+
+    ''' <summary>
+    ''' MyFlash with the instrument's memory parts, as the memory dialog reads them before a reading.
+    ''' </summary>
+    Public Sub ReadMemoryInfo()
+        Dim SoftVer As String = ""
+        MyComm.On_Start()
+        MyComm.ReadType("33", SoftVer)
+        MyFlash = New clsMemory
+        MyFlash.GetInfo("MX350", SoftVer, MyComm.SerNo)
+        MyComm.Off_Stop()
+    End Sub
+
     Public Function FreePort() As Integer
         Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         Listener.Start()
