@@ -52,9 +52,10 @@ Public Class objQualityEventsGrid
         If QualityReportStyle = 2 AndAlso MyAnalyzes.QualityParams(Parameter).Flagging Then
             Me.Columns.Add(New objGridTextColumn("Flag", ResLang.GetString("Res86_Flagged"), 100, DataGridViewContentAlignment.MiddleCenter, DataGridViewContentAlignment.MiddleCenter, DataGridViewColumnSortMode.Automatic, False))
         End If
-        ' No rows exist yet, so these widths fit the headers only.
+        ' No rows exist yet, so these widths fit the headers only (AutoResizeColumn, since Mono's
+        ' GetPreferredWidth gives the minimum width).
         For Each Kol In Columns
-            Kol.Width = Kol.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, True)
+            Me.AutoResizeColumn(Kol.Index, DataGridViewAutoSizeColumnMode.AllCells)
         Next
 
         Me.DoubleBuffered = True
@@ -197,7 +198,8 @@ Public Class objQualityEventsGrid
             ' The constructor could only measure the headers.
             If LineCounter = 1 Then
                 For Each Kol In Columns
-                    Kol.Width = Kol.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, True) + 10
+                    Me.AutoResizeColumn(Kol.Index, DataGridViewAutoSizeColumnMode.AllCells)
+                    Kol.Width += 10
                 Next
             End If
 
