@@ -2,11 +2,10 @@
 ''' The quality page's report (issues 14, 26): the instrument stand-in's memory read with all parts,
 ''' as OK in the memory dialog starts it, opens in the Analyses window; Datoteka.GeneratePqReport,
 ''' as the page's Create report button runs it, writes the PDF beside the data file and hands it to
-''' xdg-open; the PDF read back with pdftotext (poppler-utils).
+''' xdg-open; the PDF read back with pdftotext (poppler-utils). Show events lists a report's events.
 ''' </summary>
 Public Class ReportTests
-    <Fact>
-    Public Sub TheQualityReportOfAReadIsWrittenAsAPdf()
+    Private Shared Sub ReadAllParts()
         ShowMainForm()
         Dim Instrument As Process = StartInstrument()
         ReadMemoryInfo()
@@ -18,6 +17,11 @@ Public Class ReportTests
         Next
         AnswerMessageBox(Sub() RefreshCommunication("ReadMemoryFlash", False))
         Instrument.Kill()
+    End Sub
+
+    <Fact>
+    Public Sub TheQualityReportOfAReadIsWrittenAsAPdf()
+        ReadAllParts()
         Dim Opened As String = InstrumentTests.CatchXdgOpen()
 
         Datoteka.GeneratePqReport()
@@ -29,5 +33,27 @@ Public Class ReportTests
         Assert.Contains("00012345", Text)
         Assert.Contains(MyAnalyzes.QualityParams("75").Text, Text)
         Assert.Contains("EN 50160", Text)
+    End Sub
+
+    ''' <summary>
+    ''' Show events (issue 30): the Details link of the Voltage row, clicked in the report that ends
+    ''' today (its week holds the stand-in's dips of 5 to 1 days ago), lists the six dips: phase
+    ''' 1 first, -10 % each, in columns wide enough for their text.
+    ''' </summary>
+    <Fact>
+    Public Sub ShowEventsListsTheDipsOfTheReport()
+        ReadAllParts()
+        Dim Page As objPageQuality = MiQen2.My.MyProject.Forms.frmAnalize.PageQuality
+        Dim Reports = Page.PanelMain.Controls.OfType(Of objQualityReportGridView)().Single()
+        Dim Params = Page.PanelMain.Controls.OfType(Of objQualityParamGridView)().Single()
+        Reports.CurrentCell = Reports.Rows.Cast(Of DataGridViewRow)().Single(Function(Row) Page.QualityReports.Reports(Row.Tag).EndDate = Today).Cells(0)
+        Dim Voltage As Integer = Params.Rows.Cast(Of DataGridViewRow)().Single(Function(Row) Row.Tag = "75").Index
+        Assert.Null(AnswerMessageBox(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Params, {New DataGridViewCellEventArgs(Params.ColumnCount - 1, Voltage)})))
+
+        Dim Events = Page.PanelEvents.Controls.OfType(Of objQualityEventsGrid)().Single()
+        Assert.Equal(6, Events.RowCount)
+        Assert.Equal("1", Events.Rows(0).Cells("Phase").Value)
+        Assert.Equal(-10.0, CDbl(Events.Rows(0).Cells("Value1").Value))
+        Assert.True(Events.Columns("T_Stamp").Width > TextRenderer.MeasureText(Events.Rows(0).Cells("T_Stamp").FormattedValue, Events.Font).Width)
     End Sub
 End Class
