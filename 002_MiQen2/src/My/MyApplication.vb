@@ -10,6 +10,7 @@ Partial Friend Class MyApplication
         Dim I As Integer
 
         On Error GoTo Exception
+        AddHandler Windows.Forms.Application.ThreadException, AddressOf Application_ThreadException
         '*** Get Constants ***
         GetAppConstants()
         '*** Show Splash Screen ***
@@ -77,6 +78,18 @@ Partial Friend Class MyApplication
         Exit Sub
 ' Any error before the upgrade check hides the splash, reports it and ends the whole application.
 Exception: frmSplashScreen.Hide() : MsgBox(ResLang.GetString("Res99_01_Err_Main_01"), MsgBoxStyle.Critical, MyApp.Name) : End
+    End Sub
+
+    ''' <summary>
+    ''' Mono's date picker, given a date past MinDate/MaxDate by its keys or its calendar, sets its own
+    ''' Value, which throws; Windows' picker refuses that date and keeps its value, and so does this. Any
+    ''' other exception, one from a Value the program sets included, takes the course Mono gives it
+    ''' with no handler: printed, then Application.Exit.
+    ''' </summary>
+    Friend Shared Sub Application_ThreadException(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        If TypeOf e.Exception Is ArgumentOutOfRangeException AndAlso Equals(e.Exception.TargetSite, GetType(DateTimePicker).GetProperty("Value").SetMethod) AndAlso
+           New StackTrace(e.Exception).GetFrame(1).GetMethod()?.DeclaringType Is GetType(DateTimePicker) Then Exit Sub
+        If SystemInformation.UserInteractive Then Call New ThreadExceptionDialog(e.Exception).ShowDialog() Else Console.WriteLine(e.Exception.ToString()) : Windows.Forms.Application.Exit()
     End Sub
 
 End Class

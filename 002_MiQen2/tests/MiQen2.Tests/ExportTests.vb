@@ -72,6 +72,49 @@ Public Class ExportTests
         Assert.Equal(1 + 3, Book(MyAnalyzes.Parts("5").Text).Count)
     End Sub
 
+    ''' <summary>
+    ''' A From date pushed by a key past the data's range (Mono's picker throws where Windows' refuses):
+    ''' the dialog and the program go on with the date unchanged, and Close writes no file (issue 31).
+    ''' </summary>
+    <Fact>
+    Public Sub AFromDatePushedPastItsRangeStaysAndNothingIsWritten()
+        ShowMainForm()
+        Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Export.dd2"))))
+        Dim Dialog = MiQen2.My.MyProject.Forms.frmExport
+        Dim Files As String() = Nothing, Shown As Date, Open As Boolean
+        Dim Act As EventHandler = Sub()
+                                      If Not Dialog.Visible Then Exit Sub
+                                      Dialog.BeginInvoke(Sub()
+                                                             ' The file of an earlier export, and the one this dialog names.
+                                                             Files = {DataFileTests.TempFile("Earlier.xlsx"), Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text}
+                                                             MyAnalyzes.InfoExport.FileName = Files(0)
+                                                             Array.ForEach(Files, AddressOf IO.File.Delete)
+                                                             Dialog.optFilter.Checked = True
+                                                             ' Right selects the month, Up moves it past the range: keys queued as Mono
+                                                             ' queues them from the X server.
+                                                             Dim Post = GetType(DateTimePicker).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethods(BindingFlags.NonPublic Or BindingFlags.Static).First(Function(m) m.Name = "PostMessage" And m.GetParameters().Length = 4)
+                                                             For Each Key In {Keys.Right, Keys.Up}
+                                                                 Post.Invoke(Nothing, {Dialog.cmbDateFrom.Handle, [Enum].ToObject(Post.GetParameters()(1).ParameterType, &H100), New IntPtr(Key), IntPtr.Zero})
+                                                             Next
+                                                             Dialog.BeginInvoke(Sub()
+                                                                                    Shown = Dialog.cmbDateFrom.Value
+                                                                                    Open = Dialog.Visible And MiQen2.My.MyProject.Forms.MDIForm1.Visible
+                                                                                    Dialog.Cancel_Button.PerformClick()
+                                                                                End Sub)
+                                                         End Sub)
+                                  End Sub
+        AddHandler Dialog.VisibleChanged, Act
+        Try
+            GetType(MDIForm1).GetMethod("mnuExport_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MiQen2.My.MyProject.Forms.MDIForm1, {Nothing, EventArgs.Empty})
+        Finally
+            RemoveHandler Dialog.VisibleChanged, Act
+        End Try
+
+        Assert.True(Open)
+        Assert.Equal(Dialog.cmbDateFrom.MinDate, Shown)
+        Assert.False(Files.Any(AddressOf IO.File.Exists))
+    End Sub
+
     <Fact>
     Public Sub ChosenPartsAndDatesExportToADataFileThatOpens()
         ExportFromDialog(FileType.DD2, Sub(Dialog)

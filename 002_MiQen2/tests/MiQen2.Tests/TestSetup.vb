@@ -17,6 +17,7 @@ Public Module TestSetup
         MySMA.LcdIlumination.LoadCollors()
         MySMA.PqdifTagIDs = New objPqdifTagIDs()
         MyOptions.ReadRegister()
+        AddHandler Application.ThreadException, AddressOf MiQen2.My.MyApplication.Application_ThreadException
         Loaded = True
     End Sub
 
