@@ -76,6 +76,14 @@ Public Class MdiFormTests
         Next
     End Sub
 
+    ' Mono lays a tool strip text box out as wide as its text: the Address box, empty when first
+    ' laid out, still shows a text box as wide as its item.
+    <Fact>
+    Public Sub AddressBoxShowsATextBoxAsWideAsItsItem()
+        ShowMainForm()
+        Assert.Equal(MDIForm1.txtAddress.Width, MDIForm1.txtAddress.TextBox.Width)
+    End Sub
+
     <Fact>
     Public Sub ClosingSavesOptionsAndFavouritesToTheRegistry()
         ShowMainForm()
