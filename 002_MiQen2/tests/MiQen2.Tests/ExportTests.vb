@@ -11,6 +11,7 @@ Public Class ExportTests
 
     ''' <summary>Opens the test .dd2 and exports it through the dialog; Pick sets the dialog up before Export.</summary>
     Friend Shared Sub ExportFromDialog(ByVal Type As FileType, ByVal Pick As Action(Of frmExport))
+        ShowMainForm()
         Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Export.dd2"))))
         Dim Dialog = MiQen2.My.MyProject.Forms.frmExport
         Dim Failure As Exception = Nothing
