@@ -9,26 +9,13 @@ Imports DocumentFormat.OpenXml.Spreadsheet
 ''' </summary>
 Public Class ExportTests
 
-    ''' <summary>Opens the test .dd2 and exports it through the dialog; Pick sets the dialog up before Export.</summary>
-    Friend Shared Sub ExportFromDialog(ByVal Type As FileType, ByVal Pick As Action(Of frmExport))
+    ''' <summary>Opens the test .dd2 and runs File › Export; Work runs in the dialog once it shows and must close it.</summary>
+    Private Shared Sub InExportDialog(ByVal Work As Action(Of frmExport))
         ShowMainForm()
         Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Export.dd2"))))
         Dim Dialog = MiQen2.My.MyProject.Forms.frmExport
-        Dim Failure As Exception = Nothing
         Dim Act As EventHandler = Sub()
-                                      If Not Dialog.Visible Then Exit Sub
-                                      Dialog.BeginInvoke(Sub()
-                                                             Try
-                                                                 Dialog.cmbTemplate.SelectedItem = Dialog.cmbTemplate.Items.Cast(Of ComboItem).Single(Function(i) i.Key = Type)
-                                                                 Dialog.chkOpenFile.Checked = False
-                                                                 Pick(Dialog)
-                                                                 If Type <> FileType.NortaVio Then IO.File.Delete(Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text)
-                                                                 Dialog.btnExport.PerformClick()
-                                                             Catch ex As Exception
-                                                                 Failure = ex
-                                                                 Dialog.DialogResult = DialogResult.Cancel
-                                                             End Try
-                                                         End Sub)
+                                      If Dialog.Visible Then Dialog.BeginInvoke(Sub() Work(Dialog))
                                   End Sub
         AddHandler Dialog.VisibleChanged, Act
         Try
@@ -36,6 +23,23 @@ Public Class ExportTests
         Finally
             RemoveHandler Dialog.VisibleChanged, Act
         End Try
+    End Sub
+
+    ''' <summary>Exports the test .dd2 through the dialog; Pick sets the dialog up before Export.</summary>
+    Friend Shared Sub ExportFromDialog(ByVal Type As FileType, ByVal Pick As Action(Of frmExport))
+        Dim Failure As Exception = Nothing
+        InExportDialog(Sub(Dialog)
+                           Try
+                               Dialog.cmbTemplate.SelectedItem = Dialog.cmbTemplate.Items.Cast(Of ComboItem).Single(Function(i) i.Key = Type)
+                               Dialog.chkOpenFile.Checked = False
+                               Pick(Dialog)
+                               If Type <> FileType.NortaVio Then IO.File.Delete(Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text)
+                               Dialog.btnExport.PerformClick()
+                           Catch ex As Exception
+                               Failure = ex
+                               Dialog.DialogResult = DialogResult.Cancel
+                           End Try
+                       End Sub)
         If Failure IsNot Nothing Then Throw New Exception("in the dialog", Failure)
     End Sub
 
@@ -79,40 +83,28 @@ Public Class ExportTests
     ''' </summary>
     <Fact>
     Public Sub AFromDatePushedPastItsRangeStaysAndNothingIsWritten()
-        ShowMainForm()
-        Assert.True(Datoteka.OpenDataFile(MakeDd2(DataFileTests.TempFile("Export.dd2"))))
-        Dim Dialog = MiQen2.My.MyProject.Forms.frmExport
         Dim Files As String() = Nothing, Shown As Date, Open As Boolean
-        Dim Act As EventHandler = Sub()
-                                      If Not Dialog.Visible Then Exit Sub
-                                      Dialog.BeginInvoke(Sub()
-                                                             ' The file of an earlier export, and the one this dialog names.
-                                                             Files = {DataFileTests.TempFile("Earlier.xlsx"), Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text}
-                                                             MyAnalyzes.InfoExport.FileName = Files(0)
-                                                             Array.ForEach(Files, AddressOf IO.File.Delete)
-                                                             Dialog.optFilter.Checked = True
-                                                             ' Right selects the month, Up moves it past the range: keys queued as Mono
-                                                             ' queues them from the X server.
-                                                             Dim Post = GetType(DateTimePicker).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethods(BindingFlags.NonPublic Or BindingFlags.Static).First(Function(m) m.Name = "PostMessage" And m.GetParameters().Length = 4)
-                                                             For Each Key In {Keys.Right, Keys.Up}
-                                                                 Post.Invoke(Nothing, {Dialog.cmbDateFrom.Handle, [Enum].ToObject(Post.GetParameters()(1).ParameterType, &H100), New IntPtr(Key), IntPtr.Zero})
-                                                             Next
-                                                             Dialog.BeginInvoke(Sub()
-                                                                                    Shown = Dialog.cmbDateFrom.Value
-                                                                                    Open = Dialog.Visible And MiQen2.My.MyProject.Forms.MDIForm1.Visible
-                                                                                    Dialog.Cancel_Button.PerformClick()
-                                                                                End Sub)
-                                                         End Sub)
-                                  End Sub
-        AddHandler Dialog.VisibleChanged, Act
-        Try
-            GetType(MDIForm1).GetMethod("mnuExport_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MiQen2.My.MyProject.Forms.MDIForm1, {Nothing, EventArgs.Empty})
-        Finally
-            RemoveHandler Dialog.VisibleChanged, Act
-        End Try
+        InExportDialog(Sub(Dialog)
+                           ' The file of an earlier export, and the one this dialog names.
+                           Files = {DataFileTests.TempFile("Earlier.xlsx"), Dialog.txtPath.Tag & "\" & Dialog.txtFileName.Text}
+                           MyAnalyzes.InfoExport.FileName = Files(0)
+                           Array.ForEach(Files, AddressOf IO.File.Delete)
+                           Dialog.optFilter.Checked = True
+                           ' Right selects the month, Up moves it past the range: keys queued as Mono
+                           ' queues them from the X server.
+                           Dim Post = GetType(DateTimePicker).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethods(BindingFlags.NonPublic Or BindingFlags.Static).First(Function(m) m.Name = "PostMessage" And m.GetParameters().Length = 4)
+                           For Each Key In {Keys.Right, Keys.Up}
+                               Post.Invoke(Nothing, {Dialog.cmbDateFrom.Handle, [Enum].ToObject(Post.GetParameters()(1).ParameterType, &H100), New IntPtr(Key), IntPtr.Zero})
+                           Next
+                           Dialog.BeginInvoke(Sub()
+                                                  Shown = Dialog.cmbDateFrom.Value
+                                                  Open = Dialog.Visible And MiQen2.My.MyProject.Forms.MDIForm1.Visible
+                                                  Dialog.Cancel_Button.PerformClick()
+                                              End Sub)
+                       End Sub)
 
         Assert.True(Open)
-        Assert.Equal(Dialog.cmbDateFrom.MinDate, Shown)
+        Assert.Equal(MiQen2.My.MyProject.Forms.frmExport.cmbDateFrom.MinDate, Shown)
         Assert.False(Files.Any(AddressOf IO.File.Exists))
     End Sub
 
