@@ -29,10 +29,8 @@ Public Class objPageQualityEvents : Inherits objPanel
 
     Public Sub ShowEvents(ByVal QualityReport As objQualityReport, ByVal NewParameter As Byte)
         Parameter = NewParameter
-        ' The events are in the table of the memory part of type 3, as objQualityReport finds it.
-        For Each Part As KeyValuePair(Of String, clsMemoryPart) In MyAnalyzes.Parts
-            If Part.Value.PartType = 3 Then TableName = Part.Value.TableName
-        Next
+        ' The events are in the table of the memory part of type 3, which the report has found.
+        TableName = QualityReport.TableName
 
         ' The layout is rebuilt on every call. The first two row styles are kept and reused, so
         ' the panel must already have at least two.

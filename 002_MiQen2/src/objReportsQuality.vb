@@ -88,7 +88,7 @@ Public Class objQualityReport
     Public Pdf As New objPdfReportValues
 
     Private QualityPeriod As Byte
-    Private TableName As String
+    Friend TableName As String
 
     Public Sub New(newStartDate As DateTime, newEndDate As DateTime, newDuration As Integer, newStatus As Byte, newQualityReportStyle As Byte)
         Params = New Dictionary(Of Byte, objQParam)
