@@ -734,7 +734,7 @@ namespace NortaVio
             foreach (var askvp in locAlarmSetting)
             {
                 DataRow newRow = miqenData.AsEnumerable()
-                                          .Where(al => al.Field<byte>("Alarm") == askvp.Key)
+                                          .Where(al => al.Field<byte?>("Alarm") == askvp.Key)
                                           .LastOrDefault();
                 if (newRow != null)
                 {
