@@ -58,7 +58,7 @@ namespace NortaVio.Tests
             return table;
         }
 
-        /// <summary>An alarm part as the program exports it: one ended alarm, then the same alarm still on.</summary>
+        /// <summary>An alarm part as the program exports it: one ended alarm, a row with no alarm number that the import skips, then the same alarm still on.</summary>
         static DataTable AlarmData()
         {
             var table = new DataTable("AlarmData");
@@ -67,6 +67,7 @@ namespace NortaVio.Tests
             table.Columns.Add("Alarm", typeof(byte));
             table.Columns.Add("EndStatus", typeof(bool));
             table.Rows.Add(new DateTime(2024, 3, 1, 10, 0, 0), new DateTime(2024, 3, 1, 10, 5, 0), (byte)1, true);
+            table.Rows.Add(new DateTime(2024, 3, 1, 10, 30, 0), DBNull.Value, DBNull.Value, DBNull.Value);
             table.Rows.Add(new DateTime(2024, 3, 1, 11, 0, 0), DBNull.Value, (byte)1, false);
             return table;
         }
