@@ -2,7 +2,7 @@ Imports System.IO
 Imports MiQen2.OleDb
 
 ''' <summary>
-''' The .dd2 data file (issue 7): made, written and opened again through Datoteka.OpenDataFile,
+''' The .dd2 data file: made, written and opened again through Datoteka.OpenDataFile,
 ''' which reads it through the OleDb stand-in and builds the analyses window.
 ''' </summary>
 Public Class DataFileTests

@@ -4,7 +4,7 @@ Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Spreadsheet
 
 ''' <summary>
-''' File › Export (issues 15, 23) as MDIForm1.mnuExport_Click runs it on a .dd2: frmExport opens, the
+''' File › Export as MDIForm1.mnuExport_Click runs it on a .dd2: frmExport opens, the
 ''' type is chosen and its Export button pressed, then Datoteka.ExportAnalyzes writes the file.
 ''' </summary>
 Public Class ExportTests
@@ -79,7 +79,7 @@ Public Class ExportTests
 
     ''' <summary>
     ''' A From date pushed by a key past the data's range (Mono's picker throws where Windows' refuses):
-    ''' the dialog and the program go on with the date unchanged, and Close writes no file (issue 31).
+    ''' the dialog and the program go on with the date unchanged, and Close writes no file.
     ''' </summary>
     <Fact>
     Public Sub AFromDatePushedPastItsRangeStaysAndNothingIsWritten()

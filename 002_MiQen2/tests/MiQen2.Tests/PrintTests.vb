@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Printing (issue 22) through objPrinter as File › Print preview calls it, to CUPS's default
+''' Printing through objPrinter as File › Print preview calls it, to CUPS's default
 ''' queue: cups-pdf writes the pages as a PDF into the PDF folder of the user's home (test.sh
 ''' starts cupsd with that queue where none runs).
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The quality page's report (issues 14, 26): the instrument stand-in's memory read with all parts,
+''' The quality page's report: the instrument stand-in's memory read with all parts,
 ''' as OK in the memory dialog starts it, opens in the Analyses window; Datoteka.GeneratePqReport,
 ''' as the page's Create report button runs it, writes the PDF beside the data file and hands it to
 ''' xdg-open; the PDF read back with pdftotext (poppler-utils). Show events lists a report's events.
@@ -36,7 +36,7 @@ Public Class ReportTests
     End Sub
 
     ''' <summary>
-    ''' Show events (issue 30): the Details link of the Voltage row, clicked in the report that ends
+    ''' Show events: the Details link of the Voltage row, clicked in the report that ends
     ''' today (its week holds the stand-in's dips of 5 to 1 days ago), lists the six dips: phase
     ''' 1 first, -10 % each, in columns wide enough for their text.
     ''' </summary>
