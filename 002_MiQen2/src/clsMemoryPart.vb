@@ -1083,39 +1083,39 @@ L4:
                 Dim MemoQualityRepStandard As Byte = xb_Deklaracije.MySMA.Devices.Item(xb_Deklaracije.MyAnalyzes.TypeOM).QualityReportStyle
                 newColumn = New objDataColumn("Start", Type.GetType("System.String"), _
                            xb_Deklaracije.ResLang.GetString("Res12_Time_Start"), 25)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 newColumn = New objDataColumn("End", Type.GetType("System.String"), _
                            xb_Deklaracije.ResLang.GetString("Res12_Time_End"), 25)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 newColumn = New objDataColumn("Duration", Type.GetType("System.String"), _
                            xb_Deklaracije.ResLang.GetString("Res12_Time_Duration"), 15)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 newColumn = New objDataColumn("Parameter", Type.GetType("System.String"), _
                            xb_Deklaracije.ResLang.GetString("Res60_MeasRes_Param"), 35)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 newColumn = New objDataColumn("Phase", Type.GetType("System.String"), _
                            xb_Deklaracije.ResLang.GetString("Res86_Phase"), 8)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 newColumn = New objDataColumn("Value2", Type.GetType("System.Single"), _
                            xb_Deklaracije.ResLang.GetString("Res86_Val_Val"), 12)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 newColumn = New objDataColumn("Unit", Type.GetType("System.String"), _
                            xb_Deklaracije.ResLang.GetString("Res26_Unit"), 8)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("Value1", Type.GetType("System.Single"), _
                            xb_Deklaracije.ResLang.GetString("Res86_Val_Percent"), 12)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 If MemoQualityRepStandard = 2 Then
                     newColumn = New objDataColumn("Flag", Type.GetType("System.String"), _
                            xb_Deklaracije.ResLang.GetString("Res86_Flagged"), 12)
-                    newTable.Columns.Add(CType(newColumn, DataColumn))
+                    newTable.Columns.Add(newColumn)
                 End If
 
                 Dim QualityParamIndex As Byte
@@ -1188,41 +1188,41 @@ L4:
             Case 4
                 newColumn = New objDataColumn("Report", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_Report"), 10)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("Start", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res12_Time_Start"), 12)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("End", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res12_Time_End"), 12)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 newColumn = New objDataColumn("Parameter", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_Param"), 35)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("Compliance", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_Compliance"), 12)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("L1", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_L1_System"), 14)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("L2", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_L2"), 14)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("L3", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_L3"), 14)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 If xb_Deklaracije.MySMA.Devices.Item(xb_Deklaracije.MyAnalyzes.TypeOM).QualityReportStyle = 2 Then
                     newColumn = New objDataColumn("L0", Type.GetType("System.String"), _
                                                   xb_Deklaracije.ResLang.GetString("Res86_MultiPhase"), 14)
-                    newTable.Columns.Add(CType(newColumn, DataColumn))
+                    newTable.Columns.Add(newColumn)
                 End If
 
                 newColumn = New objDataColumn("Q", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_ReqQ"), 30)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
                 newColumn = New objDataColumn("Limit", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res85_Limit"), 16)
-                newTable.Columns.Add(CType(newColumn, DataColumn))
+                newTable.Columns.Add(newColumn)
 
                 Dim ScreenQuality As objPageQuality
                 Dim StartPhase As Byte = 0
