@@ -627,8 +627,8 @@ L4:
                 Dim AnomalyFlag As Boolean
                 Dim AnomalyValue As Single
                 Dim AnomalyValue2 As Single
-                Dim AnomalyTimeStamp As Date
                 Dim AnomalyEndTime As Date
+                Dim AnomalyStartTime As Date
                 Dim AnomalyStartMiliSec As Short
                 Dim NumberOfOffsetSeconds As Long
 
@@ -667,25 +667,25 @@ L4:
                             ' count 0 put T_Stamp 59 seconds before the stamp.
                             If RecordSize = 10 Then
                                 NumberOfOffsetSeconds = AnomalyRecordCount - (DecodeSettMeas.DecodeT1(Mid(oneRec, 5, 2)) * 2) + AnomalyTimeOffset
-                                AnomalyTimeStamp = CDate(MyTimeStampStr)
-                                AnomalyEndTime = AnomalyTimeStamp.AddSeconds(NumberOfOffsetSeconds)
-                                AnomalyTimeStamp = AnomalyTimeStamp.AddSeconds(AnomalyRecordCount)
+                                AnomalyEndTime = CDate(MyTimeStampStr)
+                                AnomalyStartTime = AnomalyEndTime.AddSeconds(NumberOfOffsetSeconds)
+                                AnomalyEndTime = AnomalyEndTime.AddSeconds(AnomalyRecordCount)
                             ElseIf RecordSize = 14 Then
-                                AnomalyTimeStamp = CDate(MyTimeStampStr)
-                                AnomalyTimeStamp = AnomalyTimeStamp.AddSeconds(AnomalyRecordCount)
+                                AnomalyEndTime = CDate(MyTimeStampStr)
+                                AnomalyEndTime = AnomalyEndTime.AddSeconds(AnomalyRecordCount)
                                 AnomalyEndMiliSec = DecodeSettMeas.DecodeT1(Mid(oneRec, 5, 2))
                                 If AnomalyEndMiliSec > 999 Then AnomalyEndMiliSec = 999
-                                AnomalyTimeStamp = AnomalyTimeStamp.AddMilliseconds(AnomalyEndMiliSec)
+                                AnomalyEndTime = AnomalyEndTime.AddMilliseconds(AnomalyEndMiliSec)
                                 NumberOfOffsetSeconds = DecodeSettMeas.DecodeLong32(Mid(oneRec, 11, 4)) 'TimeOffset
-                                AnomalyEndTime = AnomalyTimeStamp.AddMilliseconds(-NumberOfOffsetSeconds)
-                                AnomalyStartMiliSec = AnomalyEndTime.Millisecond
+                                AnomalyStartTime = AnomalyEndTime.AddMilliseconds(-NumberOfOffsetSeconds)
+                                AnomalyStartMiliSec = AnomalyStartTime.Millisecond
                             End If
 
-                            ' T_Stamp receives the earlier instant and End the decoded stamp,
-                            ' whatever the variable names suggest.
-                            DbCommand.Parameters.Item("T_Stamp").Value = AnomalyEndTime
+                            ' T_Stamp receives the earlier (start) instant and End the decoded
+                            ' stamp.
+                            DbCommand.Parameters.Item("T_Stamp").Value = AnomalyStartTime
                             DbCommand.Parameters.Item("StartMili").Value = AnomalyStartMiliSec
-                            DbCommand.Parameters.Item("End").Value = AnomalyTimeStamp
+                            DbCommand.Parameters.Item("End").Value = AnomalyEndTime
                             DbCommand.Parameters.Item("EndMili").Value = AnomalyEndMiliSec
                             DbCommand.Parameters.Item("Code").Value = AnomalyCode
                             DbCommand.Parameters.Item("Phase").Value = AnomalyFaza
@@ -707,7 +707,7 @@ L4:
 
                             ' The window is checked on the start instant, after every parameter
                             ' has been set.
-                            If (AnomalyEndTime >= DateToNow) And (AnomalyEndTime <= MainMemoObj.DeviceDate) Then DbCommand.ExecuteNonQuery()
+                            If (AnomalyStartTime >= DateToNow) And (AnomalyStartTime <= MainMemoObj.DeviceDate) Then DbCommand.ExecuteNonQuery()
 
                         End If
                     Next
