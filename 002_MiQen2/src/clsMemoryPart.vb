@@ -1271,7 +1271,7 @@ L4:
         Dim reader As OleDb.OleDbDataReader
         Dim StartDateTxt, EndDateTxt As String
         Dim NewPqdifArray As New objPqdifPartColumns
-        Dim StartDateMemo, EndDateMemo As Date
+        Dim LastStamp, FirstStamp As Date
 
         StartDateTxt = Date2SQL(StartDate)
         EndDateTxt = Date2SQL(EndDate)
@@ -1286,17 +1286,16 @@ L4:
         cmd = New OleDb.OleDbCommand("SELECT * FROM " & TableName & " WHERE T_Stamp >= " & StartDateTxt & " AND T_Stamp < " & _
                                       EndDateTxt & " ORDER BY T_Stamp ASC", MainMemoObj.DbConnection)
         reader = cmd.ExecuteReader
-        EndDateMemo = EndDate
-        StartDateMemo = StartDate
+        FirstStamp = EndDate
+        LastStamp = StartDate
         NewPqdifArray.HaveData = False
         While reader.Read
-            ' EndDateMemo keeps the first timestamp and StartDateMemo the latest, which is why
-            ' they are swapped below. Example: records 0, 900 and 1800 seconds after the first
-            ' give 0, 900 and 1800 in column 0.
-            If RecCount = 0 Then EndDateMemo = reader.Item("T_Stamp")
+            ' FirstStamp keeps the first timestamp and LastStamp the latest. Example: records 0,
+            ' 900 and 1800 seconds after the first give 0, 900 and 1800 in column 0.
+            If RecCount = 0 Then FirstStamp = reader.Item("T_Stamp")
 
-            StartDateMemo = reader.Item("T_Stamp")
-            NewPqdifArray.Columns.Item(0).Data.Add(DateDiff(DateInterval.Second, EndDateMemo, StartDateMemo))
+            LastStamp = reader.Item("T_Stamp")
+            NewPqdifArray.Columns.Item(0).Data.Add(DateDiff(DateInterval.Second, FirstStamp, LastStamp))
 
             For Each prColumn As KeyValuePair(Of Byte, objRecordingParam) In RecordedParameters
                 NewPqdifArray.Columns.Item(prColumn.Value.Index).Data.Add(CDbl(reader.Item(prColumn.Value.FieldName)))
@@ -1309,8 +1308,8 @@ L4:
 
         MainMemoObj.DbConnection.Close()
 
-        NewPqdifArray.ObsertvationDate.StartDate = EndDateMemo
-        NewPqdifArray.ObsertvationDate.EndDate = StartDateMemo
+        NewPqdifArray.ObsertvationDate.StartDate = FirstStamp
+        NewPqdifArray.ObsertvationDate.EndDate = LastStamp
 
         Return NewPqdifArray
     End Function
