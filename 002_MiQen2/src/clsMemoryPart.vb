@@ -168,7 +168,7 @@ Public Class clsMemoryPart
             If UsedRecords >= PartSize Then Return "-"
             ' Part types 2 and 3 show records left; the others show time left, taking Interval as
             ' minutes per record.
-            If PartType = 2 Or PartType = 3 Then
+            If PartType = eMemoryPartType.Alarm Or PartType = 3 Then
                 Return Fmt(PartSize - UsedRecords, 0)
             Else
                 ' Example: 500 free records at Interval 15 give 7500 minutes, shown as 5 days and
@@ -225,13 +225,13 @@ Public Class clsMemoryPart
                 Else
                     MaxBlockSize = 123 \ RecPerBlk
                     ' Long recorder records (more than 34 units) use the larger 2000-unit request.
-                    If (PartType = 1) And (RecPerBlk > 34) Then MaxBlockSize = 2000 \ RecPerBlk
+                    If (PartType = eMemoryPartType.Recorder) And (RecPerBlk > 34) Then MaxBlockSize = 2000 \ RecPerBlk
                 End If
         End Select
 
         ' The quality report part first stores the report the device holds now, before the ring is
         ' read.
-        If PartType = 4 Then ReadFirstQualityReport()
+        If PartType = eMemoryPartType.Quality Then ReadFirstQualityReport()
         CurAddress = WritePosition
 
         MBReadSize = MaxBlockSize * RecPerBlk
@@ -408,7 +408,7 @@ L4:
         DbCommand.Parameters.Add("T_Stamp", OleDb.OleDbType.Date)
 
         Select Case PartType
-            Case 1
+            Case eMemoryPartType.Recorder
                 ParamCount = MainMemoObj.MemorySett.GetRecorderParamsCount(Key, Nothing)
                 For ind As Byte = 1 To ParamCount
                     sqlText = sqlText & ", [Record" & ind & "] DOUBLE"
@@ -416,7 +416,7 @@ L4:
                     ValuesTxt = ValuesTxt & ",?"
                     DbCommand.Parameters.Add("Record" & ind, OleDb.OleDbType.Double)
                 Next
-            Case 2
+            Case eMemoryPartType.Alarm
                 sqlText = sqlText & ", [AlNo] DOUBLE, [Status] BIT"
                 RecordsTxt = RecordsTxt & ", [AlNo], [Status]"
                 ' Fixed placeholder count: T_Stamp plus the part's own columns.
@@ -435,7 +435,7 @@ L4:
                 DbCommand.Parameters.Add("Value1", OleDb.OleDbType.Single)
                 DbCommand.Parameters.Add("Value2", OleDb.OleDbType.Single)
                 DbCommand.Parameters.Add("Flag", OleDb.OleDbType.Boolean)
-            Case 4
+            Case eMemoryPartType.Quality
                 sqlText = sqlText + ", [Start] SMALLDATETIME, [Duration] INT, [Parameter] TINYINT, [Phase] TINYINT, [Period] SINGLE, [Year] SINGLE, [Status] TINYINT"
                 RecordsTxt = RecordsTxt + ", [Start], [Duration], [Parameter], [Phase], [Period], [Year], [Status]"
                 ValuesTxt = "?,?,?,?,?,?,?,?"
@@ -456,13 +456,13 @@ L4:
         sCom.ExecuteNonQuery()
 
         Select Case PartType
-            Case 1
+            Case eMemoryPartType.Recorder
                 sqlText = "CREATE INDEX Index1 ON " & TableName & " (T_Stamp)"
-            Case 2
+            Case eMemoryPartType.Alarm
                 sqlText = "CREATE INDEX Index1 ON " & TableName & " (T_Stamp, AlNo, Status);"
             Case 3
                 sqlText = "CREATE INDEX Index1 ON " & TableName & " (T_Stamp, StartMili, Code, Phase);"
-            Case 4
+            Case eMemoryPartType.Quality
                 sqlText = "CREATE INDEX Index1 ON " & TableName & " (T_Stamp, Start, Parameter, Phase);"
             Case Else
                 Exit Sub
@@ -485,7 +485,7 @@ L4:
         Dim RecNoByte As Byte
 
         Select Case PartType
-            Case 1
+            Case eMemoryPartType.Recorder
                 ' Part number to recorder letter: Key "1" gives "A", so settings are looked up as
                 ' M_Time_A, M_Rec_A1 and so on.
                 RecNoStr = ChrW(Key + 64)
@@ -509,7 +509,7 @@ L4:
                         RecordedParameters.Add(RecNoByte, New objRecordingParam(RecNoByte, tmpHarNo(RecNoByte - 1), 4, MainMemoObj.MemorySett, MainMemoObj.InfoSett, RecNoStr))
                     End If
                 Next
-            Case 2
+            Case eMemoryPartType.Alarm
                 Alarms.Clear()
                 For Each myAlSetting As KeyValuePair(Of String, objSetting) In MainMemoObj.MemorySett.Settings
                     If myAlSetting.Key Like "A_Alarm*" Then
@@ -548,7 +548,7 @@ L4:
         MyRecordCount = Buffer.Length / RecordSize
 
         Select Case PartType
-            Case 1
+            Case eMemoryPartType.Recorder
                 ' Records are taken from the end of the buffer back to the start. ReadPart also
                 ' steps down from WritePosition, so records arrive in descending address order,
                 ' and each counter value is matched against the one decoded just before it.
@@ -587,7 +587,7 @@ L4:
                         End If
                     End If
                 Next
-            Case 2
+            Case eMemoryPartType.Alarm
                 For ind As Short = MyRecordCount To 1 Step -1
                     Dim oneRec As String = Mid(Buffer, (ind - 1) * RecordSize + 1, RecordSize)
                     MyTimeStampStr = MainMemoObj.DateFunctions.DecodeTimeStampMemoryRecord(Left(oneRec, 4), MainMemoObj.MemoryType, MyStatusFlag, True)
@@ -712,7 +712,7 @@ L4:
                         End If
                     Next
                 End If
-            Case 4
+            Case eMemoryPartType.Quality
                 Dim QualityRepStandard As Byte = MainMemoObj.MemorySett.Settings("Q_Standard").Reg.Item(1).New_ValueDec
                 If QualityRepStandard = 1 Then
                     MainMemoObj.LoadQualityDatabase(QualityRepStandard, RecordSize)
@@ -925,7 +925,7 @@ L4:
         Dim RecCount As Long = 0
 
         Select Case PartType
-            Case 1
+            Case eMemoryPartType.Recorder
                 newColumn = New objDataColumn("T_Stamp", Type.GetType("System.DateTime"), _
                     xb_Deklaracije.ResLang.GetString("Res12_Time_61"), 20)
                 If ExportNortaVio Then
@@ -986,7 +986,7 @@ L4:
                     ' 100 only when RecCount is a multiple of 100.
                     If StatusBar Then If (RecCount / 100) = (RecCount \ 100) Then MdiStatusBar_Povecaj(100)
                 End While
-            Case 2
+            Case eMemoryPartType.Alarm
                 newColumn = New objDataColumn("Start", Type.GetType("System.DateTime"), _
                     xb_Deklaracije.ResLang.GetString("Res12_Time_Start"), 20)
                 If ExportNortaVio Then
@@ -1185,7 +1185,7 @@ L4:
 
                     If StatusBar Then If (RecCount / 100) = (RecCount \ 100) Then MdiStatusBar_Povecaj(100)
                 End While
-            Case 4
+            Case eMemoryPartType.Quality
                 newColumn = New objDataColumn("Report", Type.GetType("System.String"), _
                                               xb_Deklaracije.ResLang.GetString("Res60_MeasRes_Report"), 10)
                 newTable.Columns.Add(newColumn)
