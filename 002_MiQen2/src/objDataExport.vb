@@ -45,7 +45,7 @@ Public Class objDataExport
             Select Case MainMemoObj.InfoExport.FileType
                 Case FileType.Excel, FileType.PQDif, FileType.NortaVio
                     Select Case Part.Value.PartType
-                        Case 1, 3   'Archive or Quality
+                        Case eMemoryPartType.Recorder, 3   'Archive or Quality
                             TotalRowsParts = Part.Value.ReportInfo.GetRecordsCount(MainMemoObj.InfoExport.StartDate, MainMemoObj.InfoExport.EndDate)
                             If MainMemoObj.InfoExport.FileType = FileType.PQDif Then
                                 TotalRows += TotalRowsParts
@@ -55,13 +55,13 @@ Public Class objDataExport
                                 ' Excel.
                                 TotalRows += TotalRowsParts * 2
                             End If
-                        Case 2
+                        Case eMemoryPartType.Alarm
                             ' The alarm and quality tables are read only here and kept in fields.
                             ' ExportExcel and ExportNortaVio reuse them, so GetInfo must run first.
                             ' Adding one day to EndDate makes the whole end day part of the range.
                             DataTableAlarms = Part.Value.GetDataTable(MainMemoObj.InfoExport.StartDate, MainMemoObj.InfoExport.EndDate.AddDays(1), False, ZeroValues)
                             TotalRows += DataTableAlarms.Rows.Count
-                        Case 4
+                        Case eMemoryPartType.Quality
                             DataTableQuality = Part.Value.GetDataTable(MainMemoObj.InfoExport.StartDate, MainMemoObj.InfoExport.EndDate.AddDays(1), False, ZeroValues)
                             TotalRows += DataTableQuality.Rows.Count
                     End Select
@@ -107,9 +107,9 @@ Public Class objDataExport
             If Not Part.Value.CheckedForExport Then Continue For 'Fast jump to the next premeter if there is no data for export
             PartDataTable = Nothing
             Select Case Part.Value.PartType
-                Case 2
+                Case eMemoryPartType.Alarm
                     PartDataTable = DataTableAlarms
-                Case 4
+                Case eMemoryPartType.Quality
                     PartDataTable = DataTableQuality
                 Case Else
                     ' Archive and quality parts are read fresh for each sheet.
@@ -142,7 +142,7 @@ ErrorHandler:
         Dim colHead, colUnits As String
         Dim HeaderRows As Byte = 1
         ' Only archive parts get a second header row, which holds the full column caption.
-        If PartType = 1 Then
+        If PartType = eMemoryPartType.Recorder Then
             HeaderRows = 2
         End If
 
@@ -298,7 +298,7 @@ ErrorHandler:
             If Not Part.Value.CheckedForExport Then Continue For
             DataTable = Nothing
             Select Case Part.Value.PartType
-                Case 1
+                Case eMemoryPartType.Recorder
                     DataTable = Part.Value.GetDataTable(MainMemoObj.InfoExport.StartDate, MainMemoObj.InfoExport.EndDate.AddDays(1), True, True)
                     ' The progress handler divides by this value. The table must have 2 to 256
                     ' columns, or the Byte value is either 0 or overflows.
@@ -312,7 +312,7 @@ ErrorHandler:
                         ' has already hidden the bar and shown any message.
                         If NortaVioAcknowledge(NortaVioResponse) = False Then Exit Sub
                     End If
-                Case 2
+                Case eMemoryPartType.Alarm
                     DataTable = DataTableAlarms
                     DataTable.TableName = "AlarmData"
                     If DataTable.Rows.Count > 0 Then
@@ -335,7 +335,7 @@ ErrorHandler:
                     End If
                 Case 3
                     DataTable = Part.Value.GetDataTable(MainMemoObj.InfoExport.StartDate, MainMemoObj.InfoExport.EndDate.AddDays(1), True, True)
-                Case 4
+                Case eMemoryPartType.Quality
                     DataTable = DataTableQuality
             End Select
             ' For alarm and quality parts this clears the shared tables read in GetInfo.
