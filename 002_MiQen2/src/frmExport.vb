@@ -111,7 +111,7 @@ Public Class frmExport
         RV = My.Computer.Registry.GetValue(MyApp.RegKey & "\Memory", "ExportType", "")
         ' A missing key or value gives Nothing or "", both equal to "" in VB, so Excel (key 1) is
         ' the default.
-        If RV = "" Then RV = CStr(1)
+        If RV = "" Then RV = CStr(FileType.Excel)
         SetCombo(cmbTemplate, RV)
 
         optAllData.Select()
@@ -154,7 +154,7 @@ Public Class frmExport
                                                  Handles cmbTemplate.SelectedIndexChanged
 
         Select Case cmbTemplate.SelectedItem.Key
-            Case 1
+            Case FileType.Excel
                 'Excel
                 Extension = ".xlsx"
                 txtFileName.Text = txtFileName.Tag & Extension
@@ -168,7 +168,7 @@ Public Class frmExport
                 btnPath.Visible = True
                 cmbTimeZone.Visible = False
 
-            Case 2
+            Case FileType.DD2
                 'MiQen
                 Extension = ".dd2"
 
@@ -189,7 +189,7 @@ Public Class frmExport
                 btnPath.Visible = True
                 cmbTimeZone.Visible = False
 
-            Case 3
+            Case FileType.PQDif
                 'PQdiff
                 Extension = ".pqd"
                 txtFileName.Text = txtFileName.Tag & Extension
@@ -205,7 +205,7 @@ Public Class frmExport
 
             ' Extension keeps its previous value here; btnExport_Click does not use it for this
             ' format.
-            Case 10
+            Case FileType.NortaVio
                 'NortaVio
                 Label2.Visible = False
                 Label3.Visible = False
@@ -227,7 +227,7 @@ Public Class frmExport
         Dim lvi As ListViewItem
         For Each lvi In lstPart.Items
             Select Case cmbTemplate.SelectedItem.Key
-                Case 3 'PQdiff
+                Case FileType.PQDif 'PQdiff
                     If MyAnalyzes.Parts(lvi.Tag).PartType <> 1 Then
                         lvi.ForeColor = SystemColors.GrayText
                         ' Unchecking raises ItemChecked, which clears CheckedForExport and may
@@ -236,7 +236,7 @@ Public Class frmExport
                     Else
                         lvi.ForeColor = SystemColors.WindowText
                     End If
-                Case 10 'NortaVio
+                Case FileType.NortaVio 'NortaVio
                     If MyAnalyzes.Parts(lvi.Tag).PartType > 2 Then
                         lvi.ForeColor = SystemColors.GrayText
                         lvi.Checked = False
@@ -346,7 +346,7 @@ Public Class frmExport
                                 e As System.EventArgs) _
                                 Handles btnExport.Click
 
-        If cmbTemplate.SelectedItem.Key <> 10 Then
+        If cmbTemplate.SelectedItem.Key <> FileType.NortaVio Then
             'NortaVio ne beleži imena datoteke
 
             '--------Če pot datoteke že obstaja ali je enaka datoteki analize, potem vprašamo

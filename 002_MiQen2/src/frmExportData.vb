@@ -16,7 +16,7 @@ Public Class frmExportData
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        ExportFileType = 0
+        ExportFileType = FileType.CSV
         ' Myparent must be set before InitForm, which reads its ExportFileType.
         Myparent = parent
         InitForm()
