@@ -228,7 +228,7 @@ Public Class frmExport
         For Each lvi In lstPart.Items
             Select Case cmbTemplate.SelectedItem.Key
                 Case FileType.PQDif 'PQdiff
-                    If MyAnalyzes.Parts(lvi.Tag).PartType <> 1 Then
+                    If MyAnalyzes.Parts(lvi.Tag).PartType <> eMemoryPartType.Recorder Then
                         lvi.ForeColor = SystemColors.GrayText
                         ' Unchecking raises ItemChecked, which clears CheckedForExport and may
                         ' disable the Export button.

@@ -148,7 +148,7 @@ Public Class frmMemoryInfoRead
         Dim TagOnlyRead As String = ""      'tag pri samo branju
         Dim TagReadWrite As String = ""     'tag pri branju in pisanju
         For Each X As KeyValuePair(Of String, clsMemoryPart) In MyFlash.Parts
-            If X.Value.PartType = 4 Then TagReadWrite = X.Key
+            If X.Value.PartType = eMemoryPartType.Quality Then TagReadWrite = X.Key
             If X.Value.PartType = 3 Then TagOnlyRead = X.Key
         Next
 

@@ -24,7 +24,7 @@ Public Class objReportPartInfo
         Dim TablesPerReport As Short = 1
         ' For part type 4, the count of rows sharing the first T_Stamp becomes the tables per
         ' report; it stays 1 if there are no rows.
-        If PartType = 4 Then
+        If PartType = eMemoryPartType.Quality Then
             Cmd = New OleDbCommand("SELECT COUNT(T_Stamp) As RecordsPerReport FROM " & TableName & " GROUP BY T_Stamp", DbConnection)
             dr = Cmd.ExecuteReader
             dr.Read()
