@@ -362,9 +362,8 @@ Public Class frmExport
                 Exit Sub
             End If
             If File.Exists(FileName) Then
-                Dim VrniInfo As Boolean = MsgReplaceFile(FileName)
                 ' Returning without a DialogResult keeps the dialog open.
-                If Not VrniInfo Then Exit Sub
+                If Not MsgReplaceFile(FileName) Then Exit Sub
             End If
             MyAnalyzes.InfoExport.FileName = FileName
 
