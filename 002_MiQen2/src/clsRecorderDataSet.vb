@@ -98,7 +98,6 @@ Public Class clsRecorderDataSet
             Case DateInterval.WeekOfYear
                 ' Weekday with vbMonday gives 1 for Monday to 7 for Sunday, so any day but Sunday
                 ' steps back to the preceding Sunday; a Wednesday goes back 3 days.
-                Dim I As Short = Weekday(SeelctedDate, vbSunday)
                 DatumZacetek = SeelctedDate
                 If Weekday(SeelctedDate, vbMonday) < 7 Then
                     DatumZacetek = SeelctedDate.AddDays(-Weekday(SeelctedDate, vbMonday))
