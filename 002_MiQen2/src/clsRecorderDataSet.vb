@@ -189,8 +189,7 @@ Public Class clsRecorderDataSet
                 ' The first record has no predecessor and adds nothing; LastTime - 1 is the index
                 ' of the previous record.
                 If LastTime > 0 Then
-                    Dim PrevValue As Double = CDbl(MyRow(PrmKdp) - LineChart.Rows(LastTime - 1)(PrmKdp))
-                    TblCounters.Rows(CurTIm)(PrmKdp) += PrevValue
+                    TblCounters.Rows(CurTIm)(PrmKdp) += CDbl(MyRow(PrmKdp) - LineChart.Rows(LastTime - 1)(PrmKdp))
                 End If
             Next
             LastTime += 1
