@@ -38,7 +38,6 @@ Public Class clsCommunication
     Public Function On_Start() As Boolean
         ' Any previous link is stopped and its buffers are cleared before a new one is set up.
         MyComm.Off_Stop()
-        Dim Res As Boolean = False
 
         Komuniciram = True
         Indicator.StatusBar.Visible = True
@@ -74,12 +73,10 @@ Public Class clsCommunication
             MyComm.MSComm.Parity = CInt(MyComms.ComObj(MyComms.Selected).Parity.Key)
         End If
 
-        Res = True
-        On_Start = Res
+        On_Start = True
     End Function
     Public Function On_Start_DownloadNet(ByVal PropertiesRS As objPropertiesRS, Optional ByVal ApplySettings As Boolean = False) As Boolean
         MyComm.Off_Stop()
-        Dim Res As Boolean = False
 
         Komuniciram = True
         CommPonovitev = 3
@@ -100,8 +97,7 @@ Public Class clsCommunication
             MyComm.MSComm.Parity = MyComms.ParityText2Int(PropertiesRS.Parity)
         End If
 
-        Res = True
-        On_Start_DownloadNet = Res
+        On_Start_DownloadNet = True
     End Function
 
     Public Sub Off_Stop()
