@@ -601,7 +601,6 @@ Err_Handler:
 #Enable Warning BC42301 ' XML komentarji, vneseni v program, niso veljavna XML besedila. Napaka pri nalaganju XML datoteke-referenc: '' je neujemanje v okviru prostora imen, ki ga pričakuje '31bf3856ad364e35'.
     Public Function DecodeDeviceInfo(ByVal Niz As String, ByRef SerNo As String, ByRef SoftVer As String, Optional ByVal NotifyUpgrade As Boolean = False) As String
         Dim TypeOM As String = ""
-        Dim Tmp As String = ""
         Dim KrmiSpace As String = ""
         Dim Reg As objRegister = New objRegister
 
@@ -620,12 +619,10 @@ Err_Handler:
 
         If TypeOM <> "" Then
             'Dekodiram SerNo
-            Tmp = Mid(Niz, 2 * (MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).SerN_Reg - 30001) + 1, 2 * MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).SerN_Len)
-            SerNo = Tmp
+            SerNo = Mid(Niz, 2 * (MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).SerN_Reg - 30001) + 1, 2 * MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).SerN_Len)
 
             'Dekodiram SoftVer
-            Tmp = Mid(Niz, 2 * (MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).VerS_Reg - 30001) + 1, 2 * MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).VerS_Len)
-            SoftVer = Decode_SoftVer(Reg.DecodeRegValue(Tmp, "Int"))
+            SoftVer = Decode_SoftVer(Reg.DecodeRegValue(Mid(Niz, 2 * (MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).VerS_Reg - 30001) + 1, 2 * MySMA.DevGamas(MySMA.Devices(TypeOM).Gama).VerS_Len), "Int"))
 
             ' The upgrade check is skipped when NotifyUpgrade is False.
             If NotifyUpgrade Then MySMA.Devices(TypeOM).CheckUpgradeOnRefresh(SoftVer)
