@@ -357,8 +357,7 @@ ErrorHandler:
         ' Each notification advances NotifyAfter divided by DataTableColumns, using integer
         ' division. For example, 1000 and 10 give 100 steps. This requires DataTableColumns to be
         ' set to a non-zero value by an archive part first.
-        Dim ProgressBarValue As Integer = CType(sender, Data.SqlClient.SqlBulkCopy).NotifyAfter \ DataTableColumns
-        Obrazec.MdiStatusBar_Povecaj(ProgressBarValue)
+        Obrazec.MdiStatusBar_Povecaj(CType(sender, Data.SqlClient.SqlBulkCopy).NotifyAfter \ DataTableColumns)
     End Sub
 
 
