@@ -307,10 +307,9 @@ ErrorHandler:
                     If DataTable.Rows.Count > 0 Then
                         ' Interval is multiplied by 60. For example, 15 gives 900.
                         ImportSettings.RecorderStorageInterval = Part.Value.Interval * 60
-                        Dim NortaVioResponse As Byte = NortaVioDb.ImportMeasurementRecorder(ImportSettings, DataTable)
                         ' The first non-zero response ends the whole export. NortaVioAcknowledge
                         ' has already hidden the bar and shown any message.
-                        If NortaVioAcknowledge(NortaVioResponse) = False Then Exit Sub
+                        If NortaVioAcknowledge(NortaVioDb.ImportMeasurementRecorder(ImportSettings, DataTable)) = False Then Exit Sub
                     End If
                 Case eMemoryPartType.Alarm
                     DataTable = DataTableAlarms
@@ -330,8 +329,7 @@ ErrorHandler:
                             ImportSettings.AlarmSettings.Add(Alarm.Key, NortaVioAlarm)
                         Next
 
-                        Dim NortaVioResponse As Byte = NortaVioDb.ImportAlarmRecorder(ImportSettings, DataTable)
-                        If NortaVioAcknowledge(NortaVioResponse) = False Then Exit Sub
+                        If NortaVioAcknowledge(NortaVioDb.ImportAlarmRecorder(ImportSettings, DataTable)) = False Then Exit Sub
                     End If
                 Case 3
                     DataTable = Part.Value.GetDataTable(MainMemoObj.InfoExport.StartDate, MainMemoObj.InfoExport.EndDate.AddDays(1), True, True)
