@@ -35,7 +35,7 @@ Public Class EditAnalogueOutput
                 End If
         End Select
     End Sub
-    Private Sub EditCheckList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub EditAnalogueOutput_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadResStrings(Me)
         ' Top 500 is below the 325-pixel client area, which keeps the chart out of view while Load
         ' fills it. Activated moves it back.

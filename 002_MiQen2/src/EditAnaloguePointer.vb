@@ -15,7 +15,7 @@ Public Class EditAnaloguePointer
         End If
     End Sub
 
-    Private Sub EditCheckList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub EditAnaloguePointer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Call LoadResStrings(Me)
         Call PrenosVrednosti()
     End Sub
