@@ -8,7 +8,7 @@ Public Class EditBreakPoint
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim X, Y As Single
         Dim ValX As String
-        Dim ValXsec As String
+        Dim ValY As String
         Dim i As Byte
 
         ' The text converts implicitly to Single. The Validating handlers run before this click
@@ -33,7 +33,7 @@ Public Class EditBreakPoint
         AnOut.BreakPoints(SelectedIndex).ValueY = Y
         ' Values are read back from the point, so the row search below compares the point's stored
         ' form, not the raw text.
-        ValXsec = AnOut.BreakPoints(SelectedIndex).ValueY
+        ValY = AnOut.BreakPoints(SelectedIndex).ValueY
         ValX = AnOut.BreakPoints(SelectedIndex).ValueX
 
         If MySettings.Proc100.Params(AnOut.OutputParam).Flag = "CapInd" Then
@@ -44,7 +44,7 @@ Public Class EditBreakPoint
         Array.Sort(AnOut.BreakPoints, New BreakPointComparer())
         AnOut.RefreshChart(AnOut.OutputParam)
         For i = 0 To AnOut.BreakPointsCount
-            If AnOut.Grid.Rows(i).Cells(0).Value = ValX And AnOut.Grid.Rows(i).Cells(1).Value = ValXsec Then
+            If AnOut.Grid.Rows(i).Cells(0).Value = ValX And AnOut.Grid.Rows(i).Cells(1).Value = ValY Then
                 AnOut.Grid.Rows(i).Selected = True
             End If
         Next i
