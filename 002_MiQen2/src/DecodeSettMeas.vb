@@ -1525,8 +1525,8 @@ Module DecodeSettMeas
         Dim Limit As Double
         Dim Unit As String
         Dim Enabled As Boolean
-        Dim HarmN_Dec As Short
-        Dim GroupNo As Short
+        Dim ParamNo As Short
+        Dim HarmonicN As Short
 
         StringCombo = ""
         ParamName = ""
@@ -1542,43 +1542,43 @@ Module DecodeSettMeas
         End If
         If Not Enabled Then Return "-"
 
-        HarmN_Dec = MainSettObject.Settings(Key).Reg("1").New_ValueDec
+        ParamNo = MainSettObject.Settings(Key).Reg("1").New_ValueDec
 
-        ' HarmN_Dec becomes its block's base number before the Params lookup. GroupNo keeps the
+        ' ParamNo becomes its block's base number before the Params lookup. HarmonicN keeps the
         ' harmonic order that is appended for groups 300, 310 and 320.
-        GroupNo = HarmonicNumber(HarmN_Dec)
+        HarmonicN = HarmonicNumber(ParamNo)
 
-        If Not MainSettObject.Proc100.Params.ContainsKey(HarmN_Dec) Then Return "-"
+        If Not MainSettObject.Proc100.Params.ContainsKey(ParamNo) Then Return "-"
 
-        ParamName = MainSettObject.Proc100.Params(HarmN_Dec).ShortName
+        ParamName = MainSettObject.Proc100.Params(ParamNo).ShortName
 
-        With MySMA.Measurements.Item(CShort(MainSettObject.Proc100.Params(HarmN_Dec).MeasKey))
+        With MySMA.Measurements.Item(CShort(MainSettObject.Proc100.Params(ParamNo).MeasKey))
             RegValues.IdentNortaVio = Trim(.NortaVioIdent)
         End With
 
-        If MainSettObject.Proc100.Params(HarmN_Dec).MeasGroup = 300 Or MainSettObject.Proc100.Params(HarmN_Dec).MeasGroup = 310 Or MainSettObject.Proc100.Params(HarmN_Dec).MeasGroup = 320 Then
-            ParamName &= GroupNo
-            RegValues.IdentNortaVio &= GroupNo
+        If MainSettObject.Proc100.Params(ParamNo).MeasGroup = 300 Or MainSettObject.Proc100.Params(ParamNo).MeasGroup = 310 Or MainSettObject.Proc100.Params(ParamNo).MeasGroup = 320 Then
+            ParamName &= HarmonicN
+            RegValues.IdentNortaVio &= HarmonicN
         End If
 
 
-        Dim HarmN_Hex As String = MainSettObject.Settings(Key).Reg("2").New_ValueHex
+        Dim OptionsHex As String = MainSettObject.Settings(Key).Reg("2").New_ValueHex
         ' The limit is stored in signed hundredths before GetProc2Value scales it.
         Limit = Decode_SignedInteger(MainSettObject.Settings(Key).Reg("3").New_ValueDec) / 100
 
         ' Bit 6 of register 2 selects the comparison and bit 7 the TermalFunction text. Bits 4 and
         ' 5 add the action texts at the end.
-        RegValues.Condition = Decode_Bit(HarmN_Hex, 6, 6)
+        RegValues.Condition = Decode_Bit(OptionsHex, 6, 6)
         sCondition = MySMA.ComboSettings.Item("cbx_Compare").Item(RegValues.Condition).Text
 
-        RegValues.TermalFunction = Decode_Bit(HarmN_Hex, 7, 7)
+        RegValues.TermalFunction = Decode_Bit(OptionsHex, 7, 7)
         ParamName = ParamName & " " & MySMA.ComboSettings.Item("cbx_Val_MDs").Item(RegValues.TermalFunction).Text
 
-        Limit = MainSettObject.Proc100.GetProc2Value(HarmN_Dec, Limit, "", 0, True)
+        Limit = MainSettObject.Proc100.GetProc2Value(ParamNo, Limit, "", 0, True)
 
         RegValues.Limit = Limit
-        Dim TypeMeas As Short = MainSettObject.Proc100.Params(HarmN_Dec).MeasGroup
-        Unit = MainSettObject.Proc100.GetUnit(HarmN_Dec, True)
+        Dim TypeMeas As Short = MainSettObject.Proc100.Params(ParamNo).MeasGroup
+        Unit = MainSettObject.Proc100.GetUnit(ParamNo, True)
         ' Groups 100 and 105 carry no unit.
         If TypeMeas = 100 Or TypeMeas = 105 Then Unit = ""
 
@@ -1595,16 +1595,16 @@ Module DecodeSettMeas
             Case Else
                 Dim LimitText As String = AutoPredpona(Limit, 33, Unit, "", "", 0)
                 ' CapInd parameters replace the formatted limit with the GetTextCapInd text.
-                If MainSettObject.Proc100.Params(HarmN_Dec).Flag = "CapInd" Then
+                If MainSettObject.Proc100.Params(ParamNo).Flag = "CapInd" Then
                     LimitText = MainSettObject.Proc100.GetTextCapInd(CSng(Limit), 0, True)
                 End If
                 ParamName = Trim(ParamName) & " " & sCondition & " " & LimitText
         End Select
 
         'A3a
-        If Decode_Bit(HarmN_Hex, 4, 4) Then StringCombo = MySMA.ComboSettings.Item("cbx_ActionS").Item(4).Text
+        If Decode_Bit(OptionsHex, 4, 4) Then StringCombo = MySMA.ComboSettings.Item("cbx_ActionS").Item(4).Text
         'A3b
-        If Decode_Bit(HarmN_Hex, 5, 5) Then
+        If Decode_Bit(OptionsHex, 5, 5) Then
             If StringCombo <> "" Then StringCombo = StringCombo & ", "
             StringCombo = StringCombo & MySMA.ComboSettings.Item("cbx_ActionS").Item(5).Text
         End If
