@@ -3,7 +3,7 @@ Module DecodeSettMeas
     ''' Last text returned by DecodeMeas_AlarmResetDT. One value is shared by every call, whichever
     ''' alarm it came from.
     ''' </summary>
-    Private am As String
+    Private LastAlarmResetText As String
 #Region "DecodeSettings"
 #Region "Common"
 
@@ -1944,18 +1944,18 @@ Module DecodeSettMeas
         DT = DateAdd(DateInterval.Minute, -Minutes, DT)
 
         v = Format(DT, "d.M.yyyy HH:mm")
-        ' am is empty only on the first call; after that it holds the previous result.
-        If am = "" Then am = v
+        ' LastAlarmResetText is empty only on the first call; after that it holds the previous result.
+        If LastAlarmResetText = "" Then LastAlarmResetText = v
 
-        dm = Math.Abs(DateDiff(DateInterval.Minute, CDate(v), CDate(am)))
+        dm = Math.Abs(DateDiff(DateInterval.Minute, CDate(v), CDate(LastAlarmResetText)))
 
         ' A result within one minute of the previous one returns the previous text, so repeated
         ' reads stay the same while Now moves on. A larger difference replaces the stored text.
         If dm <= 1 Then
-            Return am
+            Return LastAlarmResetText
         Else
-            am = v
-            Return am
+            LastAlarmResetText = v
+            Return LastAlarmResetText
         End If
 
     End Function
