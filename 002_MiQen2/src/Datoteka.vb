@@ -228,11 +228,11 @@ Err_Renamed:
         cmd = New OleDb.OleDbCommand("SELECT * FROM Setting WHERE Param='I_SoftVer'", MyAnalyzes.DbConnection)
         RD = cmd.ExecuteReader
         RD.Read()
-        Dim sName As String = RD.Item("Value")
+        Dim DeviceSoftVer As String = RD.Item("Value")
         ' The software version is stored as hex text. A non-hex value raises a format error.
-        sName = Decode_SoftVer(Convert.ToInt32(sName, 16))
+        DeviceSoftVer = Decode_SoftVer(Convert.ToInt32(DeviceSoftVer, 16))
 
-        MyAnalyzes.MemorySett.ReadSettingsFromDatabase(MyAnalyzes.DbConnection, MyAnalyzes.TypeOM, "Memory", sName)
+        MyAnalyzes.MemorySett.ReadSettingsFromDatabase(MyAnalyzes.DbConnection, MyAnalyzes.TypeOM, "Memory", DeviceSoftVer)
         ' Date handling is built for the current year, not for the year of the recording.
         MyAnalyzes.DateFunctions = New objDateFunctions(MyAnalyzes.MemoryType, Year(Now))
 
