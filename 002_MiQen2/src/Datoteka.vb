@@ -638,7 +638,7 @@ Err_Renamed:
         Dim FileDdf As String = FileName
         Dim cmd As OleDb.OleDbCommand
         Dim cmdSetting As OleDb.OleDbCommand
-        Dim sql As OleDb.OleDbConnection
+        Dim Db As OleDb.OleDbConnection
         Dim RD As OleDb.OleDbDataReader
         Dim Query As String
         Dim TypeOM As String
@@ -658,17 +658,17 @@ Err_Renamed:
         MdiStatusBar_Ini("Convert", 8, ProgressBarStyle.Blocks)
 
 
-        sql = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileDdf)
+        Db = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileDdf)
 
-        sql.Open()
+        Db.Open()
 
         ' The Value column is widened first, so the longer hex-encoded texts written below fit.
         Query = "ALTER TABLE [Setting] ALTER COLUMN [Value] TEXT(80)"
-        cmdSetting = New OleDb.OleDbCommand(Query, sql)
+        cmdSetting = New OleDb.OleDbCommand(Query, Db)
         cmdSetting.ExecuteNonQuery()
         MdiStatusBar_Povecaj(1)
 
-        cmd = New OleDb.OleDbCommand("SELECT * FROM Setting WHERE Param='Type'", sql)
+        cmd = New OleDb.OleDbCommand("SELECT * FROM Setting WHERE Param='Type'", Db)
         RD = cmd.ExecuteReader
         RD.Read()
         TypeOM = RD.Item("Value")
@@ -679,7 +679,7 @@ Err_Renamed:
 
         If TypeMemory = 1 Then MdiStatusBar_Povecaj(1)
 
-        cmd = New OleDb.OleDbCommand("SELECT * FROM Setting WHERE Param='Date'", sql)
+        cmd = New OleDb.OleDbCommand("SELECT * FROM Setting WHERE Param='Date'", Db)
         RD = cmd.ExecuteReader
         RD.Read()
 
@@ -687,7 +687,7 @@ Err_Renamed:
         ' 5, 9 and 13.
         If IsDate(RD.Item("Value")) = False Then
             Query = "UPDATE Setting SET [Value] = ? WHERE Param='Date'"
-            cmdSetting = New OleDb.OleDbCommand(Query, sql)
+            cmdSetting = New OleDb.OleDbCommand(Query, Db)
             cmdSetting.Parameters.AddWithValue("@Value", Decode_DateTime_Memory(Mid(RD.Item("Value"), 1, 4), Mid(RD.Item("Value"), 5, 4), Mid(RD.Item("Value"), 9, 4), Mid(RD.Item("Value"), 13, 4)))
             cmdSetting.ExecuteNonQuery()
         End If
@@ -699,65 +699,65 @@ Err_Renamed:
 
         ' OpenDataFile accepts only version "2.0", so converted files must carry it.
         Query = "UPDATE Setting SET [Value] = '2.0' WHERE Param='Version'"
-        cmdSetting = New OleDb.OleDbCommand(Query, sql)
+        cmdSetting = New OleDb.OleDbCommand(Query, Db)
         cmdSetting.ExecuteNonQuery()
 
 
-        ConvertDDFtoDD2_TextValues(sql, "I_Type")
-        ConvertDDFtoDD2_TextValues(sql, "S_Desc1")
-        ConvertDDFtoDD2_TextValues(sql, "S_Desc2")
-        ConvertDDFtoDD2_TextValues(sql, "S_Desc5")
-        ConvertDDFtoDD2_TextValues(sql, "S_Currency")
+        ConvertDDFtoDD2_TextValues(Db, "I_Type")
+        ConvertDDFtoDD2_TextValues(Db, "S_Desc1")
+        ConvertDDFtoDD2_TextValues(Db, "S_Desc2")
+        ConvertDDFtoDD2_TextValues(Db, "S_Desc5")
+        ConvertDDFtoDD2_TextValues(Db, "S_Currency")
 
         MdiStatusBar_Povecaj(1)
 
         If TypeMemory = 1 Then MdiStatusBar_Povecaj(1)
 
-        ConvertDDFtoDD2_Energy(sql, TypeMemory)
+        ConvertDDFtoDD2_Energy(Db, TypeMemory)
 
         If TypeMemory = 2 Then
 
 
-            ConvertDDFtoDD2_TextValues(sql, "I_SerNo")
+            ConvertDDFtoDD2_TextValues(Db, "I_SerNo")
 
             Query = "INSERT INTO [Setting] ([Param],[Value]) VALUES ('I_Out_01','0009')"
-            cmdSetting = New OleDb.OleDbCommand(Query, sql)
+            cmdSetting = New OleDb.OleDbCommand(Query, Db)
             cmdSetting.ExecuteNonQuery()
             Query = "INSERT INTO [Setting] ([Param],[Value]) VALUES ('I_Out_02','0009')"
-            cmdSetting = New OleDb.OleDbCommand(Query, sql)
+            cmdSetting = New OleDb.OleDbCommand(Query, Db)
             cmdSetting.ExecuteNonQuery()
             Query = "INSERT INTO [Setting] ([Param],[Value]) VALUES ('I_Out_03','0009')"
-            cmdSetting = New OleDb.OleDbCommand(Query, sql)
+            cmdSetting = New OleDb.OleDbCommand(Query, Db)
             cmdSetting.ExecuteNonQuery()
             Query = "INSERT INTO [Setting] ([Param],[Value]) VALUES ('I_Out_04','0009')"
-            cmdSetting = New OleDb.OleDbCommand(Query, sql)
+            cmdSetting = New OleDb.OleDbCommand(Query, Db)
             cmdSetting.ExecuteNonQuery()
             Query = "INSERT INTO [Setting] ([Param],[Value]) VALUES ('I_Out_A','0000')"
-            cmdSetting = New OleDb.OleDbCommand(Query, sql)
+            cmdSetting = New OleDb.OleDbCommand(Query, Db)
             cmdSetting.ExecuteNonQuery()
             Query = "INSERT INTO [Setting] ([Param],[Value]) VALUES ('I_Out_B','0000')"
-            cmdSetting = New OleDb.OleDbCommand(Query, sql)
+            cmdSetting = New OleDb.OleDbCommand(Query, Db)
             cmdSetting.ExecuteNonQuery()
             MdiStatusBar_Povecaj(1)
 
             If MySMA.Devices.Item(TypeOM).QualityReportStyle > 0 Then
 
                 Query = "ALTER TABLE [Q_Data] ADD [StartMili] INT"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
                 Query = "UPDATE Q_Data SET [StartMili] = '0'"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
 
                 Query = "ALTER TABLE [Q_Data] ADD [EndMili] INT"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
                 Query = "UPDATE Q_Data SET [EndMili] = '0'"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
 
                 Query = "ALTER TABLE [Q_Data] ADD [Flag] BIT"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
                 MdiStatusBar_Povecaj(1)
 
@@ -765,25 +765,25 @@ Err_Renamed:
                 ' time stamp. Example: T_Stamp 100, Start 5, End 20 gives End 120 and then T_Stamp
                 ' 105. Swapping the two updates would give End 125.
                 Query = "UPDATE Q_Data SET [End] = [T_Stamp] + [End]"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
 
                 Query = "UPDATE Q_Data SET [T_Stamp] = [T_Stamp] + [Start]"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
 
                 ' The index is dropped before the Start column, because Jet will not drop a column
                 ' that an index still uses.
                 Query = "DROP INDEX [Index1] ON [Q_Data]"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
 
                 Query = "ALTER TABLE [Q_Data] DROP COLUMN [Start]"
-                cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                cmdSetting = New OleDb.OleDbCommand(Query, Db)
                 cmdSetting.ExecuteNonQuery()
                 MdiStatusBar_Povecaj(1)
 
-                cmd = New OleDb.OleDbCommand("SELECT * FROM Q_Report WHERE Parameter=70", sql)
+                cmd = New OleDb.OleDbCommand("SELECT * FROM Q_Report WHERE Parameter=70", Db)
                 RD = cmd.ExecuteReader
 
                 MdiStatusBar_Povecaj(1)
@@ -793,21 +793,21 @@ Err_Renamed:
                 ' would end up as 72.
                 If RD.HasRows = True Then
                     Query = "UPDATE Q_Report SET [Parameter] = 72 WHERE Parameter=71"
-                    cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                    cmdSetting = New OleDb.OleDbCommand(Query, Db)
                     cmdSetting.ExecuteNonQuery()
 
                     Query = "UPDATE Q_Report SET [Parameter] = 71 WHERE Parameter=70"
-                    cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                    cmdSetting = New OleDb.OleDbCommand(Query, Db)
                     cmdSetting.ExecuteNonQuery()
 
                     ' Q_Data codes follow the same order as Q_Report, so both tables stay
                     ' consistent.
                     Query = "UPDATE Q_Data SET [Code] = 72 WHERE Code=71"
-                    cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                    cmdSetting = New OleDb.OleDbCommand(Query, Db)
                     cmdSetting.ExecuteNonQuery()
 
                     Query = "UPDATE Q_Data SET [Code] = 71 WHERE Code=70"
-                    cmdSetting = New OleDb.OleDbCommand(Query, sql)
+                    cmdSetting = New OleDb.OleDbCommand(Query, Db)
                     cmdSetting.ExecuteNonQuery()
 
                 End If
@@ -823,9 +823,9 @@ Err_Renamed:
             MdiStatusBar_Povecaj(1)
         End If
 
-        sql.Close()
-        sql.Dispose()
-        sql = Nothing
+        Db.Close()
+        Db.Dispose()
+        Db = Nothing
 
         FileName = FileDdf
 
