@@ -1036,14 +1036,14 @@ Err_Renamed:
     End Sub
 
     Public Function IsFileReadOnly(ByVal FileName As String) As Boolean
-        Dim FileInfo As System.IO.FileAttributes
+        Dim Attributes As System.IO.FileAttributes
 
         If FileName = "" Then Return False
         ' A missing file counts as writable, so a new name can be chosen.
         If IO.File.Exists(FileName) = False Then Return False
 
-        FileInfo = IO.File.GetAttributes(FileName)
-        If (FileInfo And IO.FileAttributes.ReadOnly) Then Return True
+        Attributes = IO.File.GetAttributes(FileName)
+        If (Attributes And IO.FileAttributes.ReadOnly) Then Return True
 
         Return False
     End Function
