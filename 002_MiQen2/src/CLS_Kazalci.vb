@@ -42,13 +42,13 @@ Public Class objOptions
         MyOptions.FixWindow = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "FixWindow", False)
         MyOptions.ChangeUserFuncToCu10 = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "ChangeUserFuncToCu10", False)
 
-        Dim dateValue As Object = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "UpgradeOption", "")
+        Dim RegValue As Object = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "UpgradeOption", "")
         ' A missing value comes back as Nothing or "", and both compare equal to "" here, so the
         ' option falls back to 1.
-        If dateValue = "" Then
+        If RegValue = "" Then
             MyOptions.UpgradeOption = 1
         Else
-            MyOptions.UpgradeOption = CByte(dateValue)
+            MyOptions.UpgradeOption = CByte(RegValue)
         End If
 
         MyOptions.UpgradeURL = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "UpgradeURL", "")
@@ -56,11 +56,11 @@ Public Class objOptions
             MyOptions.UpgradeURL = MyApp.UpgradeURL
         End If
 
-        dateValue = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "UpgradeNotify", "")
-        If dateValue = "" Then
+        RegValue = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "UpgradeNotify", "")
+        If RegValue = "" Then
             MyOptions.UpgradeNotify = MyApp.OMcustom.ShowUpgradeNotification
         Else
-            MyOptions.UpgradeNotify = CBool(dateValue)
+            MyOptions.UpgradeNotify = CBool(RegValue)
         End If
 
         MyOptions.NortaVio.DataSource = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options", "DataSource", "")
@@ -150,11 +150,11 @@ Public Class objOptionsMeasPage
         TextTab = ResLang.GetString("Res92_Page_" + PageName)
         TextList = ResLang.GetString("Res92_Page_" + PageName + "_1")
         ' A missing value reads as "" and falls back to the chart view.
-        Dim datevalue As String = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options\MeasPages", PageName, True)
-        If datevalue = "" Then
+        Dim RegValue As String = My.Computer.Registry.GetValue(MyApp.RegKey + "\Options\MeasPages", PageName, True)
+        If RegValue = "" Then
             DefaultViewChart = True
         Else
-            DefaultViewChart = CBool(datevalue)
+            DefaultViewChart = CBool(RegValue)
         End If
     End Sub
 
