@@ -1431,7 +1431,7 @@ Module DecodeSettMeas
     ''' and adds its unit as "AnalogueInput&lt;n&gt;". DecodeMeas_InputOutput reads both.
     ''' </summary>
     Public Function Decode_AnalogueInput(ByVal Key As String, ByVal MainSettObject As ObjMainSettings) As String
-        Dim sParamType As String
+        Dim UnitText As String
         Dim AnalogueInput As Short
         Dim ByteNo As Short
         Dim Exponent As Short
@@ -1446,7 +1446,7 @@ Module DecodeSettMeas
         InputFunction = MainSettObject.Settings("O_Ain" & AnalogueInput & "_Type").Reg("1").New_ValueDec
         ByteNo = MainSettObject.Settings(Key).Reg("1").New_ValueDec
         ' The unit text is the raw text of registers 2 and 3.
-        sParamType = Trim(MainSettObject.Settings(Key).Reg("2").New_Value) & Trim(MainSettObject.Settings(Key).Reg("3").New_Value)
+        UnitText = Trim(MainSettObject.Settings(Key).Reg("2").New_Value) & Trim(MainSettObject.Settings(Key).Reg("3").New_Value)
         Exponent = Decode_SignedInteger(MainSettObject.Settings(Key).Reg("4").New_ValueDec)
         ' Registers 5 and 6 are signed hundredths: register 5 is printed as the lower end and
         ' register 6 as the upper end.
@@ -1455,7 +1455,7 @@ Module DecodeSettMeas
         FlagPoly = MainSettObject.Settings(Key).Reg("6").New_ValueHex
         If MainSettObject.Proc100.AnalogueInputs.ContainsKey(AnalogueInput) Then MainSettObject.Proc100.AnalogueInputs.Remove(AnalogueInput)
         MainSettObject.Proc100.AnalogueInputs.Add(AnalogueInput, New objAnalogueInput(InputFunction, ByteNo, Exponent, Par2, Par1, MainSettObject.Proc100.Units.Items.Item("Temperature").Key))
-        MainSettObject.Proc100.Units.AddItem("AnalogueInput" & AnalogueInput, New ComboItem(0, sParamType))
+        MainSettObject.Proc100.Units.AddItem("AnalogueInput" & AnalogueInput, New ComboItem(0, UnitText))
 
         ' InputFunction 1 shows an mA range and 2 a V range. ByteNo indexes an eight-entry table,
         ' so it must be 0..7, and entries not listed show "?".
@@ -1471,7 +1471,7 @@ Module DecodeSettMeas
                 Exp(6) = "?"
                 Exp(7) = "?"
 
-                Return AutoPredpona1(Par2, Exponent, sParamType, "", "") & " ... " & AutoPredpona1(Par1, Exponent, sParamType, "", "") & " (" & Exp(ByteNo) & " " & ResLang.GetString("Res26_Unit_mA") & ")"
+                Return AutoPredpona1(Par2, Exponent, UnitText, "", "") & " ... " & AutoPredpona1(Par1, Exponent, UnitText, "", "") & " (" & Exp(ByteNo) & " " & ResLang.GetString("Res26_Unit_mA") & ")"
 
             Case 2
                 Dim Exp(7) As String
@@ -1484,7 +1484,7 @@ Module DecodeSettMeas
                 Exp(6) = "?"
                 Exp(7) = "?"
 
-                Return AutoPredpona1(Par2, Exponent, sParamType, "", "") & " ... " & AutoPredpona1(Par1, Exponent, sParamType, "", "") & " (" & Exp(ByteNo) & " " & ResLang.GetString("Res26_Unit_V") & ")"
+                Return AutoPredpona1(Par2, Exponent, UnitText, "", "") & " ... " & AutoPredpona1(Par1, Exponent, UnitText, "", "") & " (" & Exp(ByteNo) & " " & ResLang.GetString("Res26_Unit_V") & ")"
 
             Case 3
 
@@ -1502,7 +1502,7 @@ Module DecodeSettMeas
                     Exp(6) = "?"
                     Exp(7) = "?"
 
-                    Return AutoPredpona1(Par2, Exponent, sParamType, "", "") & " ... " & AutoPredpona1(Par1, Exponent, sParamType, "", "") & " (" & Exp(ByteNo) & ")"
+                    Return AutoPredpona1(Par2, Exponent, UnitText, "", "") & " ... " & AutoPredpona1(Par1, Exponent, UnitText, "", "") & " (" & Exp(ByteNo) & ")"
 
                 End If
 
