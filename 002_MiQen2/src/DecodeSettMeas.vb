@@ -253,7 +253,7 @@ Module DecodeSettMeas
         Dim Value1 As String = ""
         If DataType = "Str" Then
             For i = 1 To Len(Value)
-                Value1 = Value1 + (Right("0" + CStr(Hex(AscW(Mid(Value, i, 1)))), 2))
+                Value1 = Value1 + (Right("0" + Hex(AscW(Mid(Value, i, 1))), 2))
             Next
             Return Value1
         Else
@@ -635,7 +635,7 @@ Module DecodeSettMeas
     ''' </summary>
     Public Function Decode_DateTimeShort(ByVal ValueHex As String) As String
         Try
-            Return CStr(DateSerial(Year(Now), Val(Mid(ValueHex, 7, 2)), Val(Mid(ValueHex, 5, 2))).ToString("d. MMM, ") & Mid(ValueHex, 3, 2) & ":" & Mid(ValueHex, 1, 2))
+            Return DateSerial(Year(Now), Val(Mid(ValueHex, 7, 2)), Val(Mid(ValueHex, 5, 2))).ToString("d. MMM, ") & Mid(ValueHex, 3, 2) & ":" & Mid(ValueHex, 1, 2)
         Catch
             Return ""
         End Try
@@ -881,7 +881,7 @@ Module DecodeSettMeas
     ''' Fixed combo indexes with no register read; only the combo texts follow the language.
     ''' </summary>
     Public Function Decode_Communication7_IR() As String
-        Return "#" & CStr(CInt(33)) & ", " _
+        Return "#" & CStr(33) & ", " _
              & MySMA.ComboSettings.Item("cbx_ComBaud").Item(4).Text & "," _
              & MySMA.ComboSettings.Item("cbx_ComParity").Item(0).Text & "," _
              & MySMA.ComboSettings.Item("cbx_ComDataB").Item(0).Text & "," _
@@ -1775,12 +1775,12 @@ Module DecodeSettMeas
 
         ' Only the low byte of the first word belongs to the mantissa; its high byte is the
         ' exponent read below.
-        ValueHexF = CInt((ValueHexH And 255) * 65536 + ValueHexD)
+        ValueHexF = (ValueHexH And 255) * 65536 + ValueHexD
 
         ' 24-bit two's complement: 8388608 and above are negative, so FFFFFF becomes -1.
         If ValueHexF >= 8388608 Then
             'reseting number from the quantitier
-            ValueHexF = CInt(ValueHexF - 16777216)
+            ValueHexF = ValueHexF - 16777216
         End If
 
         'testing exponent
@@ -1788,7 +1788,7 @@ Module DecodeSettMeas
         ' The exponent byte is signed too: FD (253) becomes -3.
         If Exp > 127 Then
             'reseting number from the quantitier
-            Exp = CInt(Exp - 256)
+            Exp = Exp - 256
         End If
 
         ' Keeps at most five mantissa digits and moves each dropped digit into the exponent. The
@@ -1837,7 +1837,7 @@ Module DecodeSettMeas
         ValueHexD = ("&H" & Right(ValueHex, 4))
 
         ' Adding 128 restores the implicit leading mantissa bit, giving a 24-bit integer mantissa.
-        ValueNumber = CInt(((ValueHexH And &H7F) + 128) * 65536 + ValueHexD)
+        ValueNumber = ((ValueHexH And &H7F) + 128) * 65536 + ValueHexD
 
         Exp = (ValueHexH And &H7F80) / 128
         ' A zero exponent field returns 0, including subnormal bit patterns.
