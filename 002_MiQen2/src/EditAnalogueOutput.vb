@@ -277,7 +277,7 @@ Public Class EditAnalogueOutput
         AnOutput.BreakPoints(1).ProcentX = 100
         AnOutput.BreakPoints(1).ValueY = Var2Sng(txtFix.Text)
 
-        AnOutput.RefreshChart(CShort(AnOutput.OutputParam))
+        AnOutput.RefreshChart(AnOutput.OutputParam)
     End Sub
     Private Sub txtFix_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtFix.Validating
         ' A hidden box is not validated, so switching out of fixed mode is never blocked.
