@@ -337,13 +337,11 @@ Module DecodeSettMeas
     Public Function Decode_ExponentInteger(ByVal ValueHex As String) As Double
         Dim Value As Integer
         Dim Exp As Short
-        Dim ValueD As Double
 
         Try
             Value = Decode_Bit(ValueHex, 0, 13)
             Exp = Decode_Bit(ValueHex, 14, 15)
-            ValueD = Value * 10 ^ Exp
-            Return ValueD
+            Return Value * 10 ^ Exp
 
         Catch ex As Exception
             Return 0
@@ -357,16 +355,13 @@ Module DecodeSettMeas
         Dim Value As Integer
         Dim Exp As Short
         Dim ValueD As Double
-        Dim ValueText As String
 
         Try
             Value = Decode_Bit(ValueHex, 0, 13)
             Exp = Decode_Bit(ValueHex, 14, 15)
             ValueD = Value * 100
             Exp = Exp - 2
-            ValueText = AutoPredpona(ValueD, Exp, "", "", "", 0)
-
-            Return ValueText
+            Return AutoPredpona(ValueD, Exp, "", "", "", 0)
 
         Catch ex As Exception
             Return ""
@@ -381,15 +376,12 @@ Module DecodeSettMeas
         Dim Value As Integer
         Dim Exp As Short
         Dim ValueD As Double
-        Dim ValueText As String
 
         Try
             Value = Decode_Bit(ValueHex, 0, 13)
             Exp = Decode_Bit(ValueHex, 14, 15)
             ValueD = Value * (10 ^ (Exp - 3))
-            ValueText = AutoPredpona(ValueD, 33, "", "", "", 0)
-
-            Return ValueText
+            Return AutoPredpona(ValueD, 33, "", "", "", 0)
 
         Catch ex As Exception
             Return ""
