@@ -1138,15 +1138,13 @@ Module DecodeSettMeas
         Dim Value0 As Integer
         Dim Value2 As Integer
         Dim Value3 As Integer
-        Dim Value4 As Integer
 
         Value0 = MainSettObject.Settings("I_Blocks").Reg("1").New_ValueDec
         Value1 = MainSettObject.Settings(Key).Reg("1").New_ValueDec
         Value2 = MainSettObject.Settings(Key).Reg("2").New_ValueDec
         Value3 = MainSettObject.Settings(Key).Reg("3").New_ValueDec
 
-        Value4 = (Value1 + Value2 + Value3) * Value0
-        Return Fmt(Value4 / 1024 + 0.4999, 0) & " " & ResLang.GetString("Res33_Memory_KB")
+        Return Fmt((Value1 + Value2 + Value3) * Value0 / 1024 + 0.4999, 0) & " " & ResLang.GetString("Res33_Memory_KB")
 
     End Function
 
