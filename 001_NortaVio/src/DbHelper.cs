@@ -338,8 +338,7 @@ namespace NortaVio
                 try
                 {
                     conn.Open();
-                    int? result = (int?)cmd.ExecuteScalar();
-                    return result;
+                    return (int?)cmd.ExecuteScalar();
                 }
                 catch (Exception ex)
                 {
@@ -783,8 +782,7 @@ namespace NortaVio
                 try
                 {
                     conn.Open();
-                    int? result = (int?)cmd.ExecuteScalar();
-                    return result;
+                    return (int?)cmd.ExecuteScalar();
                 }
                 catch (Exception)
                 {
@@ -832,8 +830,7 @@ namespace NortaVio
                 try
                 {
                     conn.Open();
-                    int? result = (int?)cmd.ExecuteScalar();
-                    return result;
+                    return (int?)cmd.ExecuteScalar();
                 }
                 catch (Exception)
                 {
@@ -956,8 +953,7 @@ namespace NortaVio
                 try
                 {
                     conn.Open();
-                    int? result = (int?)cmd.ExecuteScalar();
-                    return result;
+                    return (int?)cmd.ExecuteScalar();
                 }
 
                 catch (Exception ex)
@@ -1058,8 +1054,7 @@ namespace NortaVio
                 try
                 {
                     conn.Open();
-                    int? result = (int?)cmd.ExecuteScalar();
-                    return result;
+                    return (int?)cmd.ExecuteScalar();
                 }
                 catch (Exception)
                 {
