@@ -86,8 +86,7 @@ namespace NortaVio
             {
                 if (importSettings.DeviceTimeZone != null)
                 {
-                    bool isConnected = this.DbConnect();
-                    if (isConnected)
+                    if (this.DbConnect())
                     {
                         // get device id by serial number
                         try
@@ -152,8 +151,7 @@ namespace NortaVio
             {
                 if (importSettings.DeviceTimeZone != null)
                 {
-                    bool isConnected = this.DbConnect();
-                    if (isConnected)
+                    if (this.DbConnect())
                     {
                         // get device id by serial number
                         try
