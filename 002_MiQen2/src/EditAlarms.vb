@@ -174,10 +174,8 @@ Public Class EditAlarms
 
         '------------------------------------------------------------------------------------
 
-        Dim CompareType As Object
         cmdEqual.Tag = Decode_Bit(sTemp, 6, 6)
-        CompareType = MySMA.ComboSettings("cbx_Compare")
-        cmdEqual.Text = CompareType.Item(cmdEqual.Tag).Text
+        cmdEqual.Text = MySMA.ComboSettings("cbx_Compare").Item(cmdEqual.Tag).Text
 
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         LblProcent.Text = Decode_SignedInteger(MySettings.Settings(SettKey).Reg("3").New_ValueDec) / 100
