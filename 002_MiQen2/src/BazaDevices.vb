@@ -312,11 +312,9 @@ Module BazaDevices
             ' Removes any earlier file so the catalog is created fresh.
             Datoteka.DeleteFile(FileName)
 
-            Dim dbType As System.Type
-            dbType = GetType(ADOX.Catalog)
             ' Late-bound creation of the ADOX catalog writes the empty Access file that the
             ' connection below opens.
-            Dim myCat As ADOX.Catalog = Activator.CreateInstance(dbType)
+            Dim myCat As ADOX.Catalog = Activator.CreateInstance(GetType(ADOX.Catalog))
             myCat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
 
             MyC = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
