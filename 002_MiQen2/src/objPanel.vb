@@ -19,13 +19,13 @@ Public Class objPanel
 
         Dim I As Byte = 0
         For Each item In newRows
-            Me.RowStyles.Add(New RowStyle(CType(SizeTypeRows(I), SizeType), CType(item, Single)))
+            Me.RowStyles.Add(New RowStyle(CType(SizeTypeRows(I), SizeType), item))
             I += 1
         Next
 
         I = 0
         For Each item In newCols
-            Me.ColumnStyles.Add(New ColumnStyle(CType(SizeTypeCols(I), SizeType), CType(item, Single)))
+            Me.ColumnStyles.Add(New ColumnStyle(CType(SizeTypeCols(I), SizeType), item))
             I += 1
         Next
 
