@@ -203,17 +203,17 @@ Public Class objChartHeader
     Public Panel As objPanel
     Public TextDate As objPanelLabel
     Sub New(ByVal Text As String, ByVal TypeOM As String, ByVal SerNo As String, ByVal Location As String, ByVal Description As String)
-        Dim FirstCol() As Single = {22, 20}
-        Dim SecondCol() As Integer = {1, 1}
-        Dim ThirdRow() As Single = {1, 1, 1}
-        Dim SecondRow() As Integer = {2, 2, 2}
+        Dim RowHeights() As Single = {22, 20}
+        Dim RowSizeTypes() As Integer = {1, 1}
+        Dim ColumnWidths() As Single = {1, 1, 1}
+        Dim ColumnSizeTypes() As Integer = {2, 2, 2}
 
 
         Panel = New objPanel("Header",
-                             FirstCol,
-                             SecondCol,
-                             ThirdRow,
-                             SecondRow)
+                             RowHeights,
+                             RowSizeTypes,
+                             ColumnWidths,
+                             ColumnSizeTypes)
 
         Panel.Dock = DockStyle.Top
         Panel.Height = 42
