@@ -344,7 +344,7 @@ ReRead:
         Loop Until Buffer.Length >= 1 And ((myMacro = "S" And Microsoft.VisualBasic.Right(Buffer, 1) = Chr(0)) Or (Not myMacro = "S" And (Microsoft.VisualBasic.Right(Buffer, 1) = ACK Or TestETX(Buffer))))
         Sleep(200)
         ' Restores the interval other calls expect after the tripled macro timeout.
-        myTimer.Interval = 10000
+        myTimer.Interval = TIMERVAL
         myTimer.Enabled = False
         If myComPort.IsOpen Then myComPort.Close()
         If Buffer.Length >= 1 Then
