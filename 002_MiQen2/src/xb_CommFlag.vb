@@ -371,10 +371,8 @@ ReRead:
 
 
     Private Function ConvertToBaud(ByVal baudrate As String) As Short
-        Dim baudCode As String
         Dim baudValue As Short
-        baudCode = baudrate
-        Select Case baudCode
+        Select Case baudrate
             ' Inverse of ConvertFromBaud. An unknown code returns 0.
             Case "0" : baudValue = 300
             Case "2" : baudValue = 1200
