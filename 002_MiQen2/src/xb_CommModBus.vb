@@ -651,8 +651,7 @@ Retry:
     ''' </summary>
     Private Function WordHL(ByVal i As Integer) As String
         'Vrne dva bajta (H, L) iz vrednosti
-        Dim a As String = ChrW(((i And 65280) \ NetLimit) And 255) & ChrW(i And 255)
-        Return a
+        Return ChrW(((i And 65280) \ NetLimit) And 255) & ChrW(i And 255)
     End Function
 
     Private Sub MBoutin(ByRef a As String)
@@ -1213,16 +1212,14 @@ MammaMia2:
     Public Function P_MBwriteb(ByVal StartReg As String, ByVal Value As String) As String
         Dim Reg2 As Int32
         Dim StReg As Int16
-        Dim MBout, RetV As String
+        Dim MBout As String
 
         Reg2 = StartReg - 40000
         StReg = Value.Length / 2
 
         MBout = Chr(0) & Chr(16) & WordHL(Reg2) & WordHL(StReg) & ChrW(StReg * 2) & Value
 
-        RetV = CRCniz(MBout)
-
-        Return RetV
+        Return CRCniz(MBout)
 
     End Function
 
