@@ -980,7 +980,7 @@ Retry:
 
         Dim Datumin As Int32
         Dim n, i, m As Int32
-        Dim d, MM, SzRec, Eyear As Int16
+        Dim d, MM, Leto, Eyear As Int16
         Dim DirectDate As Int32
         SeekPointer_MI7150 = 0
         If VsehZapisov = 0 Then Exit Function 'No data in mem..exit
@@ -995,12 +995,12 @@ Retry:
         ' Only the year modulo 4 is kept. Values up to the current year's get 4 added so they rank
         ' above older ones: with a current value of 2, 3 stays 3 and 0, 1, 2 become 4, 5, 6.
         ' ReadRecT uses the same rule.
-        SzRec = Eyear And 3
-        If SzRec <= (Year(DateString) And 3) Then SzRec += 4
+        Leto = Eyear And 3
+        If Leto <= (Year(DateString) And 3) Then Leto += 4
 
         ' Uses the same layout as ReadRecT's key with the two low bytes set to 0, so a same-day
         ' record with nonzero first bytes compares as later.
-        DirectDate = ((((SzRec * 64) + MM) * NetLimit) + d) * 65536
+        DirectDate = ((((Leto * 64) + MM) * NetLimit) + d) * 65536
 Gledanje:
         'LINEARIZACIJA: Vrstni red Intervala
         n = WritePosition 'Long type(4B)
