@@ -66,12 +66,10 @@ Public Class objProcent100
         Dim MeasKey As String = Params(ParamCode).MeasKey
         Dim AnInCode As Byte
         Dim Decimalk As Double
-        Dim dx As sctMeasurements
 
         If P100_Tip = "" Then
             If MySMA.Measurements.ContainsKey(MeasKey) Then
-                dx = MySMA.Measurements(MeasKey)
-                P100_Tip = dx.P100_Type
+                P100_Tip = MySMA.Measurements(MeasKey).P100_Type
             Else
                 ' Stored as the text "100", which DolociProcent100 turns back into 100 through
                 ' Val.
@@ -140,12 +138,10 @@ Public Class objProcent100
 
         Dim Temp, Proc100 As Double
         Dim AnInCode As Byte
-        Dim dx As sctMeasurements
 
         If P100_Tip = "" Then
             If MySMA.Measurements.ContainsKey(Params(ParamCode).MeasKey) Then
-                dx = MySMA.Measurements(Params(ParamCode).MeasKey)
-                P100_Tip = dx.P100_Type
+                P100_Tip = MySMA.Measurements(Params(ParamCode).MeasKey).P100_Type
             Else
                 P100_Tip = 100
             End If
