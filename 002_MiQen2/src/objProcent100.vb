@@ -202,7 +202,6 @@ Public Class objProcent100
         Dim comm As OleDbCommand
         Dim reader As OleDbDataReader
         Dim sct As sctParamP100
-        Dim z As String
 
         Params.Clear()
         AnalogueInputs.Clear()
@@ -216,8 +215,7 @@ Public Class objProcent100
 
         conn = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MyApp.Database_SMA)
         conn.Open()
-        z = "RAO_" & MySMA.Devices(DeviceTypeOM).TableRAO
-        comm = New OleDb.OleDbCommand("SELECT * FROM " & z & " WHERE " & MySMA.Devices(DeviceTypeOM).Type & " ORDER BY Group,Koda", conn)
+        comm = New OleDb.OleDbCommand("SELECT * FROM RAO_" & MySMA.Devices(DeviceTypeOM).TableRAO & " WHERE " & MySMA.Devices(DeviceTypeOM).Type & " ORDER BY Group,Koda", conn)
         reader = comm.ExecuteReader
 
         ' Placeholder parameter "0", valid in every listed connection with a ±300 range.
