@@ -47,11 +47,9 @@ Public Class objSimulation
     End Function
 
     Private Function GetValueDNP3(ColRowNo As Short, MeasCode As Short, MainMeasObj As objMeasurements) As String
-        Dim ValueHex As String
         Dim TextValue As String = MainMeasObj.Pages("DNP3").Measurements(CStr(ColRowNo - 1)).TextValueNoPrefix
         Dim ParamCode As Short = MainMeasObj.MeasSett.Proc100.MeasCode2ParamCode(MeasCode)
-        ValueHex = CodeHex(Int(MainMeasObj.MeasSett.Proc100.GetValue2Proc(ParamCode, CDbl(TextValue), "") * 100), 4, "")
-        GetValueDNP3 = ValueHex
+        GetValueDNP3 = CodeHex(Int(MainMeasObj.MeasSett.Proc100.GetValue2Proc(ParamCode, CDbl(TextValue), "") * 100), 4, "")
     End Function
 End Class
 
