@@ -68,8 +68,7 @@ Module Komunikacija
         Select Case Key
             Case "RefreshButton"
                 If MDIForm1.ActiveMdiChild.Name = "frmNastavitve" Then
-                    ' 6 is Yes.
-                    If MsgReadSettings(ResultIP) = 6 Then ReadSettings(ResultIP, SoftV_Str, MyComm.SerNo)
+                    If MsgReadSettings(ResultIP) = MsgBoxResult.Yes Then ReadSettings(ResultIP, SoftV_Str, MyComm.SerNo)
                 End If
                 If MDIForm1.ActiveMdiChild.Name = "frmMeritve" Then StartMeasurements(ResultIP, MyComm.SerNo, SoftV_Str, False)
             Case "ReadSettings"
@@ -174,8 +173,8 @@ Err_Handler:
         On Error GoTo Err_Handler
         Dim LbL As String
         If MySettings.Changes Then
-            ' 7 is No. Unsaved edits are kept and nothing is read.
-            If MsgSettingsNotSaved(frmNastavitve.lblSettInfo.Text) = 7 Then Return False
+            ' Answering No keeps the unsaved edits and reads nothing.
+            If MsgSettingsNotSaved(frmNastavitve.lblSettInfo.Text) = MsgBoxResult.No Then Return False
         End If
         frmNastavitve.InfoHide()
         frmNastavitve.Grid1.Rows.Clear()
