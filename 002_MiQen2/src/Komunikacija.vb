@@ -883,8 +883,7 @@ Err_Handler:
 
         ' The link is closed before the dialog opens.
         MyComm.Off_Stop()
-        Dim DevPass = New objInteractiv(TypeOM, SerNo, SoftVer, InterType, frmInteractiv, HotKeyPressed)
-        frmInteractiv.MyDevice = DevPass
+        frmInteractiv.MyDevice = New objInteractiv(TypeOM, SerNo, SoftVer, InterType, frmInteractiv, HotKeyPressed)
         frmInteractiv.ShowDialog()
         MDIForm1.Cursor = Cursors.Default
         Exit Sub
