@@ -187,7 +187,7 @@ Public Class CommPortColl
     LPR_Devices.Add(New ComboItem("2", ResLang.GetString("Res22_Frm_Comm_51")))
 
 
-    For i = 1 To 6
+    For i = 1 To MaxComs
       MyComms.ComObj.Add(ReadRegisterComm(MyComms.Names(i)), MyComms.Names(i).Key)
     Next
 
