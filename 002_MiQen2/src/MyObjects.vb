@@ -48,8 +48,7 @@ Public Class objEthernetPort
 
   Public Sub SendData(ByVal DataBytes() As Byte)
     Try
-      Dim SentBytes As Integer
-      SentBytes = MySocket.Send(DataBytes)
+      MySocket.Send(DataBytes)
 
       Dim MyCallBack As New AsyncCallback(AddressOf ReceiveData)
       ' Only the first send after a connect starts receiving. ReceiveData re-arms itself after
