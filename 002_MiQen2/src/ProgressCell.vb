@@ -31,7 +31,6 @@ Public Class ProgressCell
         ' For example, 45 gives 0.45, and in a 120-pixel cell the bar is 0.45 * 120 - 4 = 50
         ' pixels wide.
         Dim percentage = progressVal / 100.0F
-        Dim backColorBrush As Brush = New SolidBrush(cellStyle.BackColor)
         Dim foreColorBrush As Brush = New SolidBrush(cellStyle.ForeColor)
         ' The base paint runs first so the bar and text land on top of the background and
         ' borders.
