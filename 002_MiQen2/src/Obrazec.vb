@@ -533,7 +533,7 @@ L0:
             Item = CType(SortWrapArray(x), SortWrapper).sortItem
             If Control.ShowGroups Then
                 'To find reference to groups by tag
-                Item.Group = CType(GroupsDictionary(CType(Item.Tag, String)), ListViewGroup)
+                Item.Group = GroupsDictionary(CType(Item.Tag, String))
             End If
             Control.Items.Add(Item)
         Next
