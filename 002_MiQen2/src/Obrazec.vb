@@ -508,7 +508,6 @@ L0:
         Dim Count As Integer = Control.Items.Count
         Dim x As Integer, SortWrapArray As New ArrayList
         Dim GroupsDictionary As Dictionary(Of String, ListViewGroup)
-        Dim keyvaluepair As KeyValuePair(Of String, ListViewGroup)
 
         Control.BeginUpdate()
 
