@@ -84,9 +84,7 @@ Module Obrazec
             EditForm.Text = " " & MySettings.Settings(Settkey).Name
             PositionEditForm(EditForm)
 
-            Dim Result As DialogResult
-            Result = EditForm.ShowDialog
-            If Result = DialogResult.OK Then
+            If EditForm.ShowDialog = DialogResult.OK Then
                 ' The value is transferred only when the dialog returns OK. Cancel leaves the
                 ' setting unchanged.
                 frmNastavitve.PrenosVrednosti(frmNastavitve.EditCmd)
