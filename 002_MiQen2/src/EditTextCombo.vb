@@ -2,7 +2,7 @@ Public Class EditTextCombo
 
     Public SettKey As String
 
-    Private Sub EditTextPlus_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub EditTextCombo_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
 
         LoadResStrings(Me)
 

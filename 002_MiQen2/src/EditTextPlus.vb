@@ -4,7 +4,7 @@ Public Class EditTextPlus
     Private Procent As Boolean
 
 #Region "   LOAD"
-    Private Sub EditTextText_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub EditTextPlus_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LoadResStrings(Me)
         PrenosVrednosti()
         ' Combo1 takes Text2's row, since Text2 is hidden whenever the combo is shown.
