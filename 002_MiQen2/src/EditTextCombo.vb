@@ -51,7 +51,7 @@ Public Class EditTextCombo
                 For Each Peti In P
                     ' Pulses per energy unit: divisor 20 with exponent 1 gives 1 / 200 = 0.005.
                     Dim aaa As Double = 1 / (CDbl(Peti) * (10 ^ Exp_Count))
-                    Combo1.Items.Add(New ComboItem(CStr(Peti), Exponent_Pulse(aaa, EV)))
+                    Combo1.Items.Add(New ComboItem(Peti, Exponent_Pulse(aaa, EV)))
                 Next
 
                 SetCombo(Combo1, MySettings.Settings(SettKey).Reg(1).New_ValueDec)
