@@ -50,8 +50,8 @@ Public Class EditTextCombo
                 Combo1.Items.Clear()
                 For Each Peti In P
                     ' Pulses per energy unit: divisor 20 with exponent 1 gives 1 / 200 = 0.005.
-                    Dim aaa As Double = 1 / (CDbl(Peti) * (10 ^ Exp_Count))
-                    Combo1.Items.Add(New ComboItem(Peti, Exponent_Pulse(aaa, EV)))
+                    Dim PulseValue As Double = 1 / (CDbl(Peti) * (10 ^ Exp_Count))
+                    Combo1.Items.Add(New ComboItem(Peti, Exponent_Pulse(PulseValue, EV)))
                 Next
 
                 SetCombo(Combo1, MySettings.Settings(SettKey).Reg(1).New_ValueDec)
