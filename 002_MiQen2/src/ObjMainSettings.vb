@@ -587,8 +587,7 @@ Public Class ObjMainSettings
                 Izraz &= kvp.Value.New_ValueHex
             Next
 
-            Dim StrCommand As String = "INSERT INTO [Setting] ([Param],[Value]) VALUES (?,?)"
-            dbCommand = New OleDb.OleDbCommand(StrCommand, Db)
+            dbCommand = New OleDb.OleDbCommand("INSERT INTO [Setting] ([Param],[Value]) VALUES (?,?)", Db)
             dbCommand.Parameters.AddWithValue("@Param", ctk.Key)
             dbCommand.Parameters.AddWithValue("@Value", Izraz)
             dbCommand.ExecuteNonQuery()
@@ -604,8 +603,7 @@ Public Class ObjMainSettings
                 If Number > 0 Then
                     Dim kWh_Ver1 As Byte = Proc100.Units.ConvertUnitNoToVer1(kvp2.Value)
 
-                    Dim StrCommand As String = "INSERT INTO [Setting] ([Param],[Value]) VALUES (?,?)"
-                    dbCommand = New OleDb.OleDbCommand(StrCommand, Db)
+                    dbCommand = New OleDb.OleDbCommand("INSERT INTO [Setting] ([Param],[Value]) VALUES (?,?)", Db)
                     ' Subtraction binds tighter than &, so counter 1 writes E_unit0.
                     dbCommand.Parameters.AddWithValue("@Param", "E_unit" & Number - 1)
                     dbCommand.Parameters.AddWithValue("@Value", CStr(kWh_Ver1))
@@ -618,8 +616,7 @@ Public Class ObjMainSettings
                 Dim Number As Byte = Convert.ToSByte(Microsoft.VisualBasic.Right(kvp2.Key, 2))
                 If Number > 0 Then
                     Dim ImpExp_Ver1 As Byte = Proc100.Units.ConvertImpExpNoFromVer1(kvp2.Value)
-                    Dim StrCommand As String = "INSERT INTO [Setting] ([Param],[Value]) VALUES (?,?)"
-                    dbCommand = New OleDb.OleDbCommand(StrCommand, Db)
+                    dbCommand = New OleDb.OleDbCommand("INSERT INTO [Setting] ([Param],[Value]) VALUES (?,?)", Db)
                     ' Same offset here: ImpExpEnCnt03 writes E_stat2.
                     dbCommand.Parameters.AddWithValue("@Param", "E_stat" & Number - 1)
                     dbCommand.Parameters.AddWithValue("@Value", CStr(ImpExp_Ver1))
