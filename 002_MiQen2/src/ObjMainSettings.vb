@@ -940,8 +940,7 @@ Public Class ObjMainSettings
             ' A group with at least one setting becomes visible, together with its direct parent.
             ' Deeper ancestors are not touched here.
             If Tree.Items.ContainsKey(MySettingsReader("GroupKey")) Then
-                Dim MySettTree As New objSettingTreeNodes
-                MySettTree = Tree.Items(MySettingsReader("GroupKey"))
+                Dim MySettTree As objSettingTreeNodes = Tree.Items(MySettingsReader("GroupKey"))
                 MySettTree.Visible = True
                 If Tree.Items.ContainsKey(MySettTree.Relative) Then Tree.Items(MySettTree.Relative).Visible = True
             End If
