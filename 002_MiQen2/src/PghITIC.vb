@@ -84,8 +84,6 @@ Public Class objChartPageITIC
       If series.ChartType = SeriesChartType.Point Then series.Points.Clear()
     Next
 
-    Dim TwelvePhase As Boolean = MultiPhase
-
     ' The end is moved one day later so that events on the report's end date are still included
     ' when that date has no time of day.
     Dim SQLQueryStr As String = "SELECT * FROM " & TableName & " WHERE T_Stamp BETWEEN " & newStartDate & _
@@ -107,7 +105,7 @@ Public Class objChartPageITIC
           ' kreiraj objekt
           Dim SeelctedParameterKey As String = MyAnalyzes.QualityParams(myReader.Item("Code")).ChartKey & "L" & myReader.Item("Phase")
 
-          Dim TimeSt As New objEventTimeStamp(CDate(myReader.Item("T_Stamp")), CShort(myReader.Item("StartMili")), CDate(myReader.Item("End")), CShort(myReader.Item("EndMili")), TwelvePhase)
+          Dim TimeSt As New objEventTimeStamp(CDate(myReader.Item("T_Stamp")), CShort(myReader.Item("StartMili")), CDate(myReader.Item("End")), CShort(myReader.Item("EndMili")), MultiPhase)
           TimeDuration = CSng(CDbl(TimeSt.Miliseconds) / 1000)
           ' Durations are kept between 0.001 and 1,000,000 s because the logarithmic X axis cannot
           ' show zero or negative values.
