@@ -63,7 +63,7 @@ Public Class objChartPageITIC
     On Error GoTo L0
     frmGrafAnalize.Cursor = Cursors.WaitCursor
     Dim newValue As Single
-    Dim TimeStamp As Long
+    Dim PointIndex As Long
     Dim TimeDuration As Single
     Dim MaxTimeDuration As Single
     Dim MaxPercent As Single
@@ -127,9 +127,9 @@ Public Class objChartPageITIC
           ChartITIC.Series(SeelctedParameterKey).Points.Add()
 
           ' Index of the point just added.
-          TimeStamp = ChartITIC.Series(SeelctedParameterKey).Points.Count - 1
-          ChartITIC.Series(SeelctedParameterKey).Points(TimeStamp).XValue = TimeDuration
-          ChartITIC.Series(SeelctedParameterKey).Points(TimeStamp).YValues = New Double() {newValue}
+          PointIndex = ChartITIC.Series(SeelctedParameterKey).Points.Count - 1
+          ChartITIC.Series(SeelctedParameterKey).Points(PointIndex).XValue = TimeDuration
+          ChartITIC.Series(SeelctedParameterKey).Points(PointIndex).YValues = New Double() {newValue}
         End If
       End If
     End While
