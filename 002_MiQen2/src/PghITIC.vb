@@ -197,14 +197,10 @@ Public Class objChartITIC
 
     Dim ChartColor As Color = Color.Red
     Dim MyChartStyle As objChartStyleIni
-    Dim Caption As String
-    Dim CaptionMS As String
 
     MyChartStyle = New objChartStyleIni(Me, False, False, New Point(10, 0), New Size(90, 92))
 
     With MyBase.ChartAreas(0).AxisX
-      Caption = ResLang.GetString("Res26_Unit_s")
-      CaptionMS = ResLang.GetString("Res26_Unit_ms")
       .Title = ResLang.GetString("Res12_Time_Duration")
       .TitleFont = New Font(.TitleFont.Name, 10)
       .Interval = 1
