@@ -194,7 +194,6 @@ Public Class EditMemoryDivision
 
     Private Sub UpDown1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles UpDown1.ValueChanged
 
-        Dim keys() As String = {"A", "B", "Alarm"}
         Dim NewVal As Integer
 
         ' Setting Value at the end re-raises this event; the second pass stops here only when the
