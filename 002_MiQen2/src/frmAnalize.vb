@@ -8,7 +8,7 @@ Public Class frmAnalize
         MDIForm1.Cursor = Cursors.Default
     End Sub
 
-    Private Sub frmNaprave_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmAnalize_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.WindowState = FormWindowState.Maximized
         LoadResStrings(Me)
     End Sub

@@ -7,7 +7,7 @@ Public Class frmMeritve
         MDIForm1.ActiveChildName = "frmMeritve"
         ZakleniToolbarMDI()
     End Sub
-    Private Sub frmNaprave_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmMeritve_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.WindowState = FormWindowState.Maximized
         LoadResStrings(Me)
         ToolBar.Visible = False
