@@ -43,7 +43,7 @@ Public Class objFtpExplorer
         AddFilesFromCollection()
 
         FtpClient = New objFtpClient(MyDevices.SelectedDevice.Host, Username, Password)
-        Dim IsLastFolder As Boolean = True
+        Dim KeepAlive As Boolean = True
         ' Byte count and counter: more than 255 folders throws OverflowException on this
         ' assignment.
         Dim MyFoldersCount As Byte = MyDevices.SelectedDevice.FtpFileSystem.Folders.Count
@@ -62,12 +62,12 @@ Public Class objFtpExplorer
                 End If
                 LastSubGroup = MyFolder.Value.GroupKey
             End If
-            ' IsLastFolder is True for every folder except the final one, where it turns False.
-            ' ScanDirectory receives that value as given.
-            If i = MyFoldersCount Then IsLastFolder = False
+            ' KeepAlive is True for every folder except the final one, where it turns False, so
+            ' the last scan does not keep the control connection open.
+            If i = MyFoldersCount Then KeepAlive = False
             ' A failed scan ends the loop, but the files found so far are still flushed below; the
             ' login is then not kept, so a wrong password is asked for again.
-            If Not FtpClient.ScanDirectory(MyFolder.Value.PathFtp, MyFolder.Key, IsLastFolder) Then Username = "" : Password = "" : Exit For
+            If Not FtpClient.ScanDirectory(MyFolder.Value.PathFtp, MyFolder.Key, KeepAlive) Then Username = "" : Password = "" : Exit For
             MdiStatusBar_Povecaj(1)
             i += 1
         Next
@@ -165,7 +165,7 @@ Public Class objFtpExplorer
             Username = frmLogin.txtUserName.Text
             Password = frmLogin.txtPassword.Text
         End If
-        Dim IsLastFile As Boolean = True
+        Dim KeepAlive As Boolean = True
 
         FtpClient = New objFtpClient(MyDevices.SelectedDevice.Host, Username, Password)
         ' Totals of 2048 bytes or less get no progress window. ProgressChanged then returns at
@@ -185,14 +185,14 @@ Public Class objFtpExplorer
         SpeedTimer.Reset()
         SpeedTimer.Start()
         For Each Item As ListViewItem In FileList.CheckedItems
-            ' i counts only files marked DownloadMe, which matches FilesCount. IsLastFile
+            ' i counts only files marked DownloadMe, which matches FilesCount. KeepAlive
             ' therefore turns False on the last file actually downloaded.
-            If i = FilesCount Then IsLastFile = False
+            If i = FilesCount Then KeepAlive = False
             FileDownloading = MyDevices.SelectedDevice.FtpFiles(Item.Tag)
             If FileDownloading.DownloadMe Then
                 ' On failure this exits without storing the password or calling ActionCompleted
                 ' below.
-                If Not FtpClient.DownloadFile(FileDownloading.FullNameFtp, MyDevices.SelectedDevice.FileDownloadFullName(FileDownloading.FullNamePC, FileDownloading.TriggerDateTime.Year), IsLastFile) Then Exit Sub
+                If Not FtpClient.DownloadFile(FileDownloading.FullNameFtp, MyDevices.SelectedDevice.FileDownloadFullName(FileDownloading.FullNamePC, FileDownloading.TriggerDateTime.Year), KeepAlive) Then Exit Sub
                 i += 1
             End If
         Next
@@ -334,7 +334,7 @@ Public Class objFtpExplorer
             MyDevices.SelectedDevice.FtpFiles_Temp.Add(MyDevices.SelectedDevice.FtpFiles(Item.Tag))
         Next
         FtpClient = New objFtpClient(MyDevices.SelectedDevice.Host, Username, Password)
-        Dim IsLastFile As Boolean = True
+        Dim KeepAlive As Boolean = True
         ' More than 255 checked files throws OverflowException here.
         Dim MyFilesCount As Byte = FileList.CheckedItems.Count
         ZakleniMDI(False)
@@ -343,10 +343,10 @@ Public Class objFtpExplorer
         Dim i As Byte = 1
         For Each MyFile As objFtpFile In MyDevices.SelectedDevice.FtpFiles_Temp
             Dim FileKey As String = MyFile.FolderKey & MyFile.FullNameFtp
-            If i = MyFilesCount Then IsLastFile = False
+            If i = MyFilesCount Then KeepAlive = False
             ' On failure, files already deleted stay removed from the list and the collection. The
             ' remaining files stay listed.
-            If Not FtpClient.DeleteFile(MyFile.FullNameFtp, IsLastFile) Then
+            If Not FtpClient.DeleteFile(MyFile.FullNameFtp, KeepAlive) Then
                 MyDevices.SelectedDevice.FtpFiles_Temp.Clear()
                 Exit Sub
             End If
