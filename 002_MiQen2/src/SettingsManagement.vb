@@ -1271,11 +1271,11 @@ Module SettingsManagement
         On Error Resume Next
 
         If CBool(MainSettObject.Settings.Item(Key).Reg.Item("1").New_ValueDec) Or
-            MainSettObject.Settings.Item(CStr(MainSettObject.Settings.Item(Key).Action1_Flag)).Reg.Item("1").New_ValueDec = CStr(MainSettObject.Settings.Item(Key).Action2_Flag) Then
+            MainSettObject.Settings.Item(MainSettObject.Settings.Item(Key).Action1_Flag).Reg.Item("1").New_ValueDec = MainSettObject.Settings.Item(Key).Action2_Flag Then
 
-            MainSettObject.Settings.Item(CStr(MainSettObject.Settings.Item(Key).Action2)).EditEnable = True
+            MainSettObject.Settings.Item(MainSettObject.Settings.Item(Key).Action2).EditEnable = True
         Else
-            MainSettObject.Settings.Item(CStr(MainSettObject.Settings.Item(Key).Action2)).EditEnable = False
+            MainSettObject.Settings.Item(MainSettObject.Settings.Item(Key).Action2).EditEnable = False
         End If
 
 
@@ -1615,7 +1615,7 @@ Module SettingsManagement
         If MainSettObject.IO_Types.Items.Item(MainSettObject.Settings.Item(Key).Action2_Flag).Key = 1 _
             Or MainSettObject.IO_Types.Items.Item(MainSettObject.Settings.Item(Key).Action2_Flag).Key = 2 Then
             'Slot pripada analognemu izhodu
-            frmNastavitve.picJumpers.Image = CType(frmNastavitve.imgJumpers.Images("Pos" & (MainSettObject.Settings.Item(Key).Reg.Item("1").New_ValueDec \ 2)), Image)
+            frmNastavitve.picJumpers.Image = frmNastavitve.imgJumpers.Images("Pos" & (MainSettObject.Settings.Item(Key).Reg.Item("1").New_ValueDec \ 2))
             frmNastavitve.picJumpers.Visible = True
             frmNastavitve.lblJumpers.Visible = True
         Else
