@@ -1316,7 +1316,6 @@ Module SettingsManagement
     ''' <remarks></remarks>
     Public Sub SetUnit(ByVal Key As String, ByRef MainSettObject As ObjMainSettings)
         Dim RegIndexValue As Short
-        Dim RegValue As String
         ' A numeric register value indexes the combo list of DecodeText to get the unit text.
         ' Other text is stored as the unit itself with key 0. Units are keyed by Action1_Flag.
         If IsNumeric(MainSettObject.Settings.Item(Key).Reg.Item("1").New_ValueDec) Then
@@ -1324,7 +1323,6 @@ Module SettingsManagement
             'Nastavitev samoh enot...
             MainSettObject.Proc100.Units.AddItem(MainSettObject.Settings.Item(Key).Action1_Flag, New ComboItem(RegIndexValue, CStr(xb_Deklaracije.MySMA.ComboSettings.Item(MainSettObject.Settings.Item(Key).DecodeText).Item(RegIndexValue).Text)))
         Else
-            RegValue = MainSettObject.Settings.Item(Key).Reg.Item("1").New_ValueDec
             MainSettObject.Proc100.Units.AddItem(MainSettObject.Settings.Item(Key).Action1_Flag, New ComboItem(0, MainSettObject.Settings.Item(Key).Reg.Item("1").New_ValueDec))
         End If
 
