@@ -471,7 +471,7 @@ Public Class frmNastavitve
                 Dim s As KeyValuePair(Of String, sctParamP100)
 
                 'Select_Dt byte for working connection only
-                If MySettings.Settings.ContainsKey("C_Connect") Then dt = "*" & MySettings.Settings("C_Connect").Reg(CInt(1)).New_ValueDec & "*"
+                If MySettings.Settings.ContainsKey("C_Connect") Then dt = "*" & MySettings.Settings("C_Connect").Reg(1).New_ValueDec & "*"
 
                 For Each s In MySettings.Proc100.Params
                     ' VB's And does not short-circuit, so all three operands are evaluated. A
@@ -496,7 +496,7 @@ Public Class frmNastavitve
                     If i = 0 Then
                         Item = New ComboItem(0, ResLang.GetString("Res25_Disabled"))
                     Else
-                        Item = New ComboItem(CDbl(i), CStr(i))
+                        Item = New ComboItem(i, CStr(i))
                     End If
                     Combo.Items.Add(Item)
 
@@ -510,9 +510,9 @@ Public Class frmNastavitve
 
                     'With PA600
                     If i < 0 Then
-                        Item = New ComboItem(CDbl(65536 + i), CStr(i))
+                        Item = New ComboItem(65536 + i, CStr(i))
                     Else
-                        Item = New ComboItem(CDbl(i), CStr(i))
+                        Item = New ComboItem(i, CStr(i))
                     End If
                     Combo.Items.Add(Item)
 
@@ -565,7 +565,7 @@ Public Class frmNastavitve
 
                 ' This list has fixed keys 0 and 1, so it is selected by register value rather
                 ' than by text.
-                SetCombo(Combo, MySettings.Settings(Key).Reg(CInt(1)).New_ValueDec)
+                SetCombo(Combo, MySettings.Settings(Key).Reg(1).New_ValueDec)
             Case Else
                 For Each Item1 In MySMA.ComboSettings(MySettings.Settings(Key).DecodeText)
                     ' AddToCombo filters the shared list against Max, expanded to 10 hex digits,
@@ -758,21 +758,21 @@ Public Class frmNastavitve
                     Else
                         If MySettings.Settings(Key).EditControl = "CmbEn1" Then
                             'Energy system
-                            MySettings.Settings(Key).Reg(CInt(1)).New_ValueDec = EditCmb.SelectedItem.Key
+                            MySettings.Settings(Key).Reg(1).New_ValueDec = EditCmb.SelectedItem.Key
                             Grid1.Rows(RowIndex).Cells(1).Value = EditControl.Text
                             MySettings.Settings(Key).GetText(Key, MySettings)
                             Grid1.Focus()
                         ElseIf MySettings.Settings(Key).EditControl = "CmbEn7" Then
                             'Energy system
-                            MySettings.Settings(Key).Reg(CInt(1)).New_ValueDec = EditCmb.SelectedItem.Key \ 1000
-                            MySettings.Settings(Key).Reg(CInt(2)).New_ValueDec = EditCmb.SelectedItem.Key Mod 1000
+                            MySettings.Settings(Key).Reg(1).New_ValueDec = EditCmb.SelectedItem.Key \ 1000
+                            MySettings.Settings(Key).Reg(2).New_ValueDec = EditCmb.SelectedItem.Key Mod 1000
                             Grid1.Rows(RowIndex).Cells(1).Value = EditControl.Text
                             MySettings.Settings(Key).GetText(Key, MySettings)
                             Grid1.Focus()
                         End If
                     End If
                 Else
-                    MySettings.Settings(Key).Reg(CInt(1)).New_ValueDec = EditCmb.SelectedItem.Key
+                    MySettings.Settings(Key).Reg(1).New_ValueDec = EditCmb.SelectedItem.Key
                     Grid1.Rows(RowIndex).Cells(1).Value = EditControl.Text
                     MySettings.Settings(Key).GetText(Key, MySettings)
                     Grid1.Focus()
@@ -786,7 +786,7 @@ Public Class frmNastavitve
                         Code_IP_Address(Trim(EditControl.Text), Key, MySettings)
                     Else
                         'Decimal value
-                        MySettings.Settings(Key).Reg(CInt(1)).New_ValueDec = CodeSimpleSettings(Trim(EditControl.Text), Key, MySettings)
+                        MySettings.Settings(Key).Reg(1).New_ValueDec = CodeSimpleSettings(Trim(EditControl.Text), Key, MySettings)
                     End If
                     MySettings.Settings(Key).GetText(Key, MySettings)
 
@@ -810,7 +810,7 @@ Public Class frmNastavitve
                         Code_IP_Address(Trim(EditControl.Text), Key, MySettings)
                     Else
                         'Decimal value
-                        MySettings.Settings(Key).Reg(CInt(1)).New_ValueDec = CodeSimpleSettings(Trim(EditControl.Text), Key, MySettings)
+                        MySettings.Settings(Key).Reg(1).New_ValueDec = CodeSimpleSettings(Trim(EditControl.Text), Key, MySettings)
                     End If
                     MySettings.Settings(Key).GetText(Key, MySettings)
 
