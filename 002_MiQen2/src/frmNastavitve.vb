@@ -1073,18 +1073,15 @@ Public Class frmNastavitve
     ''' and calling it again would duplicate the items.
     ''' </summary>
     Private Sub NapolniMenu()
-        Dim m As ToolStripMenuItem
         PopupMnu.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_M4"), MDIForm1.mnuDownload.Image, AddressOf Cmd_DynamicMenu_Click, "Download"))
         PopupMnu.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_M5"), Nothing, AddressOf Cmd_DynamicMenu_Click, "DownloadChanges"))
 
-        Dim MenuItem As New ToolStripSeparator()
-        PopupMnu.Items.Add(MenuItem)
+        PopupMnu.Items.Add(New ToolStripSeparator())
 
         'Save
         PopupMnu.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_M6"), MDIForm1.mnuSave.Image, AddressOf Cmd_DynamicMenu_Click, "Save"))
         'Copy
-        m = New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, AddressOf Cmd_DynamicMenu_Click, "Copy")
-        PopupMnu.Items.Add(m)
+        PopupMnu.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, AddressOf Cmd_DynamicMenu_Click, "Copy"))
     End Sub
 
     ''' <summary>
