@@ -74,8 +74,7 @@ Public Class frmMyNewDevice
         ' list is added here, if still known, to keep it selectable.
         If cmbType.Text <> MyDevices.Devices(SerNo).Type AndAlso _
           MySMA.Devices.ContainsKey(MyDevices.Devices(SerNo).Type) Then
-          Dim Dev = MySMA.Devices(MyDevices.Devices(SerNo).Type)
-          cmbType.Items.Add(New ComboItem(MyDevices.Devices(SerNo).Type, Dev.TypeOM))
+          cmbType.Items.Add(New ComboItem(MyDevices.Devices(SerNo).Type, MySMA.Devices(MyDevices.Devices(SerNo).Type).TypeOM))
           SetCombo(cmbType, MyDevices.Devices(SerNo).Type)
         End If
 
@@ -193,9 +192,8 @@ Public Class frmMyNewDevice
     NewItem.SubItems.Add(MyDevices.Devices(Key).Location)
     NewItem.SubItems.Add(MyDevices.Devices(Key).Type)
     NewItem.SubItems.Add(Key)
-    Dim Skupina As String = MyDevices.Devices(Key).GroupKey
     ' The group key must exist in lstDevices.Groups; "GNS" stands for no group.
-    NewItem.Group = lstDevices.Groups(Skupina)
+    NewItem.Group = lstDevices.Groups(MyDevices.Devices(Key).GroupKey)
     lstDevices.Items.Add(NewItem)
     If Selected Then
       NewItem.Selected = True
@@ -212,8 +210,7 @@ Public Class frmMyNewDevice
     ' Sub-item indexes follow the order in AddListView: location, type, serial number.
     Item.SubItems(1).Text = MyDevices.Devices(Key).Location
     Item.SubItems(2).Text = MyDevices.Devices(Key).Type
-    Dim Skupina As String = MyDevices.Devices(Key).GroupKey
-    Item.Group = lstDevices.Groups(Skupina)
+    Item.Group = lstDevices.Groups(MyDevices.Devices(Key).GroupKey)
 
   End Sub
 
