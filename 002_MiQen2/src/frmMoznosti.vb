@@ -69,7 +69,7 @@ Public Class frmMoznosti
         ' UpgradeOption holds one of three settings: 0 means no automatic check, 255 means a check
         ' at every start, and any other value is the interval in weeks (for example, 3 means every
         ' 3 weeks).
-        If MyOptions.UpgradeOption = 0 Then
+        If MyOptions.UpgradeOption = UpgradeCode.None Then
             optUpgrade3.Checked = True
             ' txtWeeks allows only 1 to 54, so it gets a value in range even when the interval is
             ' not in use.
@@ -137,7 +137,7 @@ Public Class frmMoznosti
         My.Computer.Registry.SetValue(MyApp.RegKey & "\Options", "UpgradeNotify", MyOptions.UpgradeNotify)
 
         If optUpgrade3.Checked Then
-            MyOptions.UpgradeOption = 0
+            MyOptions.UpgradeOption = UpgradeCode.None
         ElseIf optUpgrade1.Checked Then
             MyOptions.UpgradeOption = 255
         Else
