@@ -492,7 +492,7 @@ Public Class frmMojeNaprave
         Dim strKey As String = lstFilesFtp.Items.Item(e.Index).Tag
         ' ItemCheck fires before the state changes, so NewValue holds the new state. The flag is
         ' mirrored into FtpFiles so checks survive a refill from the collection.
-        MyDevices.SelectedDevice.FtpFiles.Item(strKey).Checked = (e.NewValue <> 0)
+        MyDevices.SelectedDevice.FtpFiles.Item(strKey).Checked = (e.NewValue <> CheckState.Unchecked)
     End Sub
 
     ''' <summary>
