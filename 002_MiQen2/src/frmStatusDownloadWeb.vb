@@ -29,7 +29,7 @@ Public Class frmStatusDownloadWeb
 
     Private Sub frmStatusDownloadWeb_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case Action
-            Case 0
+            Case AppType.Posodobitve
                 Me.Cursor = Cursors.Default
                 Me.ShowInTaskbar = True
                 lblStatus1.Text = ResLang.GetString("Res10_MDI_5_FileSize")
