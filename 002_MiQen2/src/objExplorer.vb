@@ -412,8 +412,8 @@ Public Class objExplorer
     End Function
 
     Private Sub ReceiveCallback(ByVal ar As IAsyncResult)
-        Dim u As Net.Sockets.UdpClient = CType(CType(ar.AsyncState, StateObject).Client, Net.Sockets.UdpClient)
-        Dim e As Net.IPEndPoint = CType(CType(ar.AsyncState, StateObject).EndPoint, Net.IPEndPoint)
+        Dim u As Net.Sockets.UdpClient = CType(ar.AsyncState, StateObject).Client
+        Dim e As Net.IPEndPoint = CType(ar.AsyncState, StateObject).EndPoint
         Dim s As New StateObject(u, e)
         Try
             Dim ReceiveBytes() As Byte = u.EndReceive(ar, e)
