@@ -325,7 +325,7 @@ Public Class objExplorer
         Dim UdpClient As New Net.Sockets.UdpClient
         Dim randState As New StateObject(UdpClient, New Net.IPEndPoint(Net.IPAddress.Any, 0))
 
-        Dim SendBytes As Byte() = Unicode2BitArray(Chr(0) & Chr(0) & Chr(0) & ChrW(Val(26)))
+        Dim SendBytes As Byte() = Unicode2BitArray(Chr(0) & Chr(0) & Chr(0) & ChrW(26))
         ResponseStatus = 0 : ResponseMac = ""
         UdpClient.Send(SendBytes, SendBytes.Length, UDPremote)
         ' The first Send binds the client to a local port, which BeginReceive needs. The second
@@ -353,7 +353,7 @@ Public Class objExplorer
         Dim cmds(2) As String
         ' The header is three zero characters, command 28, then the six MAC bytes that name the
         ' target device.
-        Dim header = Chr(0) & Chr(0) & Chr(0) & ChrW(Val(28)) & CodeMAC(MAC)
+        Dim header = Chr(0) & Chr(0) & Chr(0) & ChrW(28) & CodeMAC(MAC)
 
         If DHCP Then newIpAddress = "0.0.0.0"
         Dim newIpAddressBA = "" : Dim newIpAddressTemp = newIpAddress
@@ -382,7 +382,7 @@ Public Class objExplorer
             frmNaprave.Bar1.Refresh() : Threading.Thread.Sleep(250)
         Next
         If Not DHCP Then RemoteIpEndPoint = New Net.IPEndPoint(Net.IPAddress.Parse(newIpAddress), 33333)
-        SendBytes = Unicode2BitArray(Chr(0) & Chr(0) & Chr(0) & ChrW(Val(26)))
+        SendBytes = Unicode2BitArray(Chr(0) & Chr(0) & Chr(0) & ChrW(26))
         Dim randState As New StateObject(UdpClient, New Net.IPEndPoint(Net.IPAddress.Parse(newIpAddress), 0))
         UdpClient.Send(SendBytes, SendBytes.Length, RemoteIpEndPoint)
         UdpClient.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), randState)
