@@ -225,8 +225,7 @@ Public Class objBreakPoint
     ''' </summary>
     Property ValueX As String
         Get
-            Dim attrValue = CSng(MySettings.Proc100.GetProc2Value(OutputParam, ProcentX, "", 0, True))
-            Return FixnaPredpona(attrValue, Exponent, "", "", True)
+            Return FixnaPredpona(CSng(MySettings.Proc100.GetProc2Value(OutputParam, ProcentX, "", 0, True)), Exponent, "", "", True)
         End Get
         Set(value As String)
             value = CSng(FixnaPredpona(value, -Exponent, "", "", False))
@@ -236,8 +235,7 @@ Public Class objBreakPoint
 
     Property ValueY As String
         Get
-            Dim attrValue = CSng(MySettings.Proc100.GetProc2Value(0, ProcentY, ScaleY, 0, True))
-            Return FixnaPredpona(attrValue, -1, "", "", True)
+            Return FixnaPredpona(CSng(MySettings.Proc100.GetProc2Value(0, ProcentY, ScaleY, 0, True)), -1, "", "", True)
         End Get
         Set(value As String)
             ProcentY = CSng(MySettings.Proc100.GetValue2Proc(0, value, ScaleY))
