@@ -225,9 +225,7 @@ Public Class objMyDevices
     ''' Inverse of Date2UnixDate. For example, 86,400,000 gives 1970-01-02 00:00.
     ''' </summary>
     Private Function UnixDate2Date(ByVal UnixDate As Long) As DateTime
-        Dim dtDateTime As New DateTime(1970, 1, 1, 0, 0, 0, 0)
-
-        Return dtDateTime.AddMilliseconds(UnixDate)
+        Return New DateTime(1970, 1, 1, 0, 0, 0, 0).AddMilliseconds(UnixDate)
     End Function
 
 End Class
