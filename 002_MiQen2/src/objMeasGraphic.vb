@@ -567,8 +567,6 @@ Public Class objMeasGraphic
     ''' </summary>
     Private Function ConvertAmplitude(ByVal Amplitude As Single, ByVal ParamCode As Short) As Single
 
-        Dim P100_Type As String = MySMA.Measurements(ParamCode).P100_Type
-
         Return MyMeasurements.MeasSett.Proc100.GetValue2Proc(0, Amplitude, MySMA.Measurements(ParamCode).P100_Type)
 
     End Function
