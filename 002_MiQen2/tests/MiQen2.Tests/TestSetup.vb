@@ -21,10 +21,6 @@ Public Module TestSetup
         Loaded = True
     End Sub
 
-    ''' <summary>
-    ''' The main window shown as Startup shows it (its Load reads the links and favourites and opens
-    ''' the child windows).
-    ''' </summary>
     ' The repository: up from the test assembly to the folder holding 002_MiQen2.
     Public Function RepoFolder() As String
         Dim Dir As New IO.DirectoryInfo(IO.Path.GetDirectoryName(GetType(TestSetup).Assembly.Location))
@@ -105,6 +101,10 @@ Public Module TestSetup
         Listener.Stop()
     End Function
 
+    ''' <summary>
+    ''' The main window shown as Startup shows it (its Load reads the links and favourites and opens
+    ''' the child windows).
+    ''' </summary>
     Public Sub ShowMainForm()
         LoadOnce()
         If MiQen2.My.MyProject.Forms.MDIForm1.Visible Then Exit Sub
