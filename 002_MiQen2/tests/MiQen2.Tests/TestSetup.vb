@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The program's start-up as MyApplication_Startup runs it, once for all test classes: the loads
-''' add to MySMA and throw on a second run.
+''' add to MySMA and throw on a second run. The main window is then shown as Startup shows it,
+''' before any file or child window is opened.
 ''' </summary>
 Public Module TestSetup
     Private Loaded As Boolean
@@ -19,6 +20,7 @@ Public Module TestSetup
         MyOptions.ReadRegister()
         AddHandler Application.ThreadException, AddressOf MiQen2.My.MyApplication.Application_ThreadException
         Loaded = True
+        ShowMainForm()
     End Sub
 
     ' The repository: up from the test assembly to the folder holding 002_MiQen2.
