@@ -280,7 +280,7 @@ Module Errors
         MDIForm1.Cursor = Cursors.Default
         ' Source is shown in square brackets between the two resource texts, so the user sees
         ' which settings were affected.
-        MsgSettingsNotSaved = MsgBox(ResLang.GetString("Res99_02_Err_File_13") & vbCr & vbCr & "[" & Source & "]" & vbCr & vbCr & ResLang.GetString("Res99_02_Err_File_14"), MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo Or MsgBoxStyle.Information, MyApp.Name) 'Datoteka nastavitev ni vsebovala pričakovanih med všlebovanih podatkov. Program vsebin ni mogel pretvoriti v veljavne vrednosti. Del vsebine datoteke manjkajo ali so napačne. OK -> nadaljujem, Cancel -> končam program
+        MsgSettingsNotSaved = MsgBox(ResLang.GetString("Res99_02_Err_File_13") & vbCr & vbCr & "[" & Source & "]" & vbCr & vbCr & ResLang.GetString("Res99_02_Err_File_14"), MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo Or MsgBoxStyle.Information, MyApp.Name)
     End Function
 
     ''' <summary>

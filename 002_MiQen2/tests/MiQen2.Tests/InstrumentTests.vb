@@ -15,6 +15,8 @@ Public Class InstrumentTests
     ''' <summary>While set, message boxes are confirmed (OK) and the save dialog saves to it.</summary>
     Private SaveAs As String = ""
     Private ReadOnly Messages As New List(Of String)
+    ''' <summary>While set, message boxes are answered No instead of closed.</summary>
+    Private AnswerNo As Boolean
 
     ''' <summary>
     ''' The program's default form instances (MDIForm1, frmGeslo, ...).
@@ -74,7 +76,7 @@ Public Class InstrumentTests
                 ' Mono's message box draws its text itself and keeps it in a private field.
                 Dim TextField = F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Messages.Add(If(TextField Is Nothing, F.Text, CStr(TextField.GetValue(F))))
-                F.Close()
+                If AnswerNo Then F.Controls.OfType(Of Button).First(Function(B) B.Text = "No").PerformClick() Else F.Close()
             End If
         Next
     End Sub
@@ -229,6 +231,28 @@ Public Class InstrumentTests
         Assert.Equal("230", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
         Assert.Equal("Stand-in instrument", Trim(MySettings.Settings("S_Desc5").Text))
         Assert.Empty(Messages)
+    End Sub
+
+    ''' <summary>
+    ''' Read settings over unsaved edits asks whether to go on without them; No keeps them and
+    ''' reads nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub ReadingAgainOverUnsavedEditsAsksAndNoKeepsThem()
+        Connect()
+        Refresh("ReadSettings")
+        MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec = 400
+        Dim Source As String = Forms.frmNastavitve.lblSettInfo.Text
+        AnswerNo = True
+
+        Refresh("ReadSettings")
+
+        Dim Asked As String = Assert.Single(Messages)
+        Assert.Contains("changes that are not saved", Asked)
+        Assert.Contains("[" & Source & "]", Asked)
+        Assert.EndsWith("Continue without these changes? (No keeps them.)", Asked)
+        Assert.Equal("400", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
+        Assert.Equal(Source, Forms.frmNastavitve.lblSettInfo.Text)
     End Sub
 
     ''' <summary>
