@@ -167,6 +167,7 @@ class Display:
 
 # ----------------------------------------------------------------------------- memory parts
 PART_TYPE = {1: 1, 2: 1, 3: 1, 4: 1, 5: 2, 6: 3, 8: 4}   # part number -> 1 recorder, 2 alarms, 3 anomalies, 4 quality
+DIVISION_REG = {1: 0, 2: 1, 6: 2, 8: 3, 5: 4}           # part number -> register of the memory division M_Div
 
 
 def stamp7(t, flag=False):
@@ -370,7 +371,7 @@ class Instrument:
                 size, interval = 10, 0
             else:
                 size, interval = 164, 10080
-            part = Part(n, ptype, nrec[ptype], size, interval)
+            part = Part(n, ptype, self.division_blocks(n) * (self.block_size() // size) or nrec[ptype], size, interval)
             self.parts[n] = part
             rnd = random.Random(n)
             if ptype == 1:                         # 7 days at 15 minutes, values in % of nominal * 100
@@ -400,6 +401,22 @@ class Instrument:
                     period, year = self.quality_values(rnd)
                     part.append(head.ljust(10) + period.ljust(size // 2 - 10, b'\0') + head + year.ljust(size // 2 - 10, b'\0'))
                 self.running_report(now, size)
+
+    def block_size(self):
+        return self.reg_of('I_Blocks', 0) or 512
+
+    def division_blocks(self, n):
+        """Blocks of part n in the memory division M_Div (A, B, anomalies, quality reports, alarms),
+        which the parts' records fill whole records to a block; 0 where it has none."""
+        s, i = self.setting('M_Div'), DIVISION_REG.get(n)
+        return self.regs.get(int(s['Start']) + i, 0) if s and i is not None else 0
+
+    def memory_size(self):
+        """Memory size in kB: the blocks of the division, else the parts' bytes."""
+        s = self.setting('M_Div')
+        if s:
+            return sum(self.regs.get(int(s['Start']) + i, 0) for i in range(int(s['Len']))) * self.block_size() // 1024
+        return sum(len(p.data) for p in self.parts.values()) // 1024
 
     @staticmethod
     def quality_values(rnd):
@@ -497,12 +514,14 @@ class Instrument:
         s = self.setting('Roll')
         if s:
             d[int(s['Start'])] = lambda: sum(1 << (n - 1) for n, p in self.parts.items() if p.roll)
-        s = self.setting('Memo_Size')
-        if s:
-            d[int(s['Start'])] = lambda: sum(len(p.data) for p in self.parts.values()) // 1024
-        s = self.setting('Block_Size')
-        if s:
-            self.regs[int(s['Start'])] = 512
+        for key in ('Memo_Size', 'M_Memory'):
+            s = self.setting(key)
+            if s:
+                d[int(s['Start'])] = self.memory_size
+        for key in ('Block_Size', 'I_Blocks'):
+            s = self.setting(key)
+            if s:
+                self.regs[int(s['Start'])] = self.block_size()
         s = self.setting('ReadingDate')
         if s:
             t = self.now() - datetime.timedelta(days=30)
@@ -566,6 +585,14 @@ class Instrument:
                     p.format()
                     log('part %d formatted' % n)
             self.regs[g['Memory_Clear']] = 0
+        s = self.setting('M_Div')
+        if s and reg < int(s['Start']) + int(s['Len']) and int(s['Start']) < end:
+            for n, p in self.parts.items():      # a new division re-divides the memory, erasing the parts it resizes
+                records = self.division_blocks(n) * (self.block_size() // p.rec_size)
+                if records and records != p.records:
+                    p.records, p.data = records, bytearray(records * p.rec_size)
+                    p.format()
+                    log('part %d now %d records' % (n, records))
         for n, p in self.parts.items():          # used-record counters are cleared by an official reading
             s = self.setting('Used%d' % n)
             if s and reg <= int(s['Start']) < end and values == [0] * len(values):

@@ -61,7 +61,8 @@
 --       40401        recorder A parameter count (0..4); 40402 recorder A time flag;
 --       40403-40410  recorder A parameters 1..4: parameter, function
 --       40411        recorder B parameter count (0); 40412 recorder B time flag
---       40421        memory size (kB); 40422 blocks per kB; 40423-40427 memory division A, B, -, -, alarms
+--       40421        memory size (kB); 40422 block size (bytes); 40423-40427 memory division in blocks:
+--                    A, B, then (without parts C and D) anomalies and quality reports, then alarms
 --       40501        save command: 1 save, 4 restart communication   (device SaveCommandReg)
 --       40502        memory format: bit n-1 formats part n           (gama Memory_Clear)
 --       40601        quality standard (1 EN 50160; 0 none, no reports are kept); 40602 quality period (weeks);
@@ -391,6 +392,8 @@ INSERT INTO SimulationSettings VALUES ('MX', 15, 'Q_Connect', '0000');
 INSERT INTO SimulationSettings VALUES ('MX', 10, 'A_Flag', '0001');
 INSERT INTO SimulationSettings VALUES ('MX', 11, 'A_Alarm1', '000100402EE0');
 INSERT INTO SimulationSettings VALUES ('MX', 12, 'A_Alarm2', '000400400FA0');
+INSERT INTO SimulationSettings VALUES ('MX', 19, 'I_Blocks', '0200');
+INSERT INTO SimulationSettings VALUES ('MX', 20, 'M_Div', '00600000000400140040');
 
 -- Measurement pages per MeasPage (TypeIdent); Page names must be pages of the options.
 CREATE TABLE MeasurementsPages (TypeIdent TEXT, Page TEXT, "Index" INTEGER, Cols INTEGER,

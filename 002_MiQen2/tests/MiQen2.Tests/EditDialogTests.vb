@@ -10,6 +10,7 @@ Public Class EditDialogTests
     Implements IDisposable
 
     Private ReadOnly Speeds() As String = xb_Deklaracije.CommSpeeds
+    Private Instrument As Process
 
     ''' <summary>
     ''' The shipped MX350 settings, opened as File › Open reads a .msf holding these registers:
@@ -27,6 +28,17 @@ Public Class EditDialogTests
         MiQen2.My.MyProject.Forms.frmNastavitve.Grid1.Rows.Clear()
         xb_Deklaracije.CommSpeeds = Speeds
         BrFlag = 0
+        If Instrument IsNot Nothing AndAlso Not Instrument.HasExited Then Instrument.Kill()
+    End Sub
+
+    ''' <summary>
+    ''' The settings of the instrument stand-in, read as File › Read settings reads them.
+    ''' </summary>
+    Private Sub ReadFromInstrument()
+        Instrument = StartInstrument()
+        LastPasswordTime = Date.MinValue
+        RefreshCommunication("ReadSettings", False)
+        Assert.Equal("MX350", MySettings.Info.DeviceTypeOM)
     End Sub
 
     ''' <summary>
@@ -166,6 +178,53 @@ Public Class EditDialogTests
         Assert.Equal("10.0.0.7", Text)
         ' Taken over by Load, so the next opening from the device search assigns by MAC.
         Assert.Equal("", Dialog.SettKey)
+    End Sub
+
+#End Region
+
+#Region "Settings edit dialogs over the instrument"
+
+    <Fact>
+    Public Sub EditDateTimeWritesTheEnteredDateAndTime()
+        ReadFromInstrument()
+        Dim Sett = MySettings.Settings("S_DateTime")
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditDateTime
+        Dim Shown As Boolean
+
+        EditInGrid("S_DateTime", Dialog, Sub()
+                                             ' As read, the clock is left as it is.
+                                             Shown = Dialog.Option1.Checked
+                                             Dialog.Option2.Checked = True
+                                             Dialog.Date1.Value = New Date(2026, 3, 5)
+                                             Dialog.Time1.Value = New Date(2026, 1, 1, 8, 9, 10)
+                                             Dialog.OK_Button.PerformClick()
+                                         End Sub)
+
+        Assert.True(Shown)
+        ' T9 time (seconds; minutes and hours), then T10 date (day and month; year).
+        Assert.Equal("0010 0908 0503 2026", String.Join(" ", Sett.Reg("1").New_ValueHex, Sett.Reg("2").New_ValueHex, Sett.Reg("3").New_ValueHex, Sett.Reg("4").New_ValueDec))
+    End Sub
+
+    ''' <summary>
+    ''' The instrument's division (blocks of 512 bytes): A 96, B 0, anomalies 4, quality reports
+    ''' 20, alarms 64; the first two and the alarms share the 80 kB left of its 92 kB.
+    ''' </summary>
+    <Fact>
+    Public Sub EditMemoryDivisionShowsTheInstrumentsDivisionAndWritesANewOne()
+        ReadFromInstrument()
+        Dim Sett = MySettings.Settings("M_Div")
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditMemoryDivision
+        Dim Shown As String = ""
+
+        EditInGrid("M_Div", Dialog, Sub()
+                                        Shown = Dialog.lblMemorySize.Text & ": " & String.Join(" ", Dialog.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells(1).Value & "%/" & R.Cells(2).Value))
+                                        ' Recorder A's share, the spinner's first place; B takes the rest.
+                                        Dialog.UpDown1.Value = 50
+                                        Dialog.OK_Button.PerformClick()
+                                    End Sub)
+
+        Assert.Equal("80 kB: 60%/96 0%/0 40%/64", Shown)
+        Assert.Equal({"80", "16", "4", "20", "64"}, Enumerable.Range(1, 5).Select(Function(i) CStr(Sett.Reg(CStr(i)).New_ValueDec)).ToArray())
     End Sub
 
 #End Region
