@@ -43,7 +43,7 @@
 --       40023        analogue output 1 parameter; 40024-40031 analogue output 1: signal, break points + 1, 3 x (X%, Y%) * 100
 --       40032        analogue input 2 kind (1 mA, 2 V, 3 resistance); 40033-40038 analogue input 2:
 --                    range, unit text (2 regs), exponent, min * 100, max * 100
---       40039        analogue pointer type; 40040-40043 analogue pointer: parameter, zero, max, min (% * 100)
+--       40039        analogue pointer type (1, 2 normal; 3, 4 bipolar); 40040-40043 analogue pointer: parameter, zero, max, min (% * 100)
 --       40101-40105  port 1: address, baud index, stop bits, parity, data bits   (gama Comm_Reg(1), Comm_Type 2)
 --       40111-40115  port 2: the same                                             (gama Comm_Reg(2))
 --       40121-40122  IP address (2 regs, one byte each); 40123 IP port
@@ -134,6 +134,7 @@ INSERT INTO SettTree VALUES ('MX', 13, 'Quality', 'Type', NULL, NULL);
 -- have the row; Meas, Minfo, Memo pick the rows for live measurements, memory info and the
 -- settings stored with a memory reading. EditCnt picks the editor (Combo/Text inline, others
 -- through Obrazec.ShowEditForm). DwldType 6 writes each register (FC6), 16 the block (FC16).
+-- For a Combo row Max is the mask of the values its list offers (bit n set: value n).
 CREATE TABLE Sett_MX ("Index" INTEGER, Key TEXT, GroupKey TEXT, Start INTEGER, Len INTEGER,
   DecReg TEXT, DecText TEXT, Refresh BIT, Visible BIT, EditCnt TEXT, Min REAL, Max REAL,
   DecMest INTEGER, Dwld BIT, DwldType INTEGER, File BIT, LockMID BIT, Action1 TEXT,
@@ -144,7 +145,7 @@ INSERT INTO Sett_MX VALUES (1, 'I_SerNo', 'Type', 30005, 4, 'Str', 'Text', 0, 1,
 INSERT INTO Sett_MX VALUES (2, 'I_SoftVer', 'Type', 30009, 1, 'Int', 'SoftVer', 0, 1, NULL, 0, 0, 0, 0, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 1, 0, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (3, 'I_HardVer', 'Type', 30010, 1, 'Int', 'SoftVer', 0, 1, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 1, 0, 0, 0, 0, 0, 0, 1, 1);
 -- connection (values that Proc100 scales percentages with)
-INSERT INTO Sett_MX VALUES (10, 'C_Connect', 'Connect', 40001, 1, 'Int', 'cbx_Connect', 0, 1, 'Combo', 1, 5, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 1, 0, 0, 1, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (10, 'C_Connect', 'Connect', 40001, 1, 'Int', 'cbx_Connect', 0, 1, 'Combo', 1, 62, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 1, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (11, 'C_V_Prim', 'Connect', 40002, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 65000, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (12, 'C_V_Sec', 'Connect', 40003, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 500, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (13, 'C_A_Prim', 'Connect', 40004, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 65000, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
@@ -160,7 +161,7 @@ INSERT INTO Sett_MX VALUES (22, 'O_An1_Par', 'IOmodule_01', 40023, 1, 'Int', 'Ou
 INSERT INTO Sett_MX VALUES (23, 'O_An1_BP', 'IOmodule_01', 40024, 8, 'Int', 'AnOut_BP', 0, 1, 'S_AnOut', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 2, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (24, 'O_Ain2_Type', 'IOmodule_02', 40032, 1, 'Int', 'cbx_AnInType', 0, 1, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 2, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (25, 'O_Ain2_Fun', 'IOmodule_02', 40033, 6, 'Int', 'AnInput', 0, 1, 'S_AnIn', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 2, 1, 0, 0, 0, 0, 0, 0, 1);
-INSERT INTO Sett_MX VALUES (26, 'O_AP1_Type', 'Display', 40039, 1, 'Int', 'cbx_APType', 0, 1, 'Combo', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 2, 1, 0, 0, 0, 0, 0, 0, 1);
+INSERT INTO Sett_MX VALUES (26, 'O_AP1_Type', 'Display', 40039, 1, 'Int', 'cbx_APType', 0, 1, 'Combo', 0, 10, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 2, 1, 0, 0, 0, 0, 0, 0, 1);
 INSERT INTO Sett_MX VALUES (27, 'O_AP1', 'Display', 40040, 4, 'Int', 'AnPointer', 0, 1, 'S_AnPnt', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 2, 1, 0, 0, 0, 0, 0, 0, 1);
 -- communication
 INSERT INTO Sett_MX VALUES (30, 'I_Comm', 'Comm', 40101, 5, 'Int', 'Comm7', 0, 1, 'S_Comm', 0, 255, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 3, 1, 1, 0, 0, 0, 0, 0, 1);
@@ -199,12 +200,12 @@ INSERT INTO Sett_MX VALUES (98, 'M_Memory', 'Memory', 40421, 1, 'Int', 'Reg', 0,
 INSERT INTO Sett_MX VALUES (99, 'I_Blocks', 'Memory', 40422, 1, 'Int', 'Reg', 0, 0, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (100, 'M_Div', 'Memory', 40423, 5, 'Int', 'MemDiv7', 0, 1, 'S_MemDiv', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 1, 0, 0, 0, 1, 1);
 -- power quality
-INSERT INTO Sett_MX VALUES (110, 'Q_Standard', 'Quality', 40601, 1, 'Int', 'cbx_Qstandard', 0, 1, 'Combo', 1, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (110, 'Q_Standard', 'Quality', 40601, 1, 'Int', 'cbx_Qstandard', 0, 1, 'Combo', 1, 2, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (111, 'Q_Period', 'Quality', 40602, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 52, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (112, 'Q_Frequency', 'Quality', 40603, 1, 'Int', 'cbx_Qfreq', 0, 1, 'Combo', 0, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (112, 'Q_Frequency', 'Quality', 40603, 1, 'Int', 'cbx_Qfreq', 0, 1, 'Combo', 0, 3, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (113, 'Q_Voltage', 'Quality', 40604, 1, 'Int', 'Reg', 0, 1, 'Text', 50, 1000, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (114, 'Q_Connect', 'Quality', 40605, 1, 'Int', 'cbx_QConnV', 0, 1, 'Combo', 0, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 1, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (115, 'Q_System', 'Quality', 40606, 1, 'Int', 'cbx_Qsyst', 0, 1, 'Combo', 0, 3, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (114, 'Q_Connect', 'Quality', 40605, 1, 'Int', 'cbx_QConnV', 0, 1, 'Combo', 0, 3, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 1, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (115, 'Q_System', 'Quality', 40606, 1, 'Int', 'cbx_Qsyst', 0, 1, 'Combo', 0, 15, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (116, 'Q_Frek_Kak1', 'Quality', 40607, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (117, 'Q_Volt_Kak1', 'Quality', 40609, 2, 'Int', 'Q_Quality', 0, 1, 'S_Txt+', 0, 100, 2, 1, 6, 1, 0, NULL, 'True', NULL, NULL, 9, 1, 0, 0, 0, 0, 0, 1, 1);
 -- memory info (read before a memory download; group MemoryInfo, Minfo)
@@ -319,8 +320,8 @@ INSERT INTO ComboSettings VALUES (15, 2, 1, 'cbx_AnInVolt', 0, 'AnInVolt_10V');
 INSERT INTO ComboSettings VALUES (15, 2, 2, 'cbx_AnInVolt', 1, 'AnInVolt_1V');
 INSERT INTO ComboSettings VALUES (15, 3, 1, 'cbx_AnInRT', 0, 'AnInRT_PT100');
 INSERT INTO ComboSettings VALUES (15, 3, 2, 'cbx_AnInRT', 1, 'AnInRT_PT1000');
-INSERT INTO ComboSettings VALUES (16, 0, 1, 'cbx_APType', 0, 'APType_Normal');
-INSERT INTO ComboSettings VALUES (16, 0, 2, 'cbx_APType', 1, 'APType_Bipolar');
+INSERT INTO ComboSettings VALUES (16, 0, 1, 'cbx_APType', 1, 'APType_Normal');
+INSERT INTO ComboSettings VALUES (16, 0, 2, 'cbx_APType', 3, 'APType_Bipolar');
 INSERT INTO ComboSettings VALUES (17, 0, 1, 'cbx_Qstandard', 1, 'Qstandard_EN50160');
 INSERT INTO ComboSettings VALUES (17, 1, 1, 'cbx_Qfreq', 0, 'Qfreq_50Hz');
 INSERT INTO ComboSettings VALUES (17, 1, 2, 'cbx_Qfreq', 1, 'Qfreq_60Hz');
@@ -392,6 +393,9 @@ INSERT INTO SimulationSettings VALUES ('MX', 15, 'Q_Connect', '0000');
 INSERT INTO SimulationSettings VALUES ('MX', 10, 'A_Flag', '0001');
 INSERT INTO SimulationSettings VALUES ('MX', 11, 'A_Alarm1', '000100402EE0');
 INSERT INTO SimulationSettings VALUES ('MX', 12, 'A_Alarm2', '000400400FA0');
+INSERT INTO SimulationSettings VALUES ('MX', 16, 'O_Ain2_Type', '0001');
+INSERT INTO SimulationSettings VALUES ('MX', 17, 'O_AP1_Type', '0001');
+INSERT INTO SimulationSettings VALUES ('MX', 18, 'O_AP1', '0001000027100000');
 INSERT INTO SimulationSettings VALUES ('MX', 19, 'I_Blocks', '0200');
 INSERT INTO SimulationSettings VALUES ('MX', 20, 'M_Div', '00600000000400140040');
 

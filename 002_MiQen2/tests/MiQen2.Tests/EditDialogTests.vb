@@ -227,6 +227,34 @@ Public Class EditDialogTests
         Assert.Equal({"80", "16", "4", "20", "64"}, Enumerable.Range(1, 5).Select(Function(i) CStr(Sett.Reg(CStr(i)).New_ValueDec)).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub ConnectionListOffersTheFiveConnectionsWithTheInstrumentsOwnSelected()
+        ReadFromInstrument()
+
+        With MiQen2.My.MyProject.Forms.frmNastavitve
+            .SettingGridLoad("Connect")
+            .Grid1.CurrentCell = .Grid1.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Tag) = "C_Connect").Cells(1)
+
+            Assert.Equal(CType(MySMA.ComboSettings("cbx_Connect"), Dictionary(Of String, ComboItem)).Values.Select(Function(Item) Item.Text), .EditCmb.Items.Cast(Of ComboItem).Select(Function(Item) Item.Text))
+            Assert.Equal("5", CStr(CType(.EditCmb.SelectedItem, ComboItem).Key))
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub EditAnalogueInputListsTheSensorsOfTheInputsType()
+        ReadFromInstrument()
+        Dim Dialog = MiQen2.My.MyProject.Forms.EditAnalogueInput
+        Dim Sensors As String() = Nothing
+
+        EditInGrid("O_Ain2_Fun", Dialog, Sub()
+                                             Sensors = Dialog.cmbSenzor.Items.Cast(Of ComboItem).Select(Function(Item) Item.Text).ToArray()
+                                             Dialog.Cancel_Button.PerformClick()
+                                         End Sub)
+
+        ' The instrument's input 2 measures current.
+        Assert.Equal(CType(MySMA.ComboSettings("cbx_AnInCur"), Dictionary(Of String, ComboItem)).Values.Select(Function(Item) Item.Text), Sensors)
+    End Sub
+
 #End Region
 
 #Region "Memory read, groups"
