@@ -38,8 +38,9 @@ Public Class EditAnalogueInput
 
     Private Sub EditAnalogueInput_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         On Error Resume Next
-        ' The chart sits below the 283-pixel client area until the form is activated, so it is not
-        ' shown while values and labels are loaded.
+        ' The chart sits below the 283-pixel client area until the form is activated (or shown,
+        ' where Mono raises no Activated for a dialog), so it is not shown while values and labels
+        ' are loaded.
         Chart1.Top = 500
         LoadResStrings(Me)
         ' Fields are made visible before the values are loaded, because selecting the stored
@@ -48,7 +49,7 @@ Public Class EditAnalogueInput
         VidnostGradnikov(True)
         PrenosVrednosti()
     End Sub
-    Private Sub EditAnalogueInput_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub EditAnalogueInput_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
         Application.DoEvents()
         Chart1.Top = 80
     End Sub

@@ -38,11 +38,13 @@ Public Class EditAnalogueOutput
     Private Sub EditAnalogueOutput_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadResStrings(Me)
         ' Top 500 is below the 325-pixel client area, which keeps the chart out of view while Load
-        ' fills it. Activated moves it back.
+        ' fills it. Activated moves it back, or Shown, where Mono raises no Activated for a dialog.
         Chart1.Top = 500
+        ' Mono draws no cell text in rows lower than 19 pixels.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Grid1.RowTemplate.Height = 19
         PrenosVrednosti()
     End Sub
-    Private Sub EditAnalogueOutput_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
+    Private Sub EditAnalogueOutput_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated, Me.Shown
         System.Windows.Forms.Application.DoEvents()
         Chart1.Top = 80
     End Sub

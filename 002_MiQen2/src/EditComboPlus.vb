@@ -42,6 +42,8 @@ Public Class EditComboPlus
         ' Runs first, so the per-setting label texts set in PrenosVrednosti are the last ones
         ' written.
         LoadResStrings(Me)
+        ' Mono draws a right-aligned NumericUpDown's text under its buttons.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then UpDown1.TextAlign = HorizontalAlignment.Left
         PrenosVrednosti()
 
     End Sub

@@ -11,6 +11,8 @@ Public Class EditMaxDemand
 
     Private Sub EditMaxDemand_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadResStrings(Me)
+        ' Mono draws a right-aligned NumericUpDown's text under its buttons.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then UpDown1.TextAlign = HorizontalAlignment.Left : UpDown2.TextAlign = HorizontalAlignment.Left
         PrenosVrednosti()
     End Sub
 

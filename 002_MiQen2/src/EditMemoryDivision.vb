@@ -39,10 +39,11 @@ Public Class EditMemoryDivision
         PrenosVrednosti()
     End Sub
 
-    Private Sub EditMemoryDivision_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub EditMemoryDivision_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         Application.DoEvents()
         ' GridChartIni parks the chart at Top 500, below the 303-pixel client area, while its
-        ' points are rebuilt; it is shown again here.
+        ' points are rebuilt; it is shown again here, also on Shown, as Mono raises no Activated for
+        ' a dialog.
         Me.Chart1.Top = 175
     End Sub
 

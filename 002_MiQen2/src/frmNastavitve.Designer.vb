@@ -452,7 +452,6 @@ Partial Class frmNastavitve
         Me.EditCmb.BackColor = System.Drawing.SystemColors.Window
         Me.EditCmb.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.EditCmb.FormattingEnabled = True
-        Me.EditCmb.ItemHeight = 13
         Me.EditCmb.Location = New System.Drawing.Point(-1, -2)
         Me.EditCmb.Name = "EditCmb"
         Me.EditCmb.Size = New System.Drawing.Size(149, 21)
@@ -475,7 +474,6 @@ Partial Class frmNastavitve
         Me.EditCmbText.BackColor = System.Drawing.SystemColors.Window
         Me.EditCmbText.DropDownWidth = 149
         Me.EditCmbText.FormattingEnabled = True
-        Me.EditCmbText.ItemHeight = 13
         Me.EditCmbText.Location = New System.Drawing.Point(-1, -2)
         Me.EditCmbText.Name = "EditCmbText"
         Me.EditCmbText.Size = New System.Drawing.Size(149, 21)

@@ -278,6 +278,15 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
     public class DataPointCollection : Collection<DataPoint>
     {
+        readonly Series series;
+        internal DataPointCollection(Series series) { this.series = series; }
+
+        // As the framework's chart does, a change of the points redraws the chart.
+        protected override void InsertItem(int index, DataPoint item) { base.InsertItem(index, item); series.Owner?.Invalidate(); }
+        protected override void SetItem(int index, DataPoint item) { base.SetItem(index, item); series.Owner?.Invalidate(); }
+        protected override void RemoveItem(int index) { base.RemoveItem(index); series.Owner?.Invalidate(); }
+        protected override void ClearItems() { base.ClearItems(); series.Owner?.Invalidate(); }
+
         /// <summary>Adds a point with these Y values (none: Y = 0).</summary>
         public DataPoint Add(params double[] y)
         {
@@ -299,8 +308,8 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
     public class Series : DataPointCustomProperties
     {
-        public Series() { }
-        public Series(string name) { Name = name; }
+        public Series() { Points = new DataPointCollection(this); }
+        public Series(string name) : this() { Name = name; }
         public string ChartArea { get; set; } = "";
         public string Legend { get; set; } = "";
         public SeriesChartType ChartType { get; set; } = SeriesChartType.Column;
@@ -311,7 +320,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public string XValueMember { get; set; } = "";
         public string YValueMembers { get; set; } = "";
         public ChartValueType XValueType { get; set; }
-        public DataPointCollection Points { get; } = new DataPointCollection();
+        public DataPointCollection Points { get; }
 
         internal static double ToDouble(object v)
         {

@@ -255,6 +255,33 @@ Public Class EditDialogTests
         Assert.Equal(CType(MySMA.ComboSettings("cbx_AnInCur"), Dictionary(Of String, ComboItem)).Values.Select(Function(Item) Item.Text), Sensors)
     End Sub
 
+    ''' <summary>
+    ''' Each Load parks its chart below the client area; Mono raises no Activated for a dialog.
+    ''' </summary>
+    <Fact>
+    Public Sub ChartDialogsShowTheirChartWithinTheClientArea()
+        ReadFromInstrument()
+        ' New windows: under the test runner Mono raises no Shown again for a dialog that another
+        ' test closed before its Shown.
+        With MiQen2.My.MyProject.Forms
+            .EditAnalogueOutput = Nothing : .EditAnalogueInput = Nothing : .EditMemoryDivision = Nothing
+        End With
+        Dim ChartShown = Function(Key As String, Dialog As Form) As Boolean
+                             Dim Shown As Boolean
+                             ' Looked at once the dialog's own Shown handlers have run.
+                             Dim Look As EventHandler = Sub() Dialog.BeginInvoke(Sub()
+                                                                                    Shown = Dialog.ClientRectangle.Contains(Dialog.Controls("Chart1").Bounds)
+                                                                                    Dialog.CancelButton.PerformClick()
+                                                                                End Sub)
+                             AddHandler Dialog.Shown, Look
+                             EditInGrid(Key, Dialog, Sub() Return)
+                             RemoveHandler Dialog.Shown, Look
+                             Return Shown
+                         End Function
+
+        Assert.Equal({True, True, True}, {ChartShown("O_An1_BP", MiQen2.My.MyProject.Forms.EditAnalogueOutput), ChartShown("O_Ain2_Fun", MiQen2.My.MyProject.Forms.EditAnalogueInput), ChartShown("M_Div", MiQen2.My.MyProject.Forms.EditMemoryDivision)})
+    End Sub
+
 #End Region
 
 #Region "Memory read, groups"
