@@ -406,8 +406,8 @@ class Instrument:
         return self.reg_of('I_Blocks', 0) or 512
 
     def division_blocks(self, n):
-        """Blocks of part n in the memory division M_Div (A, B, anomalies, quality reports, alarms),
-        which the parts' records fill whole records to a block; 0 where it has none."""
+        """Blocks of part n in the memory division M_Div (A, B, anomalies, quality reports, alarms);
+        a part holds as many whole records as fit in a block. 0 where the division has none."""
         s, i = self.setting('M_Div'), DIVISION_REG.get(n)
         return self.regs.get(int(s['Start']) + i, 0) if s and i is not None else 0
 
