@@ -396,8 +396,8 @@ INSERT INTO SimulationSettings VALUES ('MX', 12, 'A_Alarm2', '000400400FA0');
 INSERT INTO SimulationSettings VALUES ('MX', 16, 'O_Ain2_Type', '0001');
 INSERT INTO SimulationSettings VALUES ('MX', 17, 'O_AP1_Type', '0001');
 INSERT INTO SimulationSettings VALUES ('MX', 18, 'O_AP1', '0001000027100000');
-INSERT INTO SimulationSettings VALUES ('MX', 19, 'I_Blocks', '0200');
-INSERT INTO SimulationSettings VALUES ('MX', 20, 'M_Div', '00600000000400140040');
+INSERT INTO SimulationSettings VALUES ('MX', 19, 'I_Blocks', '0100');
+INSERT INTO SimulationSettings VALUES ('MX', 20, 'M_Div', '002400000008003C0040');
 
 -- Measurement pages per MeasPage (TypeIdent); Page names must be pages of the options.
 CREATE TABLE MeasurementsPages (TypeIdent TEXT, Page TEXT, "Index" INTEGER, Cols INTEGER,

@@ -206,8 +206,8 @@ Public Class EditDialogTests
     End Sub
 
     ''' <summary>
-    ''' The instrument's division (blocks of 512 bytes): A 96, B 0, anomalies 4, quality reports
-    ''' 20, alarms 64; the first two and the alarms share the 80 kB left of its 92 kB.
+    ''' The instrument's division (blocks of 256 bytes): A 36, B 0, anomalies 8, quality reports
+    ''' 60, alarms 64; the first two and the alarms share the 25 kB left of its 42 kB.
     ''' </summary>
     <Fact>
     Public Sub EditMemoryDivisionShowsTheInstrumentsDivisionAndWritesANewOne()
@@ -219,12 +219,12 @@ Public Class EditDialogTests
         EditInGrid("M_Div", Dialog, Sub()
                                         Shown = Dialog.lblMemorySize.Text & ": " & String.Join(" ", Dialog.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells(1).Value & "%/" & R.Cells(2).Value))
                                         ' Recorder A's share, the spinner's first place; B takes the rest.
-                                        Dialog.UpDown1.Value = 50
+                                        Dialog.UpDown1.Value = 30
                                         Dialog.OK_Button.PerformClick()
                                     End Sub)
 
-        Assert.Equal("80 kB: 60%/96 0%/0 40%/64", Shown)
-        Assert.Equal({"80", "16", "4", "20", "64"}, Enumerable.Range(1, 5).Select(Function(i) CStr(Sett.Reg(CStr(i)).New_ValueDec)).ToArray())
+        Assert.Equal("25 kB: 36%/36 0%/0 64%/64", Shown)
+        Assert.Equal({"30", "6", "8", "60", "64"}, Enumerable.Range(1, 5).Select(Function(i) CStr(Sett.Reg(CStr(i)).New_ValueDec)).ToArray())
     End Sub
 
     <Fact>
