@@ -371,7 +371,7 @@ class Instrument:
                 size, interval = 10, 0
             else:
                 size, interval = 164, 10080
-            part = Part(n, ptype, self.division_blocks(n) * (self.block_size() // size) or nrec[ptype], size, interval)
+            part = Part(n, ptype, self.division_records(n, size) or nrec[ptype], size, interval)
             self.parts[n] = part
             rnd = random.Random(n)
             if ptype == 1:                         # 7 days at 15 minutes, values in % of nominal * 100
@@ -405,11 +405,12 @@ class Instrument:
     def block_size(self):
         return self.reg_of('I_Blocks', 0) or 512
 
-    def division_blocks(self, n):
-        """Blocks of part n in the memory division M_Div (A, B, anomalies, quality reports, alarms);
-        a part holds as many whole records as fit in a block. 0 where the division has none."""
+    def division_records(self, n, rec_size):
+        """Records of part n by the memory division M_Div (blocks of A, B, anomalies, quality
+        reports, alarms): as many whole records as fit in a block. 0 where the division has none."""
         s, i = self.setting('M_Div'), DIVISION_REG.get(n)
-        return self.regs.get(int(s['Start']) + i, 0) if s and i is not None else 0
+        blocks = self.regs.get(int(s['Start']) + i, 0) if s and i is not None else 0
+        return blocks * (self.block_size() // rec_size)
 
     def memory_size(self):
         """Memory size in kB: the blocks of the division, else the parts' bytes."""
@@ -588,7 +589,7 @@ class Instrument:
         s = self.setting('M_Div')
         if s and reg < int(s['Start']) + int(s['Len']) and int(s['Start']) < end:
             for n, p in self.parts.items():      # a new division re-divides the memory, erasing the parts it resizes
-                records = self.division_blocks(n) * (self.block_size() // p.rec_size)
+                records = self.division_records(n, p.rec_size)
                 if records and records != p.records:
                     p.records, p.data = records, bytearray(records * p.rec_size)
                     p.format()
