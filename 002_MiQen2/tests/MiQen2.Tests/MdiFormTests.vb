@@ -53,18 +53,12 @@ Public Class MdiFormTests
     End Sub
 
     ' Read settings from the Connection window brings the settings window to the front with its
-    ' menus unlocked. Mono raises a window's Activated only after its Deactivate, which comes only
-    ' while that window is both in front and the main window's active control; a test that worked in
-    ' a window behind leaves the two apart. Each window is first visited by its button, as a user
-    ' does, which puts them back in step.
+    ' menus unlocked.
     <Fact>
     Public Sub ReadSettingsUnlocksTheSettingsMenus()
         ShowMainForm()
         Using Instrument As Process = StartInstrument()
-            For Each Button As ToolStripItem In MDIForm1.ToolGeneral.Items
-                Button.PerformClick()
-            Next
-            MDIForm1.cmdDevices.PerformClick()
+            BringToFrontAsAUser(MDIForm1.cmdDevices)
             MDIForm1.mnuReadSettings.PerformClick()
             Instrument.Kill()
         End Using

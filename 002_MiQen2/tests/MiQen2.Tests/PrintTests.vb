@@ -15,12 +15,7 @@ Public Class PrintTests
         Dim Home As String = File.ReadLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = Environment.UserName)(5)
         Dim Start As Date = Now.AddSeconds(-1)
 
-        ' As a user brings the Analyses window to the front: under Mono a window opened behind
-        ' another raises no Activated, and the menus would still follow the window before.
-        For Each Button As ToolStripItem In MDIForm1.ToolGeneral.Items
-            Button.PerformClick()
-        Next
-        MDIForm1.cmdAnalyses.PerformClick()
+        BringToFrontAsAUser(MDIForm1.cmdAnalyses)
         MDIForm1.mnuPreview.PerformClick()
         Application.DoEvents()
         Assert.Same(MDIForm1, Preview.MdiParent)

@@ -113,4 +113,17 @@ Public Module TestSetup
         MiQen2.My.MyProject.Forms.MDIForm1.Show()
         Application.DoEvents()
     End Sub
+
+    ''' <summary>
+    ''' Each window visited by its toolbar button, as a user does, then the one of Button. Mono raises
+    ''' a window's Activated only after its Deactivate, which comes only while that window is both in
+    ''' front and the main window's active control; a test that worked in a window behind leaves the
+    ''' two apart, and the menus would still follow the window before. The visit puts them in step.
+    ''' </summary>
+    Public Sub BringToFrontAsAUser(ByVal Button As ToolStripItem)
+        For Each Item As ToolStripItem In MiQen2.My.MyProject.Forms.MDIForm1.ToolGeneral.Items
+            Item.PerformClick()
+        Next
+        Button.PerformClick()
+    End Sub
 End Module
