@@ -364,7 +364,7 @@ class Instrument:
                 continue
             if ptype == 1:
                 cnt = self.reg_of('M_Count_' + chr(64 + n), 0)
-                size, interval = 4 + 2 * cnt, 15
+                size, interval = 4 + 2 * cnt, self.reg_of('M_Time_' + chr(64 + n), 0) or 15
             elif ptype == 2:
                 size, interval = 6, 0
             elif ptype == 3:
@@ -374,7 +374,7 @@ class Instrument:
             part = Part(n, ptype, self.division_records(n, size) or nrec[ptype], size, interval)
             self.parts[n] = part
             rnd = random.Random(n)
-            if ptype == 1:                         # 7 days at 15 minutes, values in % of nominal * 100
+            if ptype == 1:                         # 7 days at its interval (M_Time), values in % of nominal * 100
                 t0 = (now - datetime.timedelta(days=7)).replace(minute=0, second=0, microsecond=0)
                 t = t0
                 while t <= now:
@@ -594,6 +594,10 @@ class Instrument:
                     p.records, p.data = records, bytearray(records * p.rec_size)
                     p.format()
                     log('part %d now %d records' % (n, records))
+        for n, p in self.parts.items():          # a new recorder interval applies to the records that follow
+            s = self.setting('M_Time_' + chr(64 + n))
+            if p.type == 1 and s and reg <= int(s['Start']) < end:
+                p.interval = self.regs[int(s['Start'])]
         for n, p in self.parts.items():          # used-record counters are cleared by an official reading
             s = self.setting('Used%d' % n)
             if s and reg <= int(s['Start']) < end and values == [0] * len(values):

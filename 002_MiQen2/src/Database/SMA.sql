@@ -58,9 +58,9 @@
 --       40303-40304  password level 1; 40305-40306 password level 2 (4 letters, "AAAA" = none)
 --       40350        alarm enable bits (bit n-1 = alarm n); 40351-40353 alarm 1, 40354-40356 alarm 2:
 --                    parameter, flags (bit 6 compare >, bit 7 function), limit in % * 100 (signed)
---       40401        recorder A parameter count (0..4); 40402 recorder A time flag;
+--       40401        recorder A parameter count (0..4); 40402 recorder A interval (min);
 --       40403-40410  recorder A parameters 1..4: parameter, function
---       40411        recorder B parameter count (0); 40412 recorder B time flag
+--       40411        recorder B parameter count (0); 40412 recorder B interval (min)
 --       40421        memory size (kB); 40422 block size (bytes); 40423-40427 memory division in blocks:
 --                    A, B, then (without parts C and D) anomalies and quality reports, then alarms
 --       40501        save command: 1 save, 4 restart communication   (device SaveCommandReg)
@@ -189,13 +189,13 @@ INSERT INTO Sett_MX VALUES (81, 'A_Alarm1', 'Alarm', 40351, 3, 'Int', 'Alarms', 
 INSERT INTO Sett_MX VALUES (82, 'A_Alarm2', 'Alarm', 40354, 3, 'Int', 'Alarms', 0, 1, 'S_Alarm', 0, 1, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 7, 1, 0, 0, 0, 1, 0, 1, 1);
 -- recorder and memory division
 INSERT INTO Sett_MX VALUES (90, 'M_Count_A', 'Recorder', 40401, 1, 'Int', 'Reg', 0, 1, 'Text', 0, 4, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 1, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (91, 'M_Time_A', 'Recorder', 40402, 1, 'Int', 'Reg', 0, 0, NULL, 0, 1, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (91, 'M_Time_A', 'Recorder', 40402, 1, 'Int', 'Reg', 0, 1, 'CmbTxt', 1, 60, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (92, 'M_Rec_A1', 'Recorder', 40403, 2, 'Int', 'MemoryRec', 0, 1, 'S_MemRec', 0, 31, 0, 1, 6, 1, 0, 'M_Count_A', '1', NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (93, 'M_Rec_A2', 'Recorder', 40405, 2, 'Int', 'MemoryRec', 0, 1, 'S_MemRec', 0, 31, 0, 1, 6, 1, 0, 'M_Count_A', '2', NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (94, 'M_Rec_A3', 'Recorder', 40407, 2, 'Int', 'MemoryRec', 0, 1, 'S_MemRec', 0, 31, 0, 1, 6, 1, 0, 'M_Count_A', '3', NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (95, 'M_Rec_A4', 'Recorder', 40409, 2, 'Int', 'MemoryRec', 0, 1, 'S_MemRec', 0, 31, 0, 1, 6, 1, 0, 'M_Count_A', '4', NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (96, 'M_Count_B', 'Recorder', 40411, 1, 'Int', 'Reg', 0, 0, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (97, 'M_Time_B', 'Recorder', 40412, 1, 'Int', 'Reg', 0, 0, NULL, 0, 1, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (97, 'M_Time_B', 'Recorder', 40412, 1, 'Int', 'Reg', 0, 1, 'CmbTxt', 1, 60, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (98, 'M_Memory', 'Memory', 40421, 1, 'Int', 'Reg', 0, 0, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (99, 'I_Blocks', 'Memory', 40422, 1, 'Int', 'Reg', 0, 0, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 0, 0, 0, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (100, 'M_Div', 'Memory', 40423, 5, 'Int', 'MemDiv7', 0, 1, 'S_MemDiv', 0, 0, 0, 1, 6, 1, 0, NULL, NULL, NULL, NULL, 8, 1, 0, 1, 0, 0, 0, 1, 1);
@@ -398,6 +398,7 @@ INSERT INTO SimulationSettings VALUES ('MX', 17, 'O_AP1_Type', '0001');
 INSERT INTO SimulationSettings VALUES ('MX', 18, 'O_AP1', '0001000027100000');
 INSERT INTO SimulationSettings VALUES ('MX', 19, 'I_Blocks', '0100');
 INSERT INTO SimulationSettings VALUES ('MX', 20, 'M_Div', '002400000008003C0040');
+INSERT INTO SimulationSettings VALUES ('MX', 21, 'M_Time_A', '000F');
 
 -- Measurement pages per MeasPage (TypeIdent); Page names must be pages of the options.
 CREATE TABLE MeasurementsPages (TypeIdent TEXT, Page TEXT, "Index" INTEGER, Cols INTEGER,

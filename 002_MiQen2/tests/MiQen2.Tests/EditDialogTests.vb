@@ -207,7 +207,8 @@ Public Class EditDialogTests
 
     ''' <summary>
     ''' The instrument's division (blocks of 256 bytes): A 36, B 0, anomalies 8, quality reports
-    ''' 60, alarms 64; the first two and the alarms share the 25 kB left of its 42 kB.
+    ''' 60, alarms 64; the first two and the alarms share the 25 kB left of its 42 kB. Recorder A's
+    ''' 756 records at its 15-minute interval last 189 h.
     ''' </summary>
     <Fact>
     Public Sub EditMemoryDivisionShowsTheInstrumentsDivisionAndWritesANewOne()
@@ -217,13 +218,13 @@ Public Class EditDialogTests
         Dim Shown As String = ""
 
         EditInGrid("M_Div", Dialog, Sub()
-                                        Shown = Dialog.lblMemorySize.Text & ": " & String.Join(" ", Dialog.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells(1).Value & "%/" & R.Cells(2).Value))
+                                        Shown = Dialog.lblMemorySize.Text & ": " & String.Join(" ", Dialog.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells(1).Value & "%/" & R.Cells(2).Value & "/" & R.Cells(4).Value))
                                         ' Recorder A's share, the spinner's first place; B takes the rest.
                                         Dialog.UpDown1.Value = 30
                                         Dialog.OK_Button.PerformClick()
                                     End Sub)
 
-        Assert.Equal("25 kB: 36%/36 0%/0 64%/64", Shown)
+        Assert.Equal("25 kB: 36%/36/7 d, 21 h 0%/0/0 h 64%/64/-", Shown)
         Assert.Equal({"30", "6", "8", "60", "64"}, Enumerable.Range(1, 5).Select(Function(i) CStr(Sett.Reg(CStr(i)).New_ValueDec)).ToArray())
     End Sub
 
