@@ -146,10 +146,10 @@ INSERT INTO Sett_MX VALUES (2, 'I_SoftVer', 'Type', 30009, 1, 'Int', 'SoftVer', 
 INSERT INTO Sett_MX VALUES (3, 'I_HardVer', 'Type', 30010, 1, 'Int', 'SoftVer', 0, 1, NULL, 0, 0, 0, 0, 6, 1, 0, NULL, NULL, NULL, NULL, 1, 0, 0, 0, 0, 0, 0, 1, 1);
 -- connection (values that Proc100 scales percentages with)
 INSERT INTO Sett_MX VALUES (10, 'C_Connect', 'Connect', 40001, 1, 'Int', 'cbx_Connect', 0, 1, 'Combo', 1, 62, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 1, 0, 0, 1, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (11, 'C_V_Prim', 'Connect', 40002, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 65000, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (12, 'C_V_Sec', 'Connect', 40003, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 500, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (13, 'C_A_Prim', 'Connect', 40004, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 65000, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
-INSERT INTO Sett_MX VALUES (14, 'C_A_Sec', 'Connect', 40005, 1, 'Int', 'Reg', 0, 1, 'Text', 1, 5, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (11, 'C_V_Prim', 'Connect', 40002, 1, 'Int', 'Reg', 0, 1, 'CmbTxt', 1, 65000, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (12, 'C_V_Sec', 'Connect', 40003, 1, 'Int', 'Reg', 0, 1, 'CmbTxt', 1, 500, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (13, 'C_A_Prim', 'Connect', 40004, 1, 'Int', 'Reg', 0, 1, 'CmbTxt', 1, 65000, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
+INSERT INTO Sett_MX VALUES (14, 'C_A_Sec', 'Connect', 40005, 1, 'Int', 'Reg', 0, 1, 'CmbTxt', 1, 5, 0, 1, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (15, 'C_V_Range', 'Connect', 40006, 1, 'Int', 'Reg/100', 0, 0, NULL, 0, 0, 2, 0, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (16, 'C_A_Range', 'Connect', 40007, 1, 'Int', 'Reg/100', 0, 0, NULL, 0, 0, 2, 0, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);
 INSERT INTO Sett_MX VALUES (17, 'I_V_Calib', 'Connect', 40008, 1, 'Int', 'Reg', 0, 1, NULL, 0, 0, 0, 0, 6, 1, 0, 'SetP100', NULL, NULL, NULL, 2, 1, 0, 0, 0, 1, 0, 1, 1);

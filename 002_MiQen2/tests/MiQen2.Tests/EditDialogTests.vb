@@ -25,7 +25,13 @@ Public Class EditDialogTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        MiQen2.My.MyProject.Forms.frmNastavitve.Grid1.Rows.Clear()
+        ' The editor hidden, as the program hides it before it clears the grid, and the focus
+        ' given to the grid: the window is activated again with its focus on a shown control.
+        With MiQen2.My.MyProject.Forms.frmNastavitve
+            .HideEditControls()
+            .ActiveControl = .Grid1
+            .Grid1.Rows.Clear()
+        End With
         xb_Deklaracije.CommSpeeds = Speeds
         BrFlag = 0
         If Instrument IsNot Nothing AndAlso Not Instrument.HasExited Then Instrument.Kill()
@@ -238,6 +244,32 @@ Public Class EditDialogTests
 
             Assert.Equal(CType(MySMA.ComboSettings("cbx_Connect"), Dictionary(Of String, ComboItem)).Values.Select(Function(Item) Item.Text), .EditCmb.Items.Cast(Of ComboItem).Select(Function(Item) Item.Text))
             Assert.Equal("5", CStr(CType(.EditCmb.SelectedItem, ComboItem).Key))
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' A 'CmbTxt' row: its list offers the suggestions and it takes a typed value, checked
+    ''' against the setting's Min and Max when focus goes back to the grid, as Enter does.
+    ''' </summary>
+    <Fact>
+    Public Sub TypedValueListOffersSuggestionsAndRefusesAValueOutOfRange()
+        ReadFromInstrument()
+        BringToFrontAsAUser(MiQen2.My.MyProject.Forms.MDIForm1.cmdSettings)
+        With MiQen2.My.MyProject.Forms.frmNastavitve
+            .SettingGridLoad("Connect")
+            .Grid1.CurrentCell = .Grid1.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Tag) = "C_V_Sec").Cells(1)
+            Assert.Equal({"57", "63", "100", "110", "230", "400"}, .EditCmbText.Items.Cast(Of String))
+
+            .EditCmbText.Focus()
+            .EditCmbText.Text = "120"
+            .Grid1.Focus()
+            Assert.Equal("120", MySettings.Settings("C_V_Sec").Reg(1).New_ValueDec)
+            Assert.Equal("120", .Grid1.CurrentRow.Cells(1).Value)
+
+            .EditCmbText.Focus()
+            .EditCmbText.Text = "600"
+            Assert.Contains("500", AnswerMessageBox(Sub() .Grid1.Focus()))
+            Assert.Equal("120", MySettings.Settings("C_V_Sec").Reg(1).New_ValueDec)
         End With
     End Sub
 
