@@ -14,13 +14,14 @@ Public Class EditDialogTests
 
     ''' <summary>
     ''' The shipped MX350 settings, opened as File › Open reads a .msf holding these registers:
-    ''' E_MaxDem 15 min thermal, D_Options on/off/on, Q_Limit +5 %/-5 %, K_Adr_IP 192.168.0.1.
+    ''' E_MaxDem 15 min thermal, D_Options on/off/on, Q_Limit +5 %/-5 %, K_Adr_IP 192.168.0.1,
+    ''' KP_Delay 30 s.
     ''' </summary>
     Public Sub New()
         TestSetup.LoadOnce()
         Dim FileName As String = DataFileTests.TempFile("Edit.msf")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(FileName))
-        IO.File.WriteAllLines(FileName, {"[Main]", "Version=1.00", "Type=MX350", "[Settings]", "40151=000F0001", "40135=000100000001", "40620=01F401F4", "40121=C0A80001"})
+        IO.File.WriteAllLines(FileName, {"[Main]", "Version=1.00", "Type=MX350", "[Settings]", "40151=000F0001", "40135=000100000001", "40620=01F401F4", "40121=C0A80001", "40134=001E"})
         MySettings.OpenSettings("MX350", FileName, False)
     End Sub
 
@@ -271,6 +272,11 @@ Public Class EditDialogTests
             Assert.Contains("500", AnswerMessageBox(Sub() .Grid1.Focus()))
             Assert.Equal("120", MySettings.Settings("C_V_Sec").Reg(1).New_ValueDec)
         End With
+    End Sub
+
+    <Fact>
+    Public Sub PushButtonDelayRowShowsTheDelayInSeconds()
+        Assert.Equal("Delay: 30 s", MySettings.Settings("KP_Delay").Text)
     End Sub
 
     <Fact>
