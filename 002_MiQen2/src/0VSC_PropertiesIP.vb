@@ -105,6 +105,7 @@ End Class
     End Property
     Public Sub ResetIpAddress()
         objIpAddress = defIpAddress
+        CheckForChanges()
     End Sub
     ''' <summary>
     ''' PropertyGrid calls ShouldSerialize&lt;Name&gt; to show a differing value in bold, and
@@ -135,6 +136,7 @@ End Class
     End Property
     Public Sub ResetIpPort()
         objIpPort = defIpPort
+        CheckForChanges()
     End Sub
     Public Function ShouldSerializeIpPort() As Boolean
         If defIpPort = objIpPort Then
@@ -157,6 +159,7 @@ End Class
     End Property
     Public Sub ResetDHCP()
         objDHCP = defDHCP
+        CheckForChanges()
     End Sub
     Public Function ShouldSerializeDHCP() As Boolean
         If Not defDHCP = objDHCP Then
@@ -435,6 +438,7 @@ End Class
     End Property
     Public Sub ResetAddress()
         objAddress = defAddress
+        CheckForChanges()
     End Sub
     Public Function ShouldSerializeAddress() As Boolean
         ' The comparison is by string, so "01" and "1" count as different.
@@ -460,6 +464,7 @@ End Class
     End Property
     Public Sub ResetBitRate()
         objBitRate = defBitRate
+        CheckForChanges()
     End Sub
     Public Function ShouldSerializeBitRate() As Boolean
         If defBitRate = objBitRate Then
@@ -482,6 +487,7 @@ End Class
     End Property
     Public Sub ResetParity()
         objParity = defParity
+        CheckForChanges()
     End Sub
     Public Function ShouldSerializeParity() As Boolean
         If defParity = objParity Then
@@ -504,6 +510,7 @@ End Class
     End Property
     Public Sub ResetStopBit()
         objStopBit = defStopBit
+        CheckForChanges()
     End Sub
     Public Function ShouldSerializeStopBit() As Boolean
         If defStopBit = objStopBit Then
