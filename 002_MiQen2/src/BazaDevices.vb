@@ -316,6 +316,7 @@ Module BazaDevices
             ' connection below opens.
             Dim myCat As ADOX.Catalog = Activator.CreateInstance(GetType(ADOX.Catalog))
             myCat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
+            myCat.ActiveConnection.Close()
 
             MyC = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
 
