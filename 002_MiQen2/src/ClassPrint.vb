@@ -70,8 +70,8 @@ Public Class objPrintRow
         'ako prelazi orginalno stampaj cell, ako ne prelazi podesavaj tab cija vrijednost se mijenja
         For Each cell In Cells
             If cell.Value.IsPrinted = False Then
-                IsPrinted = cell.Value.PrintCell(yPos, e, _PageWidth)
-                If IsPrinted = False Then
+                If cell.Value.PrintCell(yPos, e, _PageWidth) = False Then
+                    IsPrinted = False
                     ' An overflowing cell moves to the next free column after the first one: 120,
                     ' 190 and 260 for the 1st, 2nd and 3rd overflowing cell.
                     cell.Value.Tab = CShort(120 + (brojac * 70))
@@ -148,7 +148,8 @@ Public Class objPrintCell
 
         End Select
 
-        e.Graphics.DrawString(Text, Font, New SolidBrush(Color.Black), xPos, yPos, stringFormat)
+        e.Graphics.DrawString(Text, Font, Brushes.Black, xPos, yPos, stringFormat)
+        stringFormat.Dispose()
 
         IsPrinted = True
         Return IsPrinted
