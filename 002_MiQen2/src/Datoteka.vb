@@ -98,7 +98,7 @@ Module Datoteka
             Select Case LCase(Right(FileName, 3))
                 Case "msf" : If OpenSettingFile(FileName, True) = False Then Exit Sub
                 Case "dd2" : If OpenDataFile(FileName) = False Then Exit Sub
-                Case "ddf" : If ConvertDDFtoDD2(FileName) = False Then Exit Sub
+                Case "ddf" : If ConvertDDFtoDD2(FileName) = False OrElse OpenDataFile(FileName) = False Then Exit Sub
                 Case "mmc" : If OpenSD(FileName) = False Then Exit Sub
             End Select
 
@@ -541,6 +541,8 @@ Err_Renamed:
         If result = False Then
             ' A failed read removes the partly written target.
             DeleteFile(FileName_OLD)
+            MdiStatusBar_Hide()
+            MDIForm1.Cursor = Cursors.Default
             Return False
         End If
 
@@ -833,6 +835,7 @@ Err_Renamed:
 
         Return True
 Err_Renamed:
+        If Db IsNot Nothing Then Db.Close()
         MdiStatusBar_Hide()
         MsgNapakaFileConvert(Err.Number, Err.Description, Err.Source)
 
