@@ -125,6 +125,9 @@ Module DecodeSettMeas
             Case "Reg*10"
                 Return CStr(CDbl(newValue) / 10)
 
+            Case "Reg*W2m"
+                Return CStr(CDbl(newValue) / (60 * 24 * 7))
+
             Case "Reg/10"
                 Return CStr(CDbl(newValue) * 10)
 
