@@ -106,7 +106,7 @@ Public Class EditAlarmsMIQ
             Exit Sub
         End If
         lblProcent.Text = Fmt(T, 2)
-        OK_Button.Enabled = True
+        OK_Button.Enabled = (LblProcent1.Text <> "" AndAlso LblProcent2.Text <> "")
         Gradnik.BackColor = Color.FromKnownColor(KnownColor.Window)
 
     End Sub
