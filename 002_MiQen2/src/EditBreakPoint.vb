@@ -137,11 +137,11 @@ Public Class EditBreakPoint
     End Sub
     Private Sub txtY_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtY.TextChanged
         ' Y may exceed its scale by 20 percent either way, e.g. Max 20 allows up to 24.
-        Preveri_Min_Max2(txtY.Text, AnOut.ScaleY.Min * 1.2, AnOut.ScaleY.Max * 1.2, 3, txtY)
+        Preveri_Min_Max2(txtY.Text, AnOut.ScaleY.Min - Math.Abs(AnOut.ScaleY.Min) * 0.2, AnOut.ScaleY.Max * 1.2, 3, txtY)
     End Sub
     Private Sub txtY_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtY.Validating
-        If Not Preveri_Min_Max(txtY.Text, AnOut.ScaleY.Min * 1.2, AnOut.ScaleY.Max * 1.2, 3, "") Then
-            MsgNapacenVnos_MinMax(AnOut.ScaleY.Min * 1.2, AnOut.ScaleY.Max * 1.2, 3)
+        If Not Preveri_Min_Max(txtY.Text, AnOut.ScaleY.Min - Math.Abs(AnOut.ScaleY.Min) * 0.2, AnOut.ScaleY.Max * 1.2, 3, "") Then
+            MsgNapacenVnos_MinMax(AnOut.ScaleY.Min - Math.Abs(AnOut.ScaleY.Min) * 0.2, AnOut.ScaleY.Max * 1.2, 3)
             e.Cancel = True
         End If
     End Sub
