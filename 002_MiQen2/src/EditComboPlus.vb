@@ -205,6 +205,9 @@ Public Class EditComboPlus
 
 
                 SetCombo(Combo2, MySettings.Settings(SettKey).Reg(2).New_ValueDec)
+                If Combo2.SelectedIndex = -1 AndAlso Combo2.Items.Count > 0 Then
+                    Combo2.SelectedIndex = 0
+                End If
 
         End Select
 
