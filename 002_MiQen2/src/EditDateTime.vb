@@ -22,6 +22,7 @@ Public Class EditDateTime
         ' setting is unset.
         Date1.Value = Now
         Time1.Value = Now
+        Date1.Visible = True
 
         Select Case MySettings.Settings(SettKey).DecodeText
             Case "DateTime"
@@ -97,6 +98,7 @@ Public Class EditDateTime
                 OptionPC.Visible = False
                 lblTime.Visible = False
                 Time1.Visible = True
+                Date1.Visible = False
                 ' In the time-only layout the time picker moves up to take the date picker's row.
                 Time1.Top = Date1.Top
                 Option2.Text = ResLang.GetString("Res12_Time_61")
