@@ -40,7 +40,7 @@ Public Class EditTextPlus
                 ' Index is Exp_Number + 3 into the eight-entry table, so Exp_Number must stay in
                 ' -3..4. For example, 0 picks " " with no extra zeros or prefix, and 1 picks "0 ",
                 ' which adds one zero after the Text2 value.
-                Dim Exp_Number As Int32 = DecodeSettMeas.Decode_SignedInteger(MySettings.Settings.Item("E_Exp").Reg("1").New_ValueDec) - MySettings.Settings.Item("E_Exp").Min
+                Dim Exp_Number As Int32 = DecodeSettMeas.Decode_SignedInteger(MySettings.Settings.Item("E_Exp").Reg("1").New_ValueDec)
                 Label3.Text = PulsEnergyStr(Exp_Number + 3) & MySettings.Proc100.Units.Items("EnCnt" & Format(UnitNum, "00")).Text
 
             Case "Q_Quality"
