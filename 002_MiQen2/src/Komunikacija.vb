@@ -437,6 +437,7 @@ Err_Handler:
                 End If
                 If SamoSpremembe = True Then
                     If SetPair.Value.IsChanged = True Then
+                        If MyComms.Selected = "FLAG" Then SetPair.Value.DownloadOrder = 1
                         If LastSett.Settings.ContainsKey(SetPair.Key) Then
                             If SetPair.Value.ValueHex <> LastSett.Settings.Item(SetPair.Key).ValueHex Then
                                 SetPair.Value.DownloadOrder = 1
@@ -515,7 +516,7 @@ Err_Handler:
                         ChangesCount += 1
                     End If
                 End If
-                If SetPair.Key = "K_Adr_IP" Then
+                If SetPair.Key = "K_Adr_IP" AndAlso LastSett.Settings.ContainsKey("K_Sub_Mask") Then
                     SubMask = LastSett.Settings.Item("K_Sub_Mask").Text
                     IpAdress = SetPair.Value.Text
                     If IpAdress = ResLang.GetString("Res31_Comm_DHCP") Then IpAdress = "0.0.0.0"
@@ -927,6 +928,7 @@ Err_Handler:
         If MyFlash.TypeOM <> TypeOM Then
             MyComm.Off_Stop()
             MsgInvalidDeviceType()
+            ZakleniMDI(True)
             Exit Sub
         End If
 
