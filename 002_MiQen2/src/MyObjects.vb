@@ -77,6 +77,8 @@ Public Class objEthernetPort
 
       If ReceivedBytes > 0 Then
         EthernetDataArrival(BitArray2Unicode(Buffer, 0, ReceivedBytes))
+      Else
+        Exit Sub
       End If
 
       Dim MyCallBack As New AsyncCallback(AddressOf ReceiveData)
@@ -92,7 +94,7 @@ Public Class objEthernetPort
   Public Sub Close()
     Try
       If IsNothing(MySocket) Then Exit Sub
-      MySocket.Shutdown(SocketShutdown.Both)
+      If MySocket.Connected Then MySocket.Shutdown(SocketShutdown.Both)
       MySocket.Close()
       MySocket = Nothing
     Catch ex As Exception
