@@ -281,6 +281,7 @@ Public Class ObjMainSettings
                 If ctk.Value.Action1 <> "" Then AfterSetAction(ctk.Key, Me, ctk.Value.Action1, False)
                 If ctk.Value.Action2 <> "" Then AfterSetAction(ctk.Key, Me, ctk.Value.Action2, False)
             End If
+            dbReader.Close()
         Next
 
         If Settings.ContainsKey("O_Ain1_Fun") Then
@@ -402,7 +403,7 @@ Public Class ObjMainSettings
         RecordSizesHex = ByteArray2Hex(MyRecordSizes, 0, UBound(MyRecordSizes))
 
         TimeSharingEnergyExp = ByteArray2Hex(MyEnergySettings, 0, 7)
-        TimeSharingEnergyCnt = ByteArray2Hex(MyEnergySettings, 8, 15)
+        TimeSharingEnergyCnt = ByteArray2Hex(MyEnergySettings, 8, 23)
         TimeSharingEnergyCost = ByteArray2Hex(MyEnergySettings, 40, 55)
 
         ' Each partition takes 8 hex digits of RecordsHex and 4 of RecordSizesHex; partition 3
