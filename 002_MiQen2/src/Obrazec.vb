@@ -166,6 +166,7 @@ Module Obrazec
         Exit Sub
 
 L0:
+        MDIForm1.Cursor = Cursors.Default
         Msg_NapakaTiskanje()
 
     End Sub
@@ -491,6 +492,7 @@ L0:
                 MaxL = CInt(SizeF.Width)
             End If
         Next
+        Gr.Dispose()
         ' Adds 10 pixels of padding. Example: a widest name of 87.6 rounds to 88 and returns 98.
         ' With no groups the result is 10.
         Return MaxL + 10
