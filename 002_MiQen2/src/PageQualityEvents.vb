@@ -34,6 +34,9 @@ Public Class objPageQualityEvents : Inherits objPanel
 
         ' The layout is rebuilt on every call. The first two row styles are kept and reused, so
         ' the panel must already have at least two.
+        While Controls.Count > 0
+            Controls(0).Dispose()
+        End While
         Controls.Clear()
         RowCount = 2
 
@@ -87,6 +90,7 @@ Public Class objPageQualityEvents : Inherits objPanel
         Exit Sub
 
 ErrorHandler:
+        MDIForm1.Cursor = Cursors.Default
         Errors.MsgNapakaOdpri(Err.Number, Err.Description, Err.Source)
         Exit Sub
     End Sub
@@ -143,7 +147,7 @@ Public Class objQualityEventsFilterToolbar : Inherits ToolStrip
         End If
 
         If MultiPhaseEvents Then
-            cmbFilter.Items.Add(New ComboItem(0, ResLang.GetString("Res86_EventsAll")))
+            If Not Flagging Then cmbFilter.Items.Add(New ComboItem(0, ResLang.GetString("Res86_EventsAll")))
             cmbFilter.Items.Add(New ComboItem(10, ResLang.GetString("Res86_EventsPhase")))
             If QualityReportStyle = 2 Then cmbFilter.Items.Add(New ComboItem(11, ResLang.GetString("Res86_EventsMultiPhase")))
         End If
