@@ -149,6 +149,8 @@ Public Class objChartPageITIC
 
 
 L0: frmGrafAnalize.Cursor = Cursors.Default
+    If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+    MyAnalyzes.DbConnection.Close()
     MsgNapakaGraf()
   End Sub
 
