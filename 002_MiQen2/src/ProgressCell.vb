@@ -13,7 +13,7 @@ Public Class ProgressCell
 
     Public Sub New()
         MyBase.New()
-        ValueType = System.Type.GetType("Single")
+        ValueType = GetType(Single)
     End Sub
 
     ''' <summary>
@@ -38,13 +38,16 @@ Public Class ProgressCell
 
         ' Only values above zero get a bar; zero or less shows the text alone.
         If percentage > 0.0 Then
-            g.FillRectangle(New SolidBrush(Color.CornflowerBlue), cellBounds.X + 1, cellBounds.Y + 1, Convert.ToInt32((percentage * cellBounds.Width - 4)), cellBounds.Height - 4)
+            g.FillRectangle(Brushes.CornflowerBlue, cellBounds.X + 1, cellBounds.Y + 1, Convert.ToInt32((percentage * cellBounds.Width - 4)), cellBounds.Height - 4)
             g.DrawString(progressVal.ToString & ResLang.GetString("Res01_00_Percent"), cellStyle.Font, foreColorBrush, cellBounds.X + 6, cellBounds.Y + 3)
         ElseIf Me.DataGridView.CurrentCell IsNot Nothing AndAlso Me.DataGridView.CurrentCell.RowIndex = rowIndex Then
-            g.DrawString(progressVal.ToString & ResLang.GetString("Res01_00_Percent"), cellStyle.Font, New SolidBrush(cellStyle.SelectionForeColor), cellBounds.X + 6, cellBounds.Y + 3)
+            Using selectionForeBrush As New SolidBrush(cellStyle.SelectionForeColor)
+                g.DrawString(progressVal.ToString & ResLang.GetString("Res01_00_Percent"), cellStyle.Font, selectionForeBrush, cellBounds.X + 6, cellBounds.Y + 3)
+            End Using
         Else
             g.DrawString(progressVal.ToString & ResLang.GetString("Res01_00_Percent"), cellStyle.Font, foreColorBrush, cellBounds.X + 6, cellBounds.Y + 3)
         End If
+        foreColorBrush.Dispose()
     End Sub
 
 End Class
