@@ -1059,7 +1059,7 @@ Module SettingsManagement
         ' The two-character suffix passes through Short and back to String, so "05" becomes "5" in
         ' the node text.
         Dim Slot As String = CType(Right(Key, 2), Short)
-        Dim IsExtender As Boolean
+        Dim IsExtender As Boolean = True
 
         ' Proceeds only when the setting named by Action1 holds 20, the Extender code; otherwise
         ' nothing changes.
