@@ -105,6 +105,8 @@ Public Class clsMemory
         fs = New BinaryReader(fRead, System.Text.Encoding.ASCII)
         Version = DecodeSettMeas.DecodeT1(fs.ReadBytes(2), 0)
         If Version <> 1 Then
+            fs.Close()
+            fRead.Close()
             Call MsgDatotekaNapacnaVerzija()
             Return False
         End If
@@ -118,7 +120,11 @@ Public Class clsMemory
         T = fs.ReadBytes(8)
         DeviceDate = DecodeSettMeas.Decode_DateTime_Memory(DecodeSettMeas.CodeHex(DecodeSettMeas.DecodeT1(T, 0), 4), DecodeSettMeas.CodeHex(DecodeSettMeas.DecodeT1(T, 2), 4), DecodeSettMeas.CodeHex(DecodeSettMeas.DecodeT1(T, 4), 4), DecodeSettMeas.CodeHex(DecodeSettMeas.DecodeT1(T, 6), 4))
         ReportDate = DeviceDate
-        If Not BazaDevices.CreateDatabase(TypeOM, FileNameDD2, True, True, ReportDate) Then Return False
+        If Not BazaDevices.CreateDatabase(TypeOM, FileNameDD2, True, True, ReportDate) Then
+            fs.Close()
+            fRead.Close()
+            Return False
+        End If
         DbConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileNameDD2)
         DbConnection.Open()
         T = fs.ReadBytes(4)
