@@ -387,6 +387,7 @@ L4:
         Reader.BaseStream.Position = Pointer + (RecordsToRead * RecordSize)
         DbCommand.Connection = Nothing
         DbCommand = Nothing
+        Return True
     End Function
 
     '***********************************************************************************************************
@@ -1057,7 +1058,7 @@ L4:
                         If alarmitem.Key = 255 Then
                             cmd = New OleDb.OleDbCommand("SELECT * FROM " & TableName & " WHERE NOT Status AND T_Stamp >= " & EndDateTxt & " ORDER BY T_Stamp ASC", xb_Deklaracije.MyAnalyzes.DbConnection)
                         Else
-                            cmd = New OleDb.OleDbCommand("SELECT * FROM " & TableName & " WHERE NOT (AlNo AND " & (alarmitem.Key - 1) & " ) AND T_Stamp >= " & EndDateTxt & " ORDER BY T_Stamp ASC", xb_Deklaracije.MyAnalyzes.DbConnection)
+                            cmd = New OleDb.OleDbCommand("SELECT * FROM " & TableName & " WHERE (AlNo AND " & (2 ^ (alarmitem.Key - 1)) & " ) = 0 AND T_Stamp >= " & EndDateTxt & " ORDER BY T_Stamp ASC", xb_Deklaracije.MyAnalyzes.DbConnection)
                         End If
 
                         reader = cmd.ExecuteReader()
