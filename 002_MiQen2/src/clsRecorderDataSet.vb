@@ -105,8 +105,8 @@ Public Class clsRecorderDataSet
                 DatumKonec = DatumZacetek.AddDays(7)
             Case DateInterval.Month
                 DatumZacetek = DateSerial(Year(SeelctedDate), Month(SeelctedDate), 1)
-                ' End is midnight of the last day, so May gives 1 May to 31 May.
-                DatumKonec = DatumZacetek.AddMonths(1).AddDays(-1)
+                ' End is midnight after the last day, so May gives 1 May to 1 June.
+                DatumKonec = DatumZacetek.AddMonths(1)
         End Select
 
         Dim DatumZacSQL As String = Funkcije.Date2SQL(DatumZacetek)
@@ -154,8 +154,8 @@ Public Class clsRecorderDataSet
             Case DateInterval.WeekOfYear
                 RowCount = 7
             Case DateInterval.Month
-                ' Days in the month, for example 1 May to 31 May is 30 + 1 = 31 rows.
-                RowCount = DateDiff(DateInterval.Day, DatumZacetek, DatumKonec) + 1
+                ' Days in the month, for example 1 May to 1 June is 31 rows.
+                RowCount = DateDiff(DateInterval.Day, DatumZacetek, DatumKonec)
         End Select
 
         For i = 0 To RowCount - 1
@@ -222,6 +222,7 @@ Public Class clsRecorderDataSet
         Dim Min As Double
         Dim Max As Double
         Dim AbsOfMlt As Double
+        Dim First As Boolean
         Dim LchTbl As String = "Line"
         For Each GrpKdp In Groups
             If GrpKdp.Value.ChartBar Then
@@ -231,6 +232,7 @@ Public Class clsRecorderDataSet
             End If
             Min = 0
             AbsOfMlt = 0
+            First = True
             For Each PrmKdp In GrpKdp.Value.Params
                 ' This always edits "Line", even for groups whose statistics come from "Bar".
                 If PrmKdp.Value.NoNegative Then
@@ -249,9 +251,9 @@ Public Class clsRecorderDataSet
                     Else
                         PrmKdp.Value.Statistics.Minimum = CDbl(TableObj)
                     End If
-                    ' Zero means not yet set, so any parameter minimum replaces it; after that
-                    ' only smaller ones do.
-                    If Min = 0 Then Min = PrmKdp.Value.Statistics.Minimum
+                    ' The first parameter's minimum is taken as it is; after that only smaller
+                    ' ones replace it.
+                    If First Then Min = PrmKdp.Value.Statistics.Minimum
                     If PrmKdp.Value.Statistics.Minimum < Min Then Min = PrmKdp.Value.Statistics.Minimum
 
                     TableObj = Tables(LchTbl).Compute("Max(" & PrmKdp.Value.FieldName & ")", "")
@@ -260,8 +262,9 @@ Public Class clsRecorderDataSet
                     Else
                         PrmKdp.Value.Statistics.Maximum = CDbl(TableObj)
                     End If
-                    If AbsOfMlt = 0 Then AbsOfMlt = PrmKdp.Value.Statistics.Maximum
+                    If First Then AbsOfMlt = PrmKdp.Value.Statistics.Maximum
                     If PrmKdp.Value.Statistics.Maximum > AbsOfMlt Then AbsOfMlt = PrmKdp.Value.Statistics.Maximum
+                    First = False
 
                     TableObj = Tables(LchTbl).Compute("Avg(" & PrmKdp.Value.FieldName & ")", "")
                     If TableObj Is DBNull.Value Then
