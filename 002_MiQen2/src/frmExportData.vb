@@ -69,9 +69,6 @@ Public Class frmExportData
         ' is never read back.
         If InfoFileName <> "" Then
             ResSett.ExportSettings.OpenExportedFile = chkboxOpenExportedFile.Checked
-            If ResSett.ExportSettings.OpenExportedFile Then
-                StartFileExplorer(InfoFileName)
-            End If
             ' Settings are stored before the export runs, so they are kept even if the export
             ' fails.
             ResSett.ExportSettings.FileName(Myparent.ExportFileType) = InfoFileName
@@ -79,6 +76,9 @@ Public Class frmExportData
                 ResSett.ExportSettings.CSV_separator = CsvSeparatorSymbol
             End If
             ExportMultipleParts(Myparent, Myparent.ExportFileType)
+            If ResSett.ExportSettings.OpenExportedFile Then
+                StartFileExplorer(InfoFileName)
+            End If
             Me.Close()
         Else
             ShowMsgBoxError(xb_Deklaracije.ResLang.GetString("msgbox119_ErrorNoSelectedFileForExport"))
