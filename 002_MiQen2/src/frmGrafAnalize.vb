@@ -112,6 +112,7 @@ Public Class frmGrafAnalize
 
         Exit Sub
 L0:
+        MDIForm1.Cursor = Cursors.Default
         MsgNapakaGraf()
         Me.Close()
     End Sub
