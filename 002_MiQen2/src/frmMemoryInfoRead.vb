@@ -224,10 +224,13 @@ Public Class frmMemoryInfoRead
         If StartTime < cmbDate.MinDate Then StartTime = cmbDate.MinDate
         If StartTime > cmbDate.MaxDate Then StartTime = cmbDate.MaxDate
 
+        DisableComboChangeEvent = True
         cmbDate.Value = StartTime
+        DisableComboChangeEvent = False
         cmbDate.Visible = Templates.Items(cmbTemplate.SelectedItem.Key).DateComboVisible
     End Sub
     Private Sub cmbDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDate.ValueChanged
+        If DisableComboChangeEvent Then Exit Sub
         DisableComboChangeEvent = True
 
         For Each X As Object In cmbTemplate.Items
@@ -274,6 +277,6 @@ Public Class frmMemoryInfoRead
     End Sub
 
     Private Sub lstFormat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstFormat.SelectedIndexChanged
-        cmdFormat.Enabled = False
+        cmdFormat.Enabled = lstFormat.CheckedItems.Count > 0
     End Sub
 End Class
