@@ -46,7 +46,7 @@ Public Class frmMeritve
     ''' </summary>
     Sub TimerOnLine_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerOnLine.Tick
         ' Counts refreshes that failed in a row. Static, so it keeps its value across ticks and is
-        ' cleared only by a successful refresh.
+        ' cleared by a successful refresh or when it stops the timer.
         Static BadCpunt As Byte
         If Komuniciram = True Then Exit Sub
         If Not MyMeasurements.Simulation AndAlso Not MyComm.On_Start() Then
@@ -61,6 +61,7 @@ Public Class frmMeritve
             ' The third failure in a row stops the timer. A forced refresh follows only for a real
             ' device, not in simulation.
             If BadCpunt = 3 Then
+                BadCpunt = 0
                 TimerOnLine.Enabled = False
                 If Not MyMeasurements.Simulation Then RefreshCommunication("RefreshButton", True)  'prisilimo zaženemo Refresh
             End If
@@ -166,12 +167,18 @@ Public Class frmMeritve
         itemCount = Legend.CustomItems.Count + ItemsOffset
 
         If itemCount = 0 Then itemCount = ItemsOffset + 1
-        Do While mGraphics.MeasureString("Test", New Font("Arial", Font_Size)).Height * itemCount * Factor <= legendheight Or Font_Size = 18
+        Do While Font_Size < 18 AndAlso MeasureTestHeight(mGraphics, Font_Size + 0.5F) * itemCount * Factor <= legendheight
             Font_Size = Font_Size + 0.5
         Loop
+        mGraphics.Dispose()
 
         Legend.Font = New Font("Arial", Font_Size)
     End Sub
+    Private Function MeasureTestHeight(ByVal g As Graphics, ByVal size As Single) As Single
+        Using f As New Font("Arial", size)
+            Return g.MeasureString("Test", f).Height
+        End Using
+    End Function
     ''' <summary>
     ''' Rebuilds the menu each time it opens. The last argument of each item becomes its Name, and
     ''' PopUpGrid_Click selects on that Name. "CopySepatate" must be spelled the same in every place
