@@ -230,15 +230,14 @@ Public Class frmMojeNaprave
         ' afterwards.
         Dim yr As Boolean = MyDevices.SelectedDevice.YearSubFolders
         If frmMyNewDevice.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
-        If MyDevices.SelectedDevice.Path <> FileExplorer.Folder Then
+        Dim pathChanged As Boolean = MyDevices.SelectedDevice.Path <> FileExplorer.Folder
+        If pathChanged Then
             FileExplorer.Folder = MyDevices.SelectedDevice.Path
             FileExplorer.GetFiles()
         End If
-        If MyDevices.SelectedDevice.FtpDownload Then
-            RefreshTabFtp()
-        End If
+        RefreshTabFtp()
         ' if path or year subfolders changed => refill FTP list from collection
-        If MyDevices.SelectedDevice.FtpDownload And (MyDevices.SelectedDevice.Path <> FileExplorer.Folder Or MyDevices.SelectedDevice.YearSubFolders <> yr) And FtpExplorer.FilterFiles <> "AllFilesFtp" Then FtpExplorer.AddFilesFromCollection()
+        If MyDevices.SelectedDevice.FtpDownload And (pathChanged Or MyDevices.SelectedDevice.YearSubFolders <> yr) And FtpExplorer.FilterFiles <> "AllFilesFtp" Then FtpExplorer.AddFilesFromCollection()
 
     End Sub
 
@@ -432,7 +431,9 @@ Public Class frmMojeNaprave
         Dim img As Image = lstFileImage.Images("FileOnPC")
         e.Graphics.DrawImage(img, e.SubItem.Bounds.Location)
         ' The text is shifted right by the icon width, so the two do not overlap.
-        e.Graphics.DrawString(e.SubItem.Text, e.SubItem.Font, New SolidBrush(e.SubItem.ForeColor), e.SubItem.Bounds.Location.X + img.Width, e.SubItem.Bounds.Location.Y)
+        Using br As New SolidBrush(e.SubItem.ForeColor)
+            e.Graphics.DrawString(e.SubItem.Text, e.SubItem.Font, br, e.SubItem.Bounds.Location.X + img.Width, e.SubItem.Bounds.Location.Y)
+        End Using
 
     End Sub
     Private Sub lstFilesFtp_MouseUp(sender As Object, e As MouseEventArgs) Handles lstFilesFtp.MouseUp
