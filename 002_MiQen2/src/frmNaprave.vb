@@ -66,6 +66,7 @@ Public Class frmNaprave
     Private Sub cmdSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSearch.Click
 
         SearchType = "RS"
+        BrFlag = 0
         Bar1.Style = ProgressBarStyle.Blocks
         StartSearch.Enabled = True
 
