@@ -396,6 +396,7 @@ Public Class frmNastavitve
 
         If MySettings.Settings(Key).EditControl = "Text" Or MySettings.Settings(Key).EditControl = "CmbTxt" Then
             If MySettings.Settings(Key).DecodeReg = "Str" Then
+                Max = MySettings.Settings(Key).Max
                 TextToShow = ResLang.GetString("Res01_00_Max") & ": " & MySettings.Settings(Key).Max & " " & ResLang.GetString("Res01_00_Char") & "    "
             Else
 
@@ -870,11 +871,13 @@ Public Class frmNastavitve
         If e.Button = Windows.Forms.MouseButtons.Right Then
             'Select node on which is made a Right click (and not only clicked) so it does not mix the right context menu to the selected node.
             Dim ClickedNode As TreeNode = Tree1.GetNodeAt(e.X, e.Y)
+            If IsNothing(ClickedNode) Then Exit Sub
             If Tree1.SelectedNode IsNot ClickedNode Then
                 Tree1.SelectedNode = ClickedNode
             End If
 
             Dim ContextMenue1 As New ContextMenuStrip()
+            AddHandler ContextMenue1.Closed, AddressOf Tree1_PopUpMenu_Closed
             Dim MenuItem1 As ToolStripMenuItem = New ToolStripMenuItem(ResLang.GetString("Res10_Sett_DownloadGroup"), MDIForm1.mnuDownload.Image, AddressOf Tree1_PopUpMenu_Click)
             Dim Enbld As Boolean = False
             ' Enabled only when the tree item allows group download. Nodes unknown to
@@ -886,6 +889,11 @@ Public Class frmNastavitve
             ContextMenue1.Items.Add(MenuItem1)
             ContextMenue1.Show(Tree1, e.Location) 'Position - Local to Tree1 location
         End If
+    End Sub
+
+    Private Sub Tree1_PopUpMenu_Closed(ByVal sender As Object, ByVal e As ToolStripDropDownClosedEventArgs)
+        Dim Menu As ContextMenuStrip = CType(sender, ContextMenuStrip)
+        Me.BeginInvoke(New MethodInvoker(AddressOf Menu.Dispose))
     End Sub
 
     Private Sub Tree1_PopUpMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
