@@ -91,7 +91,9 @@ Err_cmdPodpis:
             If e.SubItem Is e.Item.SubItems(3) Then imgIndex = 1
 
             e.Graphics.DrawImage(ImageList1.Images(imgIndex), e.SubItem.Bounds.Location)
-            e.Graphics.DrawString(e.SubItem.Text, e.SubItem.Font, New SolidBrush(e.SubItem.ForeColor), e.SubItem.Bounds.Location.X + ImageList1.Images(imgIndex).Width, e.SubItem.Bounds.Location.Y)
+            Using TextBrush As New SolidBrush(e.SubItem.ForeColor)
+                e.Graphics.DrawString(e.SubItem.Text, e.SubItem.Font, TextBrush, e.SubItem.Bounds.Location.X + ImageList1.Images(imgIndex).Width, e.SubItem.Bounds.Location.Y)
+            End Using
         End If
     End Sub
     Private Sub lstTypes_MouseLeave(sender As Object, e As System.EventArgs) Handles lstTypes.MouseLeave
@@ -129,6 +131,8 @@ Err_cmdPodpis:
         MsrGraphics = Me.CreateGraphics
         Dim _1stItemWidth As Integer = MsrGraphics.MeasureString(ListItem.SubItems(2).Text, FontToUse).Width
         Dim _2ndItemWidth As Integer = MsrGraphics.MeasureString(ListItem.SubItems(3).Text, FontToUse).Width
+        MsrGraphics.Dispose()
+        FontToUse.Dispose()
 
         ' The link zone assumes the text is centred in its column, shifted left by 25 pixels and
         ' widened by 5. With widths 175, 145, 145 and text 45 wide: start 175+145+(145-45)/2-25 =
