@@ -23,7 +23,7 @@ Public Class frmRecorder
         'FileName, CD
         cmbFileName.Items.Add(Format(Now.Year, "0000") & Format(Now.Month, "00") & Format(Now.Day, "00") & "T" & Format(Now.Hour, "00") & Format(Now.Minute, "00") & Format(Now.Second, "00") & ".csv")
         cmbFileName.Items.Add(MyMeasurements.MeasSett.Info.SerNo & ".csv")
-        cmbFileName.Items.Add(MyMeasurements.MeasSett.Info.SerNo & " (" & Now.Date & ").csv")
+        cmbFileName.Items.Add(MyMeasurements.MeasSett.Info.SerNo & " (" & Format(Now.Year, "0000") & Format(Now.Month, "00") & Format(Now.Day, "00") & ").csv")
         cmbFileName.Items.Add(ResLang.GetString("Res23_RecorderFileName") & ".csv")
 
 
