@@ -60,9 +60,9 @@ Public Class objAnalogueOutput
         Chart.ChartAreas(0).AxisY.LabelStyle.Interval = (Chart.ChartAreas(0).AxisY.Maximum - Chart.ChartAreas(0).AxisY.Minimum) / 4
         Chart.ChartAreas(0).AxisY.MajorGrid.Interval = Chart.ChartAreas(0).AxisY.LabelStyle.Interval
         Chart.ChartAreas(0).AxisY.MajorTickMark.Interval = Chart.ChartAreas(0).AxisY.LabelStyle.Interval
-        ' A fractional interval, such as 0.25 for 0..1, needs one decimal in the labels.
+        ' A fractional interval, such as 0.25 for 0..1, needs decimals in the labels.
         If Chart.ChartAreas(0).AxisY.LabelStyle.Interval <> Int(Chart.ChartAreas(0).AxisY.LabelStyle.Interval) Then
-            Chart.ChartAreas(0).AxisY.LabelStyle.Format = "0.0"
+            Chart.ChartAreas(0).AxisY.LabelStyle.Format = "0.##"
         Else
             Chart.ChartAreas(0).AxisY.LabelStyle.Format = ""
         End If
@@ -78,6 +78,12 @@ Public Class objAnalogueOutput
         OutputParam = newOutputParam
         Dim MaxProc As Single = 0
         Dim MinProc As Single = 0
+        ' A parameter with ProcMax and ProcMin both 0 is given ±300 here, and that change stays in
+        ' the settings.
+        If MySettings.Proc100.Params(CStr(OutputParam)).ProcMax = 0 And MySettings.Proc100.Params(CStr(OutputParam)).ProcMin = 0 Then
+            MySettings.Proc100.Params(CStr(OutputParam)).ProcMax = 300
+            MySettings.Proc100.Params(CStr(OutputParam)).ProcMin = -300
+        End If
         ' Each point's X is clamped to the parameter's ProcMin..ProcMax, and the largest magnitude
         ' is tracked.
         For Each oBreakPoint In BreakPoints
@@ -90,12 +96,6 @@ Public Class objAnalogueOutput
         ' gives 100.
         MaxProc = (CLng(Int(MaxProc - 0.001)) \ 100) * 100 + 100
         MinProc = -MaxProc
-        ' A parameter with ProcMax and ProcMin both 0 is given ±300 here, and that change stays in
-        ' the settings.
-        If MySettings.Proc100.Params(CStr(OutputParam)).ProcMax = 0 And MySettings.Proc100.Params(CStr(OutputParam)).ProcMin = 0 Then
-            MySettings.Proc100.Params(CStr(OutputParam)).ProcMax = 300
-            MySettings.Proc100.Params(CStr(OutputParam)).ProcMin = -300
-        End If
         ' A span other than the default ±300 replaces the rounded symmetric span.
         If Not (MySettings.Proc100.Params(CStr(OutputParam)).ProcMax = 300 And MySettings.Proc100.Params(CStr(OutputParam)).ProcMin = -300) Then
             MaxProc = MySettings.Proc100.Params(CStr(OutputParam)).ProcMax
