@@ -54,7 +54,7 @@ Public Class objChartPageQuality
         QChart(4) = New objChartQuality(Me, "Plt", True, ResLang.GetString("Res60_MeasRes_Q_Plt"), False, 1, {"Plt1", "Plt2", "Plt3"}, {PqPhase1(ConnInd), PqPhase2(ConnInd), PqPhase3(ConnInd)}, {"Q_Flik_Kak1", "Q_Flik_Kak1", "Q_Flik_Kak1"})
         QChart(5) = New objChartQuality(Me, "THD", True, ResLang.GetString("Res60_MeasRes_Q_THD"), False, 1, {"THD1", "THD2", "THD3"}, {PqPhase1(ConnInd), PqPhase2(ConnInd), PqPhase3(ConnInd)}, {"Q_Har_Kak1", "Q_Har_Kak1", "Q_Har_Kak1"})
         QChart(6) = New objChartQuality(Me, "Har", True, ResLang.GetString("Res60_MeasRes_Q_Har"), True, 1, {"Har1", "Har2", "Har3"}, {PqPhase1(ConnInd), PqPhase2(ConnInd), PqPhase3(ConnInd)}, {"Q_Har_Kak2", "Q_Har_Kak2", "Q_Har_Kak2"})
-        QChart(7) = New objChartQuality(Me, "SignalVoltage", True, ResLang.GetString("Res60_MeasRes_Q_Usig"), True, 2, {"SigU1", "SigU1", "SigU1"}, {PqPhase1(ConnInd), PqPhase2(ConnInd), PqPhase3(ConnInd)}, {"Q_SigV_Kak", "Q_SigV_Kak", "Q_SigV_Kak"})
+        QChart(7) = New objChartQuality(Me, "SignalVoltage", True, ResLang.GetString("Res60_MeasRes_Q_Usig"), True, 2, {"SigU1", "SigU2", "SigU3"}, {PqPhase1(ConnInd), PqPhase2(ConnInd), PqPhase3(ConnInd)}, {"Q_SigV_Kak", "Q_SigV_Kak", "Q_SigV_Kak"})
         ' The loop bound is inclusive. A count of 6 shows charts 0–6, and 7 adds SignalVoltage.
         ' GPanel's row count (7 or 8) must match.
         For n As Integer = 0 To chartCount
@@ -145,7 +145,7 @@ Public Class objChartPageQuality
         For i As Integer = 0 To UBound(QChart)
             Dim j As Byte = 0
             For Each MyDataPoint As DataVisualization.Charting.DataPoint In QChart(i).Series(0).Points
-                Dim DataVal As Double
+                Dim DataVal As Double = 0
                 ' Points are matched to query rows by their DataKey custom property. That property
                 ' must equal the QualityParams ChartKey, with the Phase value appended for
                 ' three-phase parameters.
@@ -276,6 +276,8 @@ Public Class objChartPageQuality
         Exit Sub
 
 NapakaGraf:
+        If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+        If MyAnalyzes.DbConnection.State <> ConnectionState.Closed Then MyAnalyzes.DbConnection.Close()
         frmGrafAnalize.Cursor = Cursors.Default
         MsgNapakaGraf()
     End Sub
