@@ -170,8 +170,11 @@ ErrorHandler:
             ' Header text is always included so pasted columns stay labelled.
             StatisticsGrid.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
 
-            Clipboard.Clear()
-            Clipboard.SetDataObject(StatisticsGrid.GetClipboardContent())
+            Dim GridContent As DataObject = StatisticsGrid.GetClipboardContent()
+            If GridContent IsNot Nothing Then
+                Clipboard.Clear()
+                Clipboard.SetDataObject(GridContent)
+            End If
         End If
     End Sub
 
