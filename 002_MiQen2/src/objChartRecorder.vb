@@ -131,7 +131,7 @@ Public Class objChartRecorder
                 If Enotaline = "" Then
                     Enotaline = title & ser.Tag
                 Else
-                    If InStr(Enotaline, CStr(ser.Tag)) = 0 Then
+                    If InStr(", " & Enotaline & ", ", ", " & title & CStr(ser.Tag) & ", ") = 0 Then
                         Enotaline = Enotaline & ", " & title & ser.Tag
                     End If
                 End If
