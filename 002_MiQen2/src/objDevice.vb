@@ -46,7 +46,10 @@ Public Class objDevice
         Dim VersionInstalled As New objSoftwareVersion
         VersionInstalled.VerText = SoftVer
 
-        If VersionInstalled.ToNumber < UpgradeInfo.VersionAvailable.ToNumber Then
+        Dim IsNewer As Boolean = False
+        IsNewer = (VersionInstalled.ToNumber < UpgradeInfo.VersionAvailable.ToNumber)
+
+        If IsNewer Then
             If UpgradeInfo.Notified = False Then
                 '1_Upozorenje o novom softveru _All
                 '###################_Naziv uredaja___ima dostupnu novu verziju softvera.
