@@ -44,13 +44,13 @@ Public Class objExplorer
             MyComm.MSComm.Parity = MyComms.Paritys(1).Key
             Response = MyComm.ReadBlock(30001, 13)
             Vv = MyComm.DecodeDeviceInfo(Response, SerNo, SoftVer)
+            ' Info_Mode 3 devices are read again at 39001, and that read replaces type, serial
+            ' number and version.
+            If Vv <> "" AndAlso MySMA.DevGamas(MySMA.Devices(Vv).Gama).Info_Mode = 3 Then
+                Response = MyComm.ReadBlock(39001, 13) '
+                Vv = MyComm.DecodeDeviceInfo(Response, SerNo, SoftVer)
+            End If
             If Vv <> "" Then 'Prepoznana je bila naprava
-                ' Info_Mode 3 devices are read again at 39001, and that read replaces type, serial
-                ' number and version.
-                If MySMA.DevGamas(MySMA.Devices(Vv).Gama).Info_Mode = 3 Then
-                    Response = MyComm.ReadBlock(39001, 13) '
-                    Vv = MyComm.DecodeDeviceInfo(Response, SerNo, SoftVer)
-                End If
 
                 'Ponovno branje komnikacijske hitrosti
                 Response = MyComm.ReadBlock(MySMA.DevGamas(MySMA.Devices(Vv).Gama).Comm_Reg(Port), MySMA.DevGamas(MySMA.Devices(Vv).Gama).Comm_Len)
@@ -395,6 +395,7 @@ Public Class objExplorer
                 Return ResponseStatus
             ElseIf ResponseStatus = 255 Then    'Med sprejemanje je nastala napaka
                 ResponseStatus = 0
+                UdpClient.Close()
                 UdpClient = New Net.Sockets.UdpClient
                 randState = New StateObject(UdpClient, New Net.IPEndPoint(Net.IPAddress.Parse(newIpAddress), 0))
                 UdpClient.Send(SendBytes, SendBytes.Length, RemoteIpEndPoint)
@@ -408,6 +409,7 @@ Public Class objExplorer
                 Return ResponseStatus
             End If
         Next
+        UdpClient.Close()
         Return 0
     End Function
 
@@ -417,7 +419,10 @@ Public Class objExplorer
         Dim s As New StateObject(u, e)
         Try
             Dim ReceiveBytes() As Byte = u.EndReceive(ar, e)
-            DecodeUdpPocket(e.Address.ToString, ReceiveBytes)
+            Try
+                DecodeUdpPocket(e.Address.ToString, ReceiveBytes)
+            Catch
+            End Try
             ' Re-arms the receive so every reply to the broadcast is handled, not just the first.
             ' This runs on a thread-pool thread.
             u.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), s)
