@@ -211,7 +211,7 @@ Public Class objFileExplorer
         '---------------------------------
         Dim MyExt As String = IO.Path.GetExtension(e.Name).ToLower
         'check if directory
-        If MyExt = "" Then
+        If IO.Directory.Exists(e.FullPath) Then
             Dim item As New ListViewItem(e.Name, "Folder")
             item.Tag = e.FullPath
             item.Name = e.Name
