@@ -63,7 +63,7 @@ Public Class objFtpClient
             Directory.CreateDirectory(LocalFolder)
         End If
         Dim LocalFile As New FileInfo(LocalFilename)
-        Dim OutStream As FileStream = LocalFile.OpenWrite()
+        Dim OutStream As FileStream = LocalFile.Create()
         Dim Ftp As FtpWebRequest = GetRequest(Hostname & SourceFilename, KeepAlive)
         BytesTotal = 0
         Ftp.Method = "RETR"
@@ -71,8 +71,8 @@ Public Class objFtpClient
 
         Dim Buffer() As Byte
         Dim BytesRead As Integer
-        Dim Response As FtpWebResponse
-        Dim ResponseStream As Stream
+        Dim Response As FtpWebResponse = Nothing
+        Dim ResponseStream As Stream = Nothing
         Try
             Response = CType(Ftp.GetResponse(), FtpWebResponse)
             ResponseStream = Response.GetResponseStream()
@@ -87,7 +87,10 @@ Public Class objFtpClient
                 BytesTotal += BytesRead
                 RaiseEvent ProgressChanged(BytesRead, BytesTotal)
                 If CancelFlag Then
+                    CancelFlag = False
                     OutStream.Close()
+                    ResponseStream.Close()
+                    Response.Close()
                     ' A cancelled or failed download leaves no partial local file.
                     LocalFile.Delete()
                     RaiseEvent ActionCompleted("Cancel", Nothing)
@@ -101,6 +104,8 @@ Public Class objFtpClient
             Response.Close()
         Catch ex As Exception
             OutStream.Close()
+            If ResponseStream IsNot Nothing Then ResponseStream.Close()
+            If Response IsNot Nothing Then Response.Close()
             LocalFile.Delete()
             RaiseEvent ActionCompleted("ErrorDownload", ex)
             Return False
