@@ -75,6 +75,7 @@ Public Class objFtpFile
         Me.Size = FileInfo.Size
         Me.DateTime = FileInfo.FileDateTime
         Me.TriggerDateTime = FileInfo.TriggerDateTime
+        Me.FolderKey = FolderKey
         Me.GroupKey = myGroupKey
         Me.SubGroupText = mySubGroupText
 
