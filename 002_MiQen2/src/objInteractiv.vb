@@ -157,7 +157,7 @@ Public Class objInteractiv
                 AlarmStatusControl.Location = New System.Drawing.Point(97 + BorderWidth, 274 + BorderWidth)
                 AlarmReg = "30191"
                 InterForm.lblOK.Visible = True
-            Case "MC7X4"
+            Case "MC7X4", "MW7X4"
                 InterForm.lblUp.Size = New System.Drawing.Size(41, 25)
                 InterForm.lblUp.Location = New System.Drawing.Point(284 + BorderWidth, 290 + BorderWidth)
                 InterForm.lblOK.Size = New System.Drawing.Size(41, 25)
@@ -355,7 +355,14 @@ exit_sub:
                 Next x
             Next Stevec
         Next i
+        Dim OldImage As Image = InterForm.picLCD.Image
         InterForm.picLCD.Image = ResizeImage(img)
+        If OldImage IsNot Nothing Then OldImage.Dispose()
+        img.Dispose()
+        g.Dispose()
+        g2.Dispose()
+        LCDBackBrush.Dispose()
+        LCDForeBrush.Dispose()
         InterForm.picLCD.BackColor = MySMA.LcdIlumination.Colors(MySMA.LcdIlumination.Selected).BackColor
 
     End Sub
@@ -367,6 +374,7 @@ exit_sub:
         Dim g As Graphics = Graphics.FromImage(TimageCollor)
 
         g.DrawImage(ImageCollor, 0, 0, TimageCollor.Width + 1, TimageCollor.Height + 1)
+        g.Dispose()
         Return TimageCollor
 
     End Function
@@ -378,7 +386,9 @@ exit_sub:
         ' The larger-zoom types draw the message on a 200x100 bitmap with a bigger font. It is not
         ' passed through ResizeImage.
         If Zoom > 1.5 Then
+            img.Dispose()
             img = New Bitmap(200, 100)
+            LCDFont.Dispose()
             LCDFont = New Font("Arial", 14, FontStyle.Bold)
         End If
         Dim g As Graphics = Graphics.FromImage(img)
@@ -399,7 +409,14 @@ exit_sub:
         myPoint = New PointF((img.Width - g.MeasureString(Tex, LCDFont).Width) / 2, CSng(15 + g.MeasureString(Tex, LCDFont).Height * 1.3))
         g.DrawString(Tex, LCDFont, LCDForeBrush, myPoint)
 
+        Dim OldImage As Image = InterForm.picLCD.Image
         InterForm.picLCD.Image = img
+        If OldImage IsNot Nothing Then OldImage.Dispose()
+        g.Dispose()
+        g2.Dispose()
+        LCDBackBrush.Dispose()
+        LCDForeBrush.Dispose()
+        LCDFont.Dispose()
         InterForm.picLCD.BackColor = MySMA.LcdIlumination.Colors(MySMA.LcdIlumination.Selected).BackColor
     End Sub
 
