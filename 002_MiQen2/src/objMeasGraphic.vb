@@ -209,7 +209,7 @@ Public Class objMeasGraphic
                 QChart(4) = New objQualityChart("Plt", True, ResLang.GetString("Res60_MeasRes_Q_Plt"), False, 1, {"Plt1", "Plt2", "Plt3"}, {PqPhase1(QConnection), PqPhase2(QConnection), PqPhase3(QConnection)}, {"Q_Flik_Kak1", "Q_Flik_Kak1", "Q_Flik_Kak1"})
                 QChart(5) = New objQualityChart("THD", True, ResLang.GetString("Res60_MeasRes_Q_THD"), False, 1, {"THD1", "THD2", "THD3"}, {PqPhase1(QConnection), PqPhase2(QConnection), PqPhase3(QConnection)}, {"Q_Har_Kak1", "Q_Har_Kak1", "Q_Har_Kak1"})
                 QChart(6) = New objQualityChart("Har", True, ResLang.GetString("Res60_MeasRes_Q_Har"), True, 1, {"Har1", "Har2", "Har3"}, {PqPhase1(QConnection), PqPhase2(QConnection), PqPhase3(QConnection)}, {"Q_Har_Kak2", "Q_Har_Kak2", "Q_Har_Kak2"})
-                QChart(7) = New objQualityChart("SignalVoltage", True, ResLang.GetString("Res60_MeasRes_Q_Usig"), True, 2, {"SigU1", "SigU1", "SigU1"}, {PqPhase1(QConnection), PqPhase2(QConnection), PqPhase3(QConnection)}, {"Q_SigV_Kak", "Q_SigV_Kak", "Q_SigV_Kak"})
+                QChart(7) = New objQualityChart("SignalVoltage", True, ResLang.GetString("Res60_MeasRes_Q_Usig"), True, 2, {"SigU1", "SigU2", "SigU3"}, {PqPhase1(QConnection), PqPhase2(QConnection), PqPhase3(QConnection)}, {"Q_SigV_Kak", "Q_SigV_Kak", "Q_SigV_Kak"})
 
                 ' Chart 7 is created and refreshed in every case, but it is added to the panel
                 ' only when q is 7.
@@ -428,9 +428,9 @@ Public Class objMeasGraphic
             ' On line-to-line connections each voltage phasor is rotated by the law of sines on
             ' the voltage triangle: offset = asin(U_2 * sin(FI_Upp1) / Upp_1). With U_2 / Upp_1 =
             ' 1/√3 and FI_Upp1 = 120°, the sine is 0.866, the ratio is 0.5 and the offset is 30°.
-            F_U1_Angle = F_U1_Angle + 180 * Math.Asin(ConvertAmplitude(DataPoints("U_2").ValueNoPrefix, DataPoints("U_2").ParamCode) * Math.Sin(DataPoints("FI_Upp1").Value * Math.PI / 180) / Amplitude(0)) / Math.PI
-            F_U2_Angle = F_U2_Angle + 180 * Math.Asin(ConvertAmplitude(DataPoints("U_3").ValueNoPrefix, DataPoints("U_3").ParamCode) * Math.Sin(DataPoints("FI_Upp2").Value * Math.PI / 180) / Amplitude(1)) / Math.PI
-            F_U3_Angle = F_U3_Angle + 180 * Math.Asin(ConvertAmplitude(DataPoints("U_1").ValueNoPrefix, DataPoints("U_1").ParamCode) * Math.Sin(DataPoints("FI_Upp3").Value * Math.PI / 180) / Amplitude(2)) / Math.PI
+            If Amplitude(0) <> 0 Then F_U1_Angle = F_U1_Angle + 180 * Math.Asin(ConvertAmplitude(DataPoints("U_2").ValueNoPrefix, DataPoints("U_2").ParamCode) * Math.Sin(DataPoints("FI_Upp1").Value * Math.PI / 180) / Amplitude(0)) / Math.PI
+            If Amplitude(1) <> 0 Then F_U2_Angle = F_U2_Angle + 180 * Math.Asin(ConvertAmplitude(DataPoints("U_3").ValueNoPrefix, DataPoints("U_3").ParamCode) * Math.Sin(DataPoints("FI_Upp2").Value * Math.PI / 180) / Amplitude(1)) / Math.PI
+            If Amplitude(2) <> 0 Then F_U3_Angle = F_U3_Angle + 180 * Math.Asin(ConvertAmplitude(DataPoints("U_1").ValueNoPrefix, DataPoints("U_1").ParamCode) * Math.Sin(DataPoints("FI_Upp3").Value * Math.PI / 180) / Amplitude(2)) / Math.PI
         End If
 
         ' The angle is mirrored as 360 - angle, so phasors turn opposite to the chart's X axis. A
