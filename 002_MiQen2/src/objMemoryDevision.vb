@@ -213,6 +213,7 @@ Public Class objMemoryDevision
                             End If
                         End If
                     End If
+                    If Parts.Item("A").Blocks < 0 Then Parts.Item("A").Blocks = 0
                     Parts.Item("Alarm").Blocks = Novo - Parts.Item("A").Blocks - Parts.Item("B").Blocks - Parts.Item("C").Blocks - Parts.Item("D").Blocks ' dodano
                 Else
                     If Parts.Item("Alarm").Blocks < 64 Then Parts.Item("Alarm").Blocks = 64
@@ -220,6 +221,7 @@ Public Class objMemoryDevision
                     If Parts.Item("B").Blocks < 0 Then
                         Parts.Item("A").Blocks = Parts.Item("A").Blocks + Parts.Item("B").Blocks : Parts.Item("B").Blocks = 0
                     End If
+                    If Parts.Item("A").Blocks < 0 Then Parts.Item("A").Blocks = 0
                     Parts.Item("Alarm").Blocks = Novo - Parts.Item("A").Blocks - Parts.Item("B").Blocks ' dodano
                 End If
 
