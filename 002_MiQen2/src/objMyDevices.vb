@@ -94,7 +94,8 @@ Public Class objMyDevices
                 End Select
 
             Next
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
         ' This sits after the Try, so the list view is released even when the file cannot be
         ' parsed.
@@ -110,7 +111,8 @@ Public Class objMyDevices
         Dim xmlWriterSettings As New Xml.XmlWriterSettings()
         xmlWriterSettings.Indent = True
         Try
-            Using xmlWriter As XmlWriter = xml.XmlWriter.Create(MyApp.MyDevicesFileName)
+            Dim tmpFileName As String = MyApp.MyDevicesFileName & ".tmp"
+            Using xmlWriter As XmlWriter = xml.XmlWriter.Create(tmpFileName)
                 xmlWriter.WriteStartDocument()
                 xmlWriter.WriteStartElement("MyDevices")
 
@@ -160,7 +162,10 @@ Public Class objMyDevices
                 xmlWriter.WriteEndElement()
                 xmlWriter.WriteEndDocument()
             End Using
-        Catch
+            File.Copy(tmpFileName, MyApp.MyDevicesFileName, True)
+            File.Delete(tmpFileName)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
