@@ -75,11 +75,13 @@ Public Class objAlarmListMonthSelector
             ' end up as February then March.
             Me.Items.Insert(0, item)
         Loop
+        reader.Close()
+        command.Dispose()
 
         If Me.Items.Count > 0 Then
             ' Item 0 is the earliest month found.
             Me.Items.Item(0).Selected = True
-            MDIForm1.Cursor = Cursors.WaitCursor
+            MDIForm1.Cursor = Cursors.Default
         End If
 
     End Sub
