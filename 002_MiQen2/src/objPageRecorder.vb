@@ -55,6 +55,7 @@ Public Class objRecorderGridView
 
     Private TableName As String
     Private Part As MiQen2.clsMemoryPart
+    Private GridMenu As ContextMenuStrip
 
     ''' <summary>
     ''' An empty InitialDate leaves the grid unbound, because RefreshGrid returns early.
@@ -137,7 +138,10 @@ Public Class objRecorderGridView
         ' No menu is offered on an empty grid. A new menu is built on every right click.
         If Me.RowCount = 0 Then Exit Sub
 
-        Dim strip As New ContextMenuStrip
+        ' The menu from the previous click is released before the new one is built.
+        If GridMenu IsNot Nothing Then GridMenu.Dispose()
+        GridMenu = New ContextMenuStrip
+        Dim strip As ContextMenuStrip = GridMenu
 
         strip.Items.Add(New ToolStripMenuItem(ResLang.GetString("Res10_MDI_B20"), MDIForm1.mnuCopy.Image, New EventHandler(AddressOf CopyGrid), "Copy"))
 
