@@ -33,6 +33,7 @@ Public Class objParamSelector
     End Sub
 
     Sub btnParameter_Click(sender As Object, e As EventArgs) Handles btnParameter.Click
+        If sender Is btnParameter Then Exit Sub
         MDIForm1.Cursor = Cursors.WaitCursor
         ' The button Tag must hold text convertible to Short, or CShort throws.
         ChangeGroup(CShort(sender.tag.ToString), sender.Text)
