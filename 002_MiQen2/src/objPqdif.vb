@@ -19,6 +19,8 @@ Public Class objPqdifExporter
     Private ContainerIndex As Integer
     Private DataSourceHandle As Integer
     Private ObservationHandle As Integer
+    Private ObservationHandles As New List(Of Integer)
+    Private DataSourceHandles As New List(Of Integer)
 
     Public Sub New(ByVal MyMainMemoObj As clsMemory)
         MainMemoObj = MyMainMemoObj
@@ -231,6 +233,7 @@ Public Class objPqdifExporter
         If Handle < 0 Then Error -1
 
         If tmpLogicalObj.RecordRequestDataSource2(Handle, DataSourceHandle) < 0 Then Error -1
+        DataSourceHandles.Add(DataSourceHandle)
 
         If tmpLogicalObj.DataSourceSetEffective(DataSourceHandle, DateEffective) < 0 Then Error -1
 
@@ -249,6 +252,7 @@ Public Class objPqdifExporter
 
         ObservationID = tmpLogicalObj.RecordCreateObservation2(MonitorSettingID + 1, Observations(ObservationKey).Text, ObservationStartDate, ObservationEndDate, xb_Deklaracije.MySMA.PqdifTagIDs.ID_TRIGGER_METH_PERIODIC, ObservationEndDate, ObservationTrigger)
         If tmpLogicalObj.RecordRequestObservation2(ObservationID, ObservationHandle) < 0 Then Error -1
+        ObservationHandles.Add(ObservationHandle)
 
         NominalValue = 100
 
@@ -371,10 +375,14 @@ Public Class objPqdifExporter
 
         If Result >= 0 Then
             With pqdifLogicalObj
-                ' Only the handles from the most recent AddObservation call are stored in these
-                ' fields, so only those are released here.
-                .RecordReleaseObservation2(ObservationHandle)
-                .RecordReleaseDataSource2(DataSourceHandle)
+                ' The handles from every AddObservation call are kept in these lists, so all of
+                ' them are released here.
+                For Each h In ObservationHandles
+                    .RecordReleaseObservation2(h)
+                Next
+                For Each h In DataSourceHandles
+                    .RecordReleaseDataSource2(h)
+                Next
             End With
 
 
@@ -382,6 +390,10 @@ Public Class objPqdifExporter
             If tmpObj.Close < 0 Then Error 1
 
         Else
+            tmpObj.Close()
+            tmpObj = Nothing
+            pqdifPhysicalObj = Nothing
+            pqdifLogicalObj = Nothing
             Error 1
         End If
 
