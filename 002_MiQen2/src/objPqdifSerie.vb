@@ -70,18 +70,18 @@ Public Class objPqdifSerie
                         ItemKeyImpExp = "ImpExpEnCnt" & Right("00" & MemorySett.Proc100.Params.Item(ParamCode).Flag, 2)
                         If MemorySett.Proc100.Units.Items.ContainsKey(ItemKeyImpExp) Then
                             ID_QC += ImpExp2PqdifIdent(MemorySett.Proc100.Units.Items(ItemKeyImpExp).Text)
-                        End If
 
-                        ' Keys 5–7, 9–11 and 13–15 map to phases A, B and C. Any other key keeps
-                        ' the phase from the measurement.
-                        Select Case MemorySett.Proc100.Units.Items(ItemKeyImpExp).Key
-                            Case 5, 6, 7
-                                ID_Phase = "ID_PHASE_AN"
-                            Case 9, 10, 11
-                                ID_Phase = "ID_PHASE_BN"
-                            Case 13, 14, 15
-                                ID_Phase = "ID_PHASE_CN"
-                        End Select
+                            ' Keys 5–7, 9–11 and 13–15 map to phases A, B and C. Any other key keeps
+                            ' the phase from the measurement.
+                            Select Case MemorySett.Proc100.Units.Items(ItemKeyImpExp).Key
+                                Case 5, 6, 7
+                                    ID_Phase = "ID_PHASE_AN"
+                                Case 9, 10, 11
+                                    ID_Phase = "ID_PHASE_BN"
+                                Case 13, 14, 15
+                                    ID_Phase = "ID_PHASE_CN"
+                            End Select
+                        End If
                     End If
 
                 End If
