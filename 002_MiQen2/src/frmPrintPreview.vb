@@ -28,7 +28,6 @@ Public Class frmPrintPreview
 
     Private Sub PrintButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintButton.Click
         MDIForm1.Cursor = Cursors.WaitCursor
-        ' A new job: the previewed document's rows are marked printed, so printing it again never ends.
         PrintDocument("Print", MDIActiveForm, Nothing)
         MDIForm1.Cursor = Cursors.Default
     End Sub

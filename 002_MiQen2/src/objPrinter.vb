@@ -246,7 +246,7 @@ NextPage:
         For Each I In PrintData.DataRows
 
             If I.Value.IsPrinted = False Then
-                If ThisPageIsInPrintRange Then NextPageIsNeeded = I.Value.PrintRow(y, e, PrintData.CheckWidth, False)
+                If ThisPageIsInPrintRange Then NextPageIsNeeded = I.Value.PrintRow(y, e, PrintData.CheckWidth, False) Else I.Value.IsPrinted = True
                 ' Each data row advances by the font height of its cell under key 1, so every data
                 ' row needs a cell with that key. Rows keyed by column index therefore need a grid
                 ' with at least two columns.
@@ -291,12 +291,29 @@ Footer:
         End If
 
         ' Unless the last PrintRow reported a pending row, the next page is set to start at
-        ' LastDataRow, and another page is requested whenever any data rows exist.
+        ' LastDataRow, and another page is requested while unprinted data rows remain and the
+        ' next page is in the print range.
         If Not NextPageIsNeeded Then
             HeaderIsOnAnotherPage = True
-            If PrintData.DataRows.Count > 0 Then e.HasMorePages = True
+            If PrintData.DataRows.Count > 0 AndAlso HasUnprintedRows() AndAlso IsPageInPrintRange(CType(PageNumber + 1, Short), e) Then e.HasMorePages = True
+        End If
+
+        If Not e.HasMorePages Then
+            PageNumber = 0
+            HeaderIsOnAnotherPage = False
+            LastDataRow = 0
+            For Each I In PrintData.DataRows
+                I.Value.IsPrinted = False
+            Next
         End If
     End Sub
+
+    Private Function HasUnprintedRows() As Boolean
+        For Each I As KeyValuePair(Of Short, objPrintRow) In PrintData.DataRows
+            If Not I.Value.IsPrinted Then Return True
+        Next
+        Return False
+    End Function
 
     Private Function IsPageInPrintRange(ByVal PageNumber As Short, ByVal e As System.Drawing.Printing.PrintPageEventArgs) As Boolean
         Dim FromPage As Short
