@@ -29,6 +29,7 @@ Public Class objReportPartInfo
             dr = Cmd.ExecuteReader
             dr.Read()
             If dr.HasRows = True Then TablesPerReport = dr.Item("RecordsPerReport")
+            dr.Close()
         End If
         'RecordCount 
         Cmd = New OleDbCommand("SELECT COUNT(T_Stamp) As RecordCount FROM " & TableName, DbConnection)
@@ -36,6 +37,7 @@ Public Class objReportPartInfo
         dr.Read()
         ' The row count is divided into reports, e.g. 300 rows with 3 rows per stamp gives 100.
         RecordCount = dr.Item("RecordCount") / TablesPerReport
+        dr.Close()
         If RecordCount > 0 Then
             'First Date
             Cmd = New OleDbCommand("SELECT T_Stamp As FirstDate FROM " & TableName & " ORDER BY T_Stamp ASC", DbConnection)
@@ -51,6 +53,7 @@ Public Class objReportPartInfo
             dr.Read()
             tmp1 = dr.Item("LastDate")
             LastDate = DateSerial(tmp1.Year, tmp1.Month, tmp1.Day)
+            dr.Close()
         Else
             ' An empty table leaves both dates empty, which ToStringDates returns as "".
             FirstDate = ""
@@ -77,7 +80,9 @@ Public Class objReportPartInfo
                                                 " WHERE T_Stamp >= " & DateS & " AND T_Stamp < " & DateE, DbConnection)
         dr = Cmd.ExecuteReader
         dr.Read()
-        Return dr.Item("RecordCount")
+        GetRecordsCount = dr.Item("RecordCount")
+        dr.Close()
+        DbConnection.Close()
     End Function
 
     Overrides Function ToString() As String
