@@ -242,6 +242,7 @@ Public Class objQualityReport
                 Code = 65
             End If
             ' Every code must exist in the quality parameters, or the lookup throws.
+            HasPercentage = False
             If QualityReportStyle = 2 And Not MyAnalyzes.QualityParams.Item(Code).Percent Then
                 HasPercentage = True
             End If
