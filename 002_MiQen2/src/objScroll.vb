@@ -124,8 +124,11 @@ Public Class objChartScroll
         ScrollBar.Value = 0
         Select Case PageType
             Case "Recorder"
-                ScrollBar.Maximum = DateDiff(DateInterval, StartDate, EndDate)
-                ScrollBar.Value = DateDiff(DateInterval, StartDate, DateSelected)
+                ' Week view counts whole seven-day steps, matching DateAdd below.
+                Dim DiffInterval As Microsoft.VisualBasic.DateInterval = DateInterval
+                If DateInterval = Microsoft.VisualBasic.DateInterval.WeekOfYear Then DiffInterval = Microsoft.VisualBasic.DateInterval.Weekday
+                ScrollBar.Maximum = DateDiff(DiffInterval, StartDate, EndDate)
+                ScrollBar.Value = DateDiff(DiffInterval, StartDate, DateSelected)
 
                 ' Snaps the selection to a whole step from StartDate, e.g. Day view, start 3 Mar
                 ' 08:00, selected 5 Mar 14:00 gives 2 and so 5 Mar 08:00.
