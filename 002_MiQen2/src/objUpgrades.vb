@@ -164,7 +164,7 @@ Public Class objWebDownload
         If IsNothing(objStatus) Then Exit Sub
         Dim bytesIn As Double = Double.Parse(e.BytesReceived.ToString())
         Dim totalBytes As Double = Double.Parse(e.TotalBytesToReceive.ToString())
-        Dim percentage As Double = bytesIn / totalBytes * 100
+        Dim percentage As Double = If(totalBytes > 0, bytesIn / totalBytes * 100, 0)
         objStatus.Text = strFileName & " (" & Integer.Parse(Math.Truncate(percentage).ToString()) & "%)"
         objStatus.Bar1.Value = Integer.Parse(Math.Truncate(percentage).ToString())
         objStatus.lblStatus1.Text = ResLang.GetString("Res10_MDI_5_FileSize") & " " & AutoPredponaByte(totalBytes)
