@@ -58,10 +58,11 @@ Module xb_CommFlag
 
         ' Asks the device to switch to the rate code from ConvertFromBaud. Rates not in its table
         ' are sent as code "5".
-        myComPort.Write(ACK & "0" & BaudRate_To_Write & "1" & vbCrLf)
+        Dim AckToWrite As String = ACK & "0" & BaudRate_To_Write & "1" & vbCrLf
+        myComPort.Write(AckToWrite)
         ' Gives the acknowledgement time to leave at 300 baud before the port closes and reopens
-        ' at the new rate.
-        Sleep(100)
+        ' at the new rate: ten bits per character (start, 7 data, parity, stop) plus 100 ms.
+        Sleep(AckToWrite.Length * 10 * 1000 \ myComPort.BaudRate + 100)
         myComPort.Close()
         myComPort.BaudRate = CInt(BaudRate)
         myComPort.DataBits = 7
