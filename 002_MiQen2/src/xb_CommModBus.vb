@@ -544,13 +544,14 @@ Retry:
         Dim Reg As Int32
         Dim bes As Object
 
-        If SerNo.Length <> 8 Then SNMBwrite1 = 3
+        If SerNo.Length <> 8 Then Return 3
 
         Reg = StartReg - 40000
         FC = Chr(6)
         OkvMB = Chr(0) & "L" & SerNo & FC & WordHL(Reg) & WordHL(Value)
         bes = 8
         Rec = ""
+        SNMBwrite1 = 1
         If BrFlag = 0 Then
             CRCout(OkvMB)
             StevTim = -Delay - 2
