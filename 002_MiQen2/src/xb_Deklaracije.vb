@@ -82,8 +82,8 @@ Public Class objPqdifTagIDs
         ' null keys.
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_DegC"), New objAnalogueUnit("ID_QM_TEMPERATURE", "ID_QU_CELCIUS"))
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_DegF"), New objAnalogueUnit("ID_QM_TEMPERATURE", "ID_QU_DEGREES"))
-        AnalogueUnit.Add(ResLang.GetString("Res26_Unit_Bar"), New objAnalogueUnit("D_QM_PRESSURE", "ID_QU_BARS"))
-        AnalogueUnit.Add(ResLang.GetString("Res26_Unit_Pa"), New objAnalogueUnit("D_QM_PRESSURE", "ID_QU_PASCALS"))
+        AnalogueUnit.Add(ResLang.GetString("Res26_Unit_Bar"), New objAnalogueUnit("ID_QM_PRESSURE", "ID_QU_BARS"))
+        AnalogueUnit.Add(ResLang.GetString("Res26_Unit_Pa"), New objAnalogueUnit("ID_QM_PRESSURE", "ID_QU_PASCALS"))
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_m"), New objAnalogueUnit("ID_QM_POSITION", "ID_QU_METERS"))
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_V"), New objAnalogueUnit("ID_QM_VOLTAGE", "ID_QU_VOLTS"))
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_A"), New objAnalogueUnit("ID_QM_CURRENT", "ID_QU_AMPS"))
@@ -91,7 +91,7 @@ Public Class objPqdifTagIDs
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_Proc"), New objAnalogueUnit("ID_QM_STATUS", "ID_QU_PERCENT"))
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_T"), New objAnalogueUnit("ID_QM_FLUXDENSITY", "ID_QU_TESLAS"))
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_Wb"), New objAnalogueUnit("ID_QM_MFIELD", "ID_QU_WEBERS"))
-        AnalogueUnit.Add(ResLang.GetString("Res26_Unit_N"), New objAnalogueUnit("ID_QM_FORCE", "D_QU_NEWTONS"))
+        AnalogueUnit.Add(ResLang.GetString("Res26_Unit_N"), New objAnalogueUnit("ID_QM_FORCE", "ID_QU_NEWTONS"))
         AnalogueUnit.Add(ResLang.GetString("Res26_Unit_Nm"), New objAnalogueUnit("ID_QM_TORQUE", "ID_QU_NEWTONMETERS"))
 
         ' Each entry stores a fresh four-Integer array. A caller who changes the array it gets
