@@ -120,7 +120,11 @@ Public Class FtpTests
             For Each Item As ListViewItem In Files.Items
                 Item.Checked = Item.Text = "20261203_142233"
             Next
-            FtpTab("FtpDownloadFiles", "ftp350")
+            ' A longer file from an earlier download is overwritten whole.
+            Dim Earlier As String = MyDevices.SelectedDevice.FileDownloadFullName(MyDevices.SelectedDevice.FtpFiles.Values.Single(Function(f) f.Name = "20261203_142233.cfg").FullNamePC, 2026)
+            Directory.CreateDirectory(Path.GetDirectoryName(Earlier))
+            File.WriteAllBytes(Earlier, New Byte(99999) {})
+            FtpTab("FtpDownloadFiles", "ftp350", DialogResult.Yes)
             For Each Name In {"20261203_142233.cfg", "20261203_142233.dat"}
                 Dim Downloaded = MyDevices.SelectedDevice.FtpFiles.Values.Single(Function(f) f.Name = Name)
                 Assert.Equal(File.ReadAllBytes(Path.Combine(Ftp.RootFolder, "Records", "01", Name)), File.ReadAllBytes(MyDevices.SelectedDevice.FileDownloadFullName(Downloaded.FullNamePC, 2026)))
