@@ -32,6 +32,11 @@ Public Class ChartTests
             Assert.Equal({25, 25, 25}, Voltages.Series.Select(Function(s) s.Points.Count))
             Assert.Equal(230.0, Voltages.Series(0).Points(0).YValues(0), 3)
             Assert.Equal(232.4, Voltages.Series(0).Points(24).YValues(0), 3)
+            ' A click on the group button itself only opens its list of groups.
+            Dim Selector As objParamSelector = Descendants(Pages.OfType(Of objChartPageRecorder).Single).OfType(Of objParamSelector).First
+            Dim Group As String = Selector.btnParameter.Text
+            Selector.btnParameter.PerformClick()
+            Assert.Equal(Group, Selector.btnParameter.Text)
 
             ' A bar is the required quality (green when met) and the rest of the measured share stacked on it.
             Dim Charts = Descendants(Pages.OfType(Of objChartPageQuality).Single).OfType(Of Chart).ToDictionary(Function(c) c.Name)
