@@ -340,7 +340,18 @@ Public Class InstrumentTests
     <Fact>
     Public Sub ReadMemoryStoresTheRecorderRecordsFromTheStartDate()
         Connect()
+        ' Memory info of another device type is refused, and the menus come back.
+        MyFlash = New clsMemory
+        Refresh("ReadMemoryFlash")
+        Assert.True(Forms.MDIForm1.MainMenu1.Enabled)
+
         ReadMemoryInfo()
+        ' In the memory dialog the first template (since the last reading) stays picked.
+        Forms.frmMemoryInfoRead.Show()
+        Forms.frmMemoryInfoRead.cmbTemplate.SelectedIndex = 2
+        Forms.frmMemoryInfoRead.cmbTemplate.SelectedIndex = 0
+        Assert.Equal("Template1", Forms.frmMemoryInfoRead.cmbTemplate.SelectedItem.Key)
+        Forms.frmMemoryInfoRead.Hide()
         MyFlash.FileName = IO.Path.Combine(IO.Path.GetTempPath(), "InstrumentTests" & Now.Ticks & ".dd2")
         MyFlash.ReadingStartDate = Today.AddDays(-2)
         MyFlash.ReadingTemplate = "Template3"
