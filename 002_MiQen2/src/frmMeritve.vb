@@ -47,7 +47,7 @@ Public Class frmMeritve
     Sub TimerOnLine_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerOnLine.Tick
         ' Counts refreshes that failed in a row. Static, so it keeps its value across ticks and is
         ' cleared by a successful refresh or when it stops the timer.
-        Static BadCpunt As Byte
+        Static BadCount As Byte
         If Komuniciram = True Then Exit Sub
         If Not MyMeasurements.Simulation AndAlso Not MyComm.On_Start() Then
             TimerOnLine.Enabled = False
@@ -57,16 +57,16 @@ Public Class frmMeritve
         End If
         Me.Cursor = Cursors.AppStarting
         If Not MyMeasurements.RefreshOnTimer Then
-            BadCpunt += 1
+            BadCount += 1
             ' The third failure in a row stops the timer. A forced refresh follows only for a real
             ' device, not in simulation.
-            If BadCpunt = 3 Then
-                BadCpunt = 0
+            If BadCount = 3 Then
+                BadCount = 0
                 TimerOnLine.Enabled = False
                 If Not MyMeasurements.Simulation Then RefreshCommunication("RefreshButton", True)  'prisilimo zaženemo Refresh
             End If
         Else
-            BadCpunt = 0
+            BadCount = 0
         End If
         If MyMeasurements.Simulation Then
             ' Simulation opens no port, so there is nothing to close. The pause keeps the busy
