@@ -46,10 +46,7 @@ Public Class frmAnalize
         End If
         ' Hidden while the tabs are rebuilt and shown again only after all parts are added.
         TabControlAnalyzis.Visible = False
-        Dim OldPages(TabControlAnalyzis.TabPages.Count - 1) As TabPage
-        For i As Integer = 0 To OldPages.Length - 1
-            OldPages(i) = TabControlAnalyzis.TabPages(i)
-        Next
+        Dim OldPages As TabPage() = TabControlAnalyzis.TabPages.Cast(Of TabPage).ToArray()
         TabControlAnalyzis.TabPages.Clear()
         For Each OldPage As TabPage In OldPages
             OldPage.Dispose()

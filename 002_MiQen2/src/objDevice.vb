@@ -46,8 +46,7 @@ Public Class objDevice
         Dim VersionInstalled As New objSoftwareVersion
         VersionInstalled.VerText = SoftVer
 
-        Dim IsNewer As Boolean = False
-        IsNewer = (VersionInstalled.ToNumber < UpgradeInfo.VersionAvailable.ToNumber)
+        Dim IsNewer As Boolean = (VersionInstalled.ToNumber < UpgradeInfo.VersionAvailable.ToNumber)
 
         If IsNewer Then
             If UpgradeInfo.Notified = False Then

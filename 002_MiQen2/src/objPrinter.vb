@@ -295,7 +295,7 @@ Footer:
         ' next page is in the print range.
         If Not NextPageIsNeeded Then
             HeaderIsOnAnotherPage = True
-            If PrintData.DataRows.Count > 0 AndAlso HasUnprintedRows() AndAlso IsPageInPrintRange(CType(PageNumber + 1, Short), e) Then e.HasMorePages = True
+            If PrintData.DataRows.Values.Any(Function(Row) Not Row.IsPrinted) AndAlso IsPageInPrintRange(CType(PageNumber + 1, Short), e) Then e.HasMorePages = True
         End If
 
         If Not e.HasMorePages Then
@@ -307,13 +307,6 @@ Footer:
             Next
         End If
     End Sub
-
-    Private Function HasUnprintedRows() As Boolean
-        For Each I As KeyValuePair(Of Short, objPrintRow) In PrintData.DataRows
-            If Not I.Value.IsPrinted Then Return True
-        Next
-        Return False
-    End Function
 
     Private Function IsPageInPrintRange(ByVal PageNumber As Short, ByVal e As System.Drawing.Printing.PrintPageEventArgs) As Boolean
         Dim FromPage As Short
