@@ -199,7 +199,7 @@ Public Class objMyDevices
                 MyComms.ComObj("IP").IP_Delay = MyCOMM.IP_Delay
 
             Case "USB"
-                MyComms.ComObj("USB").Port = MyCOMM.IP_Port
+                MyComms.ComObj("USB").Port = MyCOMM.Port
 
             Case "IR"
                 MyComms.ComObj("IR").Port = MyCOMM.Port

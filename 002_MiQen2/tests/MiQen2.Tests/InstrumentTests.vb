@@ -212,6 +212,34 @@ Public Class InstrumentTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' My devices: a double-click on a saved USB device connects through its own port (a socat pty
+    ''' pair, as for the bus search) and identifies the instrument there.
+    ''' </summary>
+    <Fact>
+    Public Sub DoubleClickOnAUsbDeviceOfMyDevicesConnectsThroughItsPort()
+        Dim Com As String = "/dev/ttyUSB" & Process.GetCurrentProcess().Id
+        Dim Socat As Process = Process.Start("socat", "pty,raw,echo=0,link=" & Com & " pty,raw,echo=0,link=" & Com & "i")
+        Do Until IO.File.Exists(Com & "i") : Threading.Thread.Sleep(100) : Loop
+        Connect("--serial", Com & "i")
+        Dim Usb As New CommPortObj With {.Type = MyComms.Names("USB"), .Port = New ComboItem(Com, Com), .Speed = Nothing, .DeviceAddress = "33"}
+        MyDevices.Devices.Add("USB" & Com, New objMyDevice("MX350", "GNS", "USB", "", Usb, "", True, "", "", ""))
+        Forms.frmMyNewDevice.AddListView("USB" & Com, True)
+        Try
+            Answerer.Start()
+            GetType(frmMojeNaprave).GetMethod("lstDevices_DoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Forms.frmMojeNaprave, {Nothing, EventArgs.Empty})
+            Answerer.Stop()
+            Assert.Equal(Com, MyComms.ComObj("USB").Port.Key)
+            Assert.Equal("00012345", MyDevices.ActiveDeviceOnComm.SerNo)
+        Finally
+            Forms.frmMojeNaprave.lstDevices.Items.Remove(Forms.frmMojeNaprave.lstDevices.SelectedItems(0))
+            MyDevices.Devices.Remove("USB" & Com)
+            Socat.Kill()
+            IO.File.Delete(Com)
+            IO.File.Delete(Com & "i")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RefreshIdentifiesTheInstrument()
         Connect()
