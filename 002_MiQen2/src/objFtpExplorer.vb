@@ -335,12 +335,11 @@ Public Class objFtpExplorer
         Next
         FtpClient = New objFtpClient(MyDevices.SelectedDevice.Host, Username, Password)
         Dim KeepAlive As Boolean = True
-        ' More than 255 checked files throws OverflowException here.
-        Dim MyFilesCount As Byte = FileList.CheckedItems.Count
+        Dim MyFilesCount As Integer = FileList.CheckedItems.Count
         ZakleniMDI(False)
         MdiStatusBar_Ini("DeletingFiles", MyFilesCount, ProgressBarStyle.Blocks)
 
-        Dim i As Byte = 1
+        Dim i As Integer = 1
         For Each MyFile As objFtpFile In MyDevices.SelectedDevice.FtpFiles_Temp
             Dim FileKey As String = MyFile.FolderKey & MyFile.FullNameFtp
             If i = MyFilesCount Then KeepAlive = False

@@ -137,6 +137,18 @@ Public Class FtpTests
             Assert.False(File.Exists(Path.Combine(Ftp.ServedFolder, "PQDIF", "20261130_000000.pqd")))
             Assert.True(File.Exists(Path.Combine(Ftp.ServedFolder, "PQDIF", "20261207_000000.pqd")))
             Assert.Equal(6, Files.Items.Count)
+
+            ' More files than a byte counts are deleted as well.
+            For n As Integer = 1 To 300
+                File.WriteAllText(Path.Combine(Ftp.ServedFolder, "PQDIF", New DateTime(2025, 1, 1).AddMinutes(n).ToString("yyyyMMdd_HHmmss") & ".pqd"), "")
+            Next
+            FtpTab("FtpScanDevice", "ftp350")
+            For Each Item As ListViewItem In Files.Items
+                Item.Checked = Item.Text.StartsWith("20250101")
+            Next
+            FtpTab("FtpDeleteFiles", "ftp350", DialogResult.Yes)
+            Assert.Empty(Directory.GetFiles(Path.Combine(Ftp.ServedFolder, "PQDIF"), "20250101*"))
+            Assert.Equal(6, Files.Items.Count)
         Finally
             MyDevices.SelectedDevice = Nothing
             If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
