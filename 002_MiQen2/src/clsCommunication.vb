@@ -354,9 +354,9 @@ Err_Handler:
     Public Function WriteReg(ByVal Register As String, ByVal Value As String) As Byte
         Select Case MyComms.Selected
             Case "FLAG"
-                Return ("")
+                Return (1)
             Case "LPR"
-                Return ("")
+                Return (1)
             Case Else
                 Return (Modbus_Write(Register, Value))
         End Select
@@ -364,9 +364,9 @@ Err_Handler:
     Public Function WriteBlock(ByVal Register As String, ByVal Value As String) As Byte
         Select Case MyComms.Selected
             Case "FLAG"
-                Return ("")
+                Return (1)
             Case "LPR"
-                Return ("")
+                Return (1)
             Case Else
                 Return (Modbus_WriteBlock(Register, Value))
         End Select

@@ -296,6 +296,14 @@ Public Class InstrumentTests
         Refresh("ReadSettings")
 
         Assert.Equal("400", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
+
+        ' A FLAG link writes no Modbus registers: a write answers 1, no reply.
+        MyComms.Selected = "FLAG"
+        Try
+            Assert.Equal(1, CInt(MyComm.WriteReg(40101, CodeT1(1))))
+        Finally
+            MyComms.Selected = "IP"
+        End Try
     End Sub
 
     ''' <summary>
