@@ -238,15 +238,15 @@ Public Class objMiGraPdf
                     Dim _TextVal As String = _DictHeader.Value.Phases(_Phase).Text
 
                     ' In style 2 the four phase columns are only 10.7 / 4 ≈ 2.68 cm wide.
-                    ' Spaces go first, and dots only if the text is still too long. Example:
-                    ' "12.34 / 56.78 V" (15 chars) becomes "12.34/56.78V" (12 chars), so its
-                    ' dots stay.
+                    ' Spaces go first, and digit group separators only if the text is still too
+                    ' long. Example: "12.34 / 56.78 V" (15 chars) becomes "12.34/56.78V" (12
+                    ' chars); decimal points always stay.
                     If Report.QualityReportStyle = 2 And _TextVal.Length > 12 Then
                         _TextVal = _TextVal.Replace(" ", "")
                     End If
 
                     If Report.QualityReportStyle = 2 And _TextVal.Length > 12 Then
-                        _TextVal = _TextVal.Replace(".", "")
+                        _TextVal = _TextVal.Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "")
                     End If
 
                     ' CellText and Style are reused for every parameter. Each slot in range is

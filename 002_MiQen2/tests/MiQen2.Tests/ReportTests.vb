@@ -56,4 +56,34 @@ Public Class ReportTests
         Assert.Equal(-10.0, CDbl(Events.Rows(0).Cells("Value1").Value))
         Assert.True(Events.Columns("T_Stamp").Width > TextRenderer.MeasureText(Events.Rows(0).Cells("T_Stamp").FormattedValue, Events.Font).Width)
     End Sub
+
+    ''' <summary>
+    ''' Report style 2 (four narrow value columns), for a file whose voltage requirement is
+    ''' yearly: the period and year values, too long for a column, lose their spaces but keep
+    ''' their decimal points.
+    ''' </summary>
+    <Fact>
+    Public Sub StyleTwoReportKeepsTheDecimalPointsOfLongValues()
+        ShowMainForm()
+        Dim FileName As String = MakeDd2(DataFileTests.TempFile("Style2.dd2"))
+        Using Db As New MiQen2.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FileName)
+            Db.Open()
+            Dim Yearly As New MiQen2.OleDb.OleDbCommand("UPDATE [Setting] SET [Value] = ? WHERE [Param] = ?", Db)
+            Yearly.Parameters.AddWithValue("@Value", "251C0003")
+            Yearly.Parameters.AddWithValue("@Param", "Q_Volt_Kak1")
+            Yearly.ExecuteNonQuery()
+        End Using
+        MySMA.Devices("MX350").QualityReportStyle = 2
+        Try
+            Assert.True(Datoteka.OpenDataFile(FileName))
+            Dim Opened As String = InstrumentTests.CatchXdgOpen()
+            Datoteka.GeneratePqReport()
+            Dim Pdf As String = InstrumentTests.WaitForText(Opened)
+            Dim ToText = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim Summary As String = ToText.StandardOutput.ReadToEnd().Split(CChar(vbLf)).First(Function(Line) Line.TrimStart().StartsWith("Voltage") AndAlso Line.Contains("OK"))
+            Assert.Contains("99.50%/97.00%", Summary)
+        Finally
+            MySMA.Devices("MX350").QualityReportStyle = 1
+        End Try
+    End Sub
 End Class
