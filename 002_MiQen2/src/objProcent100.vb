@@ -159,7 +159,7 @@ Public Class objProcent100
         ' MeasKey 1210. This undoes the offset and scaling of GetProc2Value but not its clamping.
         If Params(ParamCode).MeasKey = 1210 Then Temp = -55 : If f400Hz = True Then Value /= 10
         If Params(ParamCode).MeasKey = 1211 Then Temp = -C_FreqN : Proc100 = 10
-        If Params(ParamCode).MeasKey = 1220 Then Value = Temperatura_C2F(Value, Units.Items("Temperature").Key)
+        If Params(ParamCode).MeasKey = 1220 Then Value = Temperatura_F2C(Value, Units.Items("Temperature").Key)
 
         ' Temp stays 0 for every other MeasKey, so only the scale is removed.
         Return Deli(Value + Temp, Proc100) * 100

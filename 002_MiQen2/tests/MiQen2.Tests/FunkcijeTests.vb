@@ -117,6 +117,12 @@ Public Class FunkcijeTests
         Assert.Equal(212.0, Temperatura_C2F(100, 1))
         Assert.Equal(100.0, Temperatura_C2F(100, 0))
         Assert.Equal(100.0, Temperatura_F2C(212, 1), 6)
+        ' A temperature parameter (1220) shown in °F goes back to percent through Celsius:
+        ' 122 °F is 50 °C, 50 % of a scale of 100.
+        Dim Proc As New objProcent100
+        Proc.Units.AddItem("Temperature", New ComboItem(1, "°F"))
+        Proc.Params.Add("7", New sctParamP100 With {.MeasKey = "1220", .MeasGroup = "0"})
+        Assert.Equal(50.0, Proc.GetValue2Proc(7, 122, "100"), 6)
 
         Assert.Equal(12.0, Linear_Fun(4, 20, 50))
         Assert.Equal(-4.0, Linear_Fun(4, 20, -50))
