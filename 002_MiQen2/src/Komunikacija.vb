@@ -567,7 +567,7 @@ Err_Handler:
     ''' <summary>
     ''' Reads the mask built by Download_GetChanges. Bit 4 aborts without asking. Bit 1 warns only
     ''' on devices with memory. Bits 2 and 3 share one prompt, with bit 3 selecting its variant. Bit
-    ''' 5 gets its own prompt. Any refused prompt cancels the download.
+    ''' 5 gets its own prompt, and bit 6 the subnet prompt. Any refused prompt cancels the download.
     ''' </summary>
     Function Download_ShowMsgBox(TypeOM As String, MsgBox As Integer) As Boolean
         If Decode_Bit(Hex(MsgBox), 4, 4) <> 0 Then
@@ -582,6 +582,9 @@ Err_Handler:
         End If
         If Decode_Bit(Hex(MsgBox), 5, 5) <> 0 Then
             If MsgDownload(3, False) = False Then Return False
+        End If
+        If Decode_Bit(Hex(MsgBox), 6, 6) <> 0 Then
+            If MsgSubnetMask() = False Then Return False
         End If
         Return True
     End Function

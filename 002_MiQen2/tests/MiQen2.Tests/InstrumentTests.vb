@@ -297,6 +297,15 @@ Public Class InstrumentTests
 
         Assert.Equal("400", MySettings.Settings("C_V_Prim").Reg(1).New_ValueDec)
 
+        ' A new IP address outside the subnet (bit 6 of the warnings) is asked about first; No
+        ' stops the download.
+        AnswerNo = True
+        Answerer.Start()
+        Assert.False(Download_ShowMsgBox("MX350", 64))
+        Answerer.Stop()
+        AnswerNo = False
+        Assert.Contains(Messages, Function(m) m.Contains(ResLang.GetString("Res99_03_Err_Comm_Subnet")))
+
         ' A FLAG link writes no Modbus registers: a write answers 1, no reply.
         MyComms.Selected = "FLAG"
         Try
