@@ -270,10 +270,10 @@ Public Class objFtpExplorer
         StatusBarDownload.Text = ResLang.GetString("Res15_Status_Downloading") & " (" & PercentDownload & "%)"
         StatusBarDownload.lblStatus1.Text = ResLang.GetString("Res15_Status_File") & " " & Path.GetFileNameWithoutExtension(FileDownloading.Name)
         StatusBarDownload.lblStatus2.Text = Integer.Parse(Math.Truncate((CDbl(BytesFile) / CDbl(FileDownloading.Size)) * 100).ToString) & ResLang.GetString("Res15_Status_PercentOf") & " " & AutoPredponaByte(FileDownloading.Size)
-        ' Static, so the counter survives across calls and downloads and is never reset. The time
-        ' left stays blank for the first 49 calls, then updates on every call.
+        ' Static, so the counter survives across calls and downloads and is never reset; it stops
+        ' at 50. The time left stays blank for the first 49 calls, then updates on every call.
         Static StatusBarUpdateCounter As Short
-        StatusBarUpdateCounter += 1
+        If StatusBarUpdateCounter < 50 Then StatusBarUpdateCounter += 1
         If StatusBarUpdateCounter >= 50 Then
             ' Extrapolates from the average rate so far. For example, 20,000 ms for a quarter of
             ' the bytes gives 20000 * (4 - 1) / 1000 + 1 = 61 seconds.
