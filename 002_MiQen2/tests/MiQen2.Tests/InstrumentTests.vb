@@ -10,6 +10,9 @@ Public Class InstrumentTests
     Implements IDisposable
 
     Private Instrument As Process
+    ''' <summary>The socat pty pair of ConnectOnPty and the program's end of it.</summary>
+    Private Socat As Process
+    Private Pty As String
     Private ReadOnly Answerer As New Timer With {.Interval = 100}
     Private PasswordToType As String = ""
     ''' <summary>While set, message boxes are confirmed (OK) and the save dialog saves to it.</summary>
@@ -35,6 +38,11 @@ Public Class InstrumentTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Answerer.Stop()
         If Instrument IsNot Nothing AndAlso Not Instrument.HasExited Then Instrument.Kill()
+        If Socat IsNot Nothing Then
+            Socat.Kill()
+            IO.File.Delete(Pty)
+            IO.File.Delete(Pty & "i")
+        End If
     End Sub
 
     ''' <summary>
@@ -45,6 +53,18 @@ Public Class InstrumentTests
         Instrument = StartInstrument(Args)
         LastPasswordTime = Date.MinValue
     End Sub
+
+    ''' <summary>
+    ''' Starts the stand-in on the instrument end of a socat pty pair (test.sh preloads the pty shim,
+    ''' as run.sh does for the program) and hands back the program's end; Dispose removes the pair.
+    ''' </summary>
+    Private Function ConnectOnPty() As String
+        Pty = "/dev/ttyUSB" & Process.GetCurrentProcess().Id
+        Socat = Process.Start("socat", "pty,raw,echo=0,link=" & Pty & " pty,raw,echo=0,link=" & Pty & "i")
+        Do Until IO.File.Exists(Pty & "i") : Threading.Thread.Sleep(100) : Loop
+        Connect("--serial", Pty & "i")
+        Return Pty
+    End Function
 
     ''' <summary>
     ''' Runs one RefreshCommunication while a timer answers the password dialog with
@@ -172,17 +192,14 @@ Public Class InstrumentTests
     End Sub
 
     ''' <summary>
-    ''' Devices › Browse the network on the serial link (a socat pty pair; test.sh preloads the pty
-    ''' shim, as run.sh does for the program): the search list shows the active port's settings, a
-    ''' new address downloaded from the list reaches the instrument, and a new search finds it there.
-    ''' Each search is stopped once the instrument is listed, as with Cancel.
+    ''' Devices › Browse the network on the serial link (ConnectOnPty): the search list shows the
+    ''' active port's settings, a new address downloaded from the list reaches the instrument, and a
+    ''' new search finds it there. Each search is stopped once the instrument is listed, as with
+    ''' Cancel.
     ''' </summary>
     <Fact>
     Public Sub BusSearchChangesTheInstrumentsAddress()
-        Dim Com As String = "/dev/ttyUSB" & Process.GetCurrentProcess().Id
-        Dim Socat As Process = Process.Start("socat", "pty,raw,echo=0,link=" & Com & " pty,raw,echo=0,link=" & Com & "i")
-        Do Until IO.File.Exists(Com & "i") : Threading.Thread.Sleep(100) : Loop
-        Connect("--serial", Com & "i")
+        Dim Com As String = ConnectOnPty()
         MyComms.Selected = "RS"
         MyComms.ComObj("RS").Port = New ComboItem(Com, Com)
         Dim Found As objExplorer.NewDeviceFoundEventHandler = Sub() BrFlag = 1
@@ -206,22 +223,16 @@ Public Class InstrumentTests
             Assert.Equal("#12, 115200,None,8,1", Search())
         Finally
             RemoveHandler MyExplorer.NewDeviceFound, Found
-            Socat.Kill()
-            IO.File.Delete(Com)
-            IO.File.Delete(Com & "i")
         End Try
     End Sub
 
     ''' <summary>
-    ''' My devices: a double-click on a saved USB device connects through its own port (a socat pty
-    ''' pair, as for the bus search) and identifies the instrument there.
+    ''' My devices: a double-click on a saved USB device connects through its own port (ConnectOnPty)
+    ''' and identifies the instrument there.
     ''' </summary>
     <Fact>
     Public Sub DoubleClickOnAUsbDeviceOfMyDevicesConnectsThroughItsPort()
-        Dim Com As String = "/dev/ttyUSB" & Process.GetCurrentProcess().Id
-        Dim Socat As Process = Process.Start("socat", "pty,raw,echo=0,link=" & Com & " pty,raw,echo=0,link=" & Com & "i")
-        Do Until IO.File.Exists(Com & "i") : Threading.Thread.Sleep(100) : Loop
-        Connect("--serial", Com & "i")
+        Dim Com As String = ConnectOnPty()
         Dim Usb As New CommPortObj With {.Type = MyComms.Names("USB"), .Port = New ComboItem(Com, Com), .Speed = Nothing, .DeviceAddress = "33"}
         MyDevices.Devices.Add("USB" & Com, New objMyDevice("MX350", "GNS", "USB", "", Usb, "", True, "", "", ""))
         Forms.frmMyNewDevice.AddListView("USB" & Com, True)
@@ -234,9 +245,6 @@ Public Class InstrumentTests
         Finally
             Forms.frmMojeNaprave.lstDevices.Items.Remove(Forms.frmMojeNaprave.lstDevices.SelectedItems(0))
             MyDevices.Devices.Remove("USB" & Com)
-            Socat.Kill()
-            IO.File.Delete(Com)
-            IO.File.Delete(Com & "i")
         End Try
     End Sub
 
